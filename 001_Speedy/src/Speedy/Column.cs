@@ -1,0 +1,320 @@
+using System;
+using System.Collections.Generic;
+
+namespace Speedy
+{
+    /// <summary>
+    /// Holds one column's schema and a single value. Only the field matching DataType is written or
+    /// read; the other fields keep their defaults.
+    /// </summary>
+    public class Column : System.Collections.Generic.IComparer<Column> 
+    {
+        private int int_val;
+		private short int16_val;
+        private decimal dec_val;
+        private string str_val;
+        private bool bool_val;
+        private DateTime date_val;
+        byte byte_val;
+
+        private void SetValue(int value){ this.int_val = value; }
+        private void SetValue(decimal value) { this.dec_val = value; }
+        private void SetValue(DateTime value) { this.date_val = value; }
+        private void SetValue(string value) { this.str_val = value; }
+        private void SetValue(bool value) { this.bool_val = value; }
+		private void SetValue(short value) { this.int16_val = value; }
+        private void SetValue(byte value) { this.byte_val = value; }
+
+        /// <summary>
+        /// Strings are always stored, and value must not be null. For other types a null or empty
+        /// value is ignored and the earlier value stays.
+        /// </summary>
+        public void SetValue(object value) {
+
+            if (DataType.ToString().ToLower() == "system.string")
+                SetValue(value.ToString());
+
+            else if (value != null && !String.IsNullOrEmpty(value.ToString())) {
+                string type = DataType.ToString().ToLower();
+
+                // The case labels use dotless "ı", so the Int32 and Int16 cases match only when
+                // the current culture lowercases "I" to "ı".
+                switch (type) {
+                    case "system.decimal":
+                        // Only digit-only text passes, so "-5" or "3.5" is silently skipped and
+                        // the old value kept.
+                        if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToDecimal(value));
+                        break;
+
+                    case "system.ınt32":
+                        if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToInt32(value));
+                        break;
+
+
+					case "system.ınt16":
+                        if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToInt16(value));
+                        break;
+
+                    // No digit check here, so text that is not a date makes Convert.ToDateTime
+                    // throw.
+                    case "system.datetime":
+                            SetValue(Convert.ToDateTime(value));
+                        break;
+
+                    case "system.boolean":
+                        if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToBoolean(value));
+                        break;
+                    // Digit-only text above 255, such as "300", passes the check and
+                    // Convert.ToByte throws an OverflowException.
+                    case "system.byte":
+                        if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToByte(value));
+                        break;
+                }
+            }
+
+        }
+
+        /// <summary>
+        /// Empty text returns true, but SetValue never passes it. char.IsDigit also accepts Unicode
+        /// decimal digits.
+        /// </summary>
+        private bool DigitControl(string value) { 
+            char[] kontrol = value.ToCharArray();
+
+            for (int k = 0; k < kontrol.Length; k++) { 
+                char basamak = kontrol[k];
+
+                if (!char.IsDigit(basamak))
+                return false;
+            }
+
+            return true;
+        }
+
+        private int ReadInt32() { return this.int_val; }
+        private decimal ReadDecimal() { return this.dec_val; }
+        private DateTime ReadDate() { return this.date_val; }
+        private string ReadString() { return this.str_val; }
+        private bool ReadBool() { return this.bool_val; }
+		private short ReadInt16() { return this.int16_val; }
+        private byte ReadByte() { return this.byte_val; }
+
+        /// <summary>
+        /// Returns the field for DataType, and null for unlisted types. Before any SetValue it
+        /// returns that field's default, such as 0 or a null string.
+        /// </summary>
+        public object Read() {
+            switch (this.DataType.ToString().ToLower()) {
+                case "system.string":
+                    return ReadString();
+
+                case "system.decimal":
+                    return ReadDecimal();
+
+                case "system.ınt32":
+                    return ReadInt32();
+
+                case "system.ınt16":
+                    return ReadInt16();
+				case "system.datetime":
+                    return ReadDate();
+
+                case "system.boolean":
+                    return ReadBool();
+                case "system.byte":
+                    return ReadByte();
+
+                default:
+                    return null;
+
+            }
+        }
+
+        Type dataType;
+        public System.Type DataType
+        {
+            get { return dataType; }
+            set { dataType = value; }
+        }
+
+        string name;
+
+        public string Name
+        {
+            get { return name; }
+            set { name = value; }
+        }
+
+        short size;
+
+        public short Size
+        {
+            get { return size; }
+            set { size = value; }
+        }
+
+        bool isnullable;
+
+        public bool isNullable
+        {
+            get { return isnullable; }
+            set { isnullable = value; }
+        }
+
+        bool Iskey;
+
+        public bool isKey
+        {
+            get { return Iskey; }
+            set { Iskey = value; }
+        }
+
+        string alias;
+
+        public string Alias
+        {
+            get { return alias; }
+            set { alias = value; }
+        }
+
+        bool isidentity;
+
+        public bool isIdentity
+        {
+            get { return isidentity; }
+            set { isidentity = value; }
+        }
+
+
+        /// <summary>
+        /// MinValue stands for "no value". These labels use dotted "i", so Int32 and Int16 match
+        /// only when the culture lowercases "I" to "i". Byte has no case and gives null.
+        /// </summary>
+        public object DefaultValue() {
+            switch (this.DataType.ToString().ToLower()) {
+                case "system.string":
+                    return String.Empty;
+               
+
+                case "system.decimal":
+                    return Decimal.MinValue;
+                   
+
+                case "system.int32":
+                    return Int32.MinValue;
+                 
+
+                case "system.int16":
+                    return Int16.MinValue;
+                
+
+                case "system.datetime":
+                    return DateTime.MinValue;
+                   
+
+                 
+                case "system.boolean":
+                    return false;
+               
+
+                default:
+                    return null;
+
+            }
+        }
+        /// <summary>
+        /// Alias takes precedence, and Name is the fallback when Alias is null or empty.
+        /// </summary>
+        public override string ToString()
+        {
+            if (String.IsNullOrEmpty(this.Alias))
+                return this.Name;
+            else
+                return this.Alias;
+        }
+
+        public Column(Type dataType, string name, short size)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = size;
+            this.isNullable = false;
+            this.isKey = false;
+            this.isIdentity = false;
+        }
+
+        /// <summary>
+        /// Size defaults to 0 when it is not given.
+        /// </summary>
+        public Column(Type dataType, string name)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = 0;
+            this.isNullable = false;
+            this.isKey = false;
+            this.isIdentity = false;
+        }
+
+        public Column(Type dataType, string name, bool isnullable)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = 0;
+            this.isNullable = isnullable;
+            this.isKey = false;
+            this.isIdentity = false;
+        }
+
+        public Column(Type dataType, string name, short size, bool isnullable)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = size;
+            this.isNullable = isnullable;
+            this.isKey = false;
+            this.isIdentity = false;
+        }
+
+        public Column(Type dataType, string name, short size, bool isnullable, bool iskey)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = size;
+            this.isNullable = isnullable;
+            this.isKey = iskey;
+            this.isIdentity = false;
+        }
+
+        public Column(Type dataType, string name, short size, bool isnullable, bool iskey, bool isidentity)
+        {
+            this.DataType = dataType;
+            this.Name = name;
+            this.Size = size;
+            this.isNullable = isnullable;
+            this.isKey = iskey;
+            this.isIdentity = isidentity;
+        }
+
+
+        #region IComparer<Column> Members
+
+        /// <summary>
+        /// Equal names give 1 and any other pair gives 0. A null x or y throws.
+        /// </summary>
+        public int Compare(Column x, Column y)
+        {
+            if (x.Name == y.Name)
+                return 1;
+            else
+                return 0;
+        }
+
+        #endregion
+    }
+}
