@@ -69,7 +69,7 @@ namespace TORRIFEN.Data
         {
             try
             {
-                return base.Factory.Nesne.FillData(string.Format("SELECT depo_id as Id, depo_kod AS Kod, depo_ad AS Ad FROM WT_DEPO WHERE depo_kod <> '{0}'", (arac_kod ?? string.Empty).Replace("'", "''")));
+                return Factory.Nesne.FillData(string.Format("SELECT depo_id as Id, depo_kod AS Kod, depo_ad AS Ad FROM WT_DEPO WHERE depo_kod <> '{0}'", (arac_kod ?? string.Empty).Replace("'", "''")));
                 
             }
             catch (Exception)

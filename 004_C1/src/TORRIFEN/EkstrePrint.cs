@@ -48,7 +48,7 @@ namespace TORRIFEN
 
                 try
                 {
-                    string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
+                    string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
                     string[] filse = System.IO.Directory.GetFiles(FileP, "*.hed");
                     if (filse.Length > 0)
                     {

@@ -57,7 +57,7 @@ namespace TORRIFEN
                 {
                     // The printer port comes from the first *.hed file found next to the assembly.
                     // If no such file exists, nothing is printed.
-                    string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
+                    string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
                     string[] filse = System.IO.Directory.GetFiles(FileP, "*.hed");
                     if (filse.Length > 0)
                     {
