@@ -32,6 +32,14 @@ namespace System.Data.SqlServerCe
         string path;
         int users;
 
+        static SharedDb()
+        {
+            // Registered here too: Mono.Data.Sqlite finds them by itself only when this assembly
+            // was loaded before it first looked.
+            SqliteFunction.RegisterFunction(typeof(CeNoCase));
+            SqliteFunction.RegisterFunction(typeof(CeLike));
+        }
+
         internal static SharedDb Acquire(string path)
         {
             lock (open)

@@ -13,6 +13,8 @@ namespace TORRIFEN.Functions
         CK_FHsilmeRedKullanici,
         CikisSifresi,
         Depo,
+        /// <summary>The accounting package whose SQL the Synchronizer sends: "Mikro V15" (default), "Mikro V14" or "WorkGroup".</summary>
+        EntegrasyonPaketi,
         EvrSira,
         FaturaSeri,
         FaturaSira,
@@ -25,13 +27,20 @@ namespace TORRIFEN.Functions
         KontrolFaturaSil,
         KontrolFiyat,
         KontrolIskonto,
+        /// <summary>WorkGroup's company and period codes, which its table and function names carry.</summary>
+        MikroDonemNo,
+        MikroFirmaKodu,
         OndalikBasamakSayisi,
         PlasiyerNo,
+        /// <summary>The responsibility centre sent with each document.</summary>
+        Responsibility,
         RouteBaglantisi,
         SADCK,
         SInCariFiyatNo,
         SRV_AUPD_TIME,
         SRV_SYNC,
+        /// <summary>The web service address (default http://localhost:5370/WebService.asmx).</summary>
+        SRV_URL,
         SatisSarti,
         SatisSeri,
         SatisSira,
@@ -44,12 +53,18 @@ namespace TORRIFEN.Functions
         SiparisSeri,
         SiparisSira,
         SiparisTarih,
+        /// <summary>When the last download succeeded; the next one asks only for stock, barcode, unit and address changes since then.</summary>
+        SonSenkron,
         Stok_Evrak_Silebilir,
+        /// <summary>Only stocks whose code starts with this text are downloaded (default: all).</summary>
+        StokKodFiltre,
         TahsilatListesi,
         TahsilatSeri,
         TahsilatSira,
         TahsilatTarih,
         Tarih,
+        /// <summary>This device's DEVICE_ID on the server (a number; default 1).</summary>
+        TerminalNo,
         YetkilendirmeAktif,
         cFiyatNo,
         faturaIskontoEdit,
