@@ -20,6 +20,13 @@ namespace TORRIFEN.Tests
         }
 
         [Fact]
+        public void AmountsAreWrittenInWordsWithTheirKurus()
+        {
+            Assert.Equal("YANLIZ  İKİ YÜZ YETMİŞ ÜÇ TL YİRMİ  KR", Strings.SayiyiYaziyaCevir(273.2, "TL", "KR").Trim());
+            Assert.Equal("YANLIZ   YÜZ ALTI TL YİRMİ  KR", Strings.SayiyiYaziyaCevir(106.2, "TL", "KR").Trim());
+        }
+
+        [Fact]
         public void ConfigAddsOrReplacesAndSavesBesideTheProgram()
         {
             Config config = Config.GetConfig;

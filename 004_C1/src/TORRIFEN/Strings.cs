@@ -279,18 +279,15 @@ namespace TORRIFEN
             // What remains is the fractional part. Its first digit is spelled with the tens words
             // and its second with the units words, so 0,45 reads as "KIRK BEŞ" followed by
             // krsSembol.
-            fiyat = fiyat - Math.Floor(fiyat);
+            fiyat = Math.Round((fiyat - Math.Floor(fiyat)) * 100);
 
-            Deger = Math.Floor(fiyat / 0.1);
+            Deger = Math.Floor(fiyat / 10);
             if (Deger >= 1)
             {
                 FiyatYazi = FiyatYazi + digitConverter2(Convert.ToInt32(Deger)) + " ";
                 KurusVar = 1;
             }
-            fiyat = fiyat / 0.1;
-            fiyat = fiyat - Math.Floor(fiyat);
-
-            Deger = fiyat / 0.1;
+            Deger = fiyat % 10;
             if (Deger >= 1)
             {
                 FiyatYazi = (FiyatYazi + digitConverter1(Convert.ToInt32(Deger))) + " " + krsSembol;
