@@ -63,10 +63,10 @@ Public Class FrmAnaMenu
 
         ' WT.sdf and ayarlar.ini are looked up next to the executing assembly, not in the working
         ' directory.
-        Dim appPath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim appPath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         _dbAd = String.Format("{0}\TORRIFEN.sdf", appPath)
         Synchronizer.Get.CnnStr = String.Format("Data Source = {0}", _dbAd)
-        Synchronizer.Get.AppPath = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Synchronizer.Get.AppPath = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         Synchronizer.Get.Hafta = 1
         Synchronizer.Get.TerminalAyarYukle()
         Synchronizer.Get.Initialize()
@@ -129,7 +129,7 @@ Public Class FrmAnaMenu
                     ayric = satir.Split(CChar(":"))
                     buz = CByte(ayric(1))
 
-                    BarkodTipleri.Add(New BarkodTipi(BarkodTipi.Tip.Agirlikli, btip, bbas, buz))
+                    BarkodTipleri.Add(New BarkodTipi(BarkodTipi.Tip.Adetli, btip, bbas, buz))
                 End If
             End While
 

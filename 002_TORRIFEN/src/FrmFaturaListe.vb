@@ -319,7 +319,7 @@ Public Class FrmFaturaListe
 
         Dim Appli As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         ' Layout (.hed) files are looked up in the directory the executable runs from.
-        Dim pth As String = System.IO.Path.GetDirectoryName(Appli.GetName().CodeBase) + "\"
+        Dim pth As String = System.IO.Path.GetDirectoryName(Appli.Location) + "\"
 
         If tsrm.SelectedIndex > -1 And Me.C1FlexGrid1.Row > 0 Then
             Dim pth1 As String = pth & tsrm.Text & ".hed"

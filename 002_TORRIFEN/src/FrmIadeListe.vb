@@ -181,7 +181,7 @@ Public Class FrmIadeListe
         Cursor.Current = Cursors.WaitCursor
         ' The layout is read from the application folder as the chosen name plus ".hed". The list
         ' itself is filled from .tsrm files in \My Documents.
-        Dim filepath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\"
+        Dim filepath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\"
         ' Both a chosen layout and a data row are needed. If the .hed file is missing, nothing is
         ' printed and no message is shown.
         If tsrm.SelectedIndex > -1 And C1FlexGrid1.Row > 0 Then

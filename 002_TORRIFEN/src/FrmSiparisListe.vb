@@ -211,7 +211,7 @@ Public Class FrmSiparisListe
 
 
         ' Layout files (.hed) are looked up beside the executable.
-        Dim pth As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\"
+        Dim pth As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\"
 
         If tsrm.SelectedIndex > -1 Then
 

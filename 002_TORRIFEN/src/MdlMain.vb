@@ -82,7 +82,7 @@ Module MdlMain
         '_YazdirilmadanCikilmansin
         _YazdirilmadanCikilmansin = CBool(Config.GetConfig.GetValue(CParams.SipFatListesi, False))
 
-        ApplicationStartupPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase)
+        ApplicationStartupPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         If (File.Exists(ApplicationStartupPath & "\kdvlist")) Then
             _control = New System.IO.StreamReader(ApplicationStartupPath & "\kdvlist")
             Dim str As String
@@ -403,13 +403,13 @@ Module MdlMain
     Public _YazdirilanlarDegistirilmesin As Boolean = False
     Public _YazdirilmadanCikilmansin As Boolean = False
     Public Function DizaynListele() As String()
-        Dim klasor As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase)
+        Dim klasor As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         Dim list As New List(Of String)
         Dim tmp As String
         For Each s As String In Directory.GetFiles(klasor, "*.HED")
             ' Removes the folder and the ".HED" extension. For example, "<folder>\Fatura.HED"
             ' becomes "Fatura".
-            tmp = s.Replace(klasor + "\", "")
+            tmp = Path.GetFileName(s)
             list.Add(tmp.Substring(0, tmp.Length - 4))
         Next
         Return list.ToArray

@@ -16,6 +16,14 @@ Public Class frmMikroSend
     End Property
     Private _islem As Integer
 
+    ''' <summary>
+    ''' Islem values read by do_work.
+    ''' </summary>
+    Public Enum Tip
+        VeriAl = 0
+        VeriBosalt = 1
+    End Enum
+
 
     Private Sub MesajYaz(ByVal NewText As String)
         ' Progress messages arrive on the worker thread, so Invoke hands them to the UI thread and

@@ -49,7 +49,7 @@ namespace TORRIFEN
                 try
                 {
                     string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
-                    string[] filse = System.IO.Directory.GetFiles(FileP, "*.hed");
+                    string[] filse = System.IO.Directory.GetFiles(FileP, "*.HED");
                     if (filse.Length > 0)
                     {
                         string port = "";

@@ -58,7 +58,7 @@ namespace TORRIFEN
                     // The printer port comes from the first *.hed file found next to the assembly.
                     // If no such file exists, nothing is printed.
                     string FileP = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
-                    string[] filse = System.IO.Directory.GetFiles(FileP, "*.hed");
+                    string[] filse = System.IO.Directory.GetFiles(FileP, "*.HED");
                     if (filse.Length > 0)
                     {
                         string port = "";

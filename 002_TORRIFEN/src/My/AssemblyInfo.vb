@@ -1,0 +1,2 @@
+' The VB tests call the program's Friend module MdlMain.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TORRIFEN.VbTests")>
