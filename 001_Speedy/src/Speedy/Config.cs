@@ -6,8 +6,7 @@ namespace Speedy
     }
 
     /// <summary>
-    /// Configuration keys read with Config.GetValue. ProgramType, value 10, chooses the back end in
-    /// dbCustomerPromotion.
+    /// Configuration keys read with Config.GetValue; Config.ini stores each under its name.
     /// </summary>
     public enum CParams : byte
     {
@@ -25,9 +24,20 @@ namespace Speedy
         newCustomerRoute = 11,
         newCustomerRouteWeek = 12,
         TemsilciBazindaRoute = 13,
-        /// <summary>
-        /// The numbers run from 0 to 14 with no gaps, and the underlying type is byte.
-        /// </summary>
         FaturayiIrsaliyeKaydet=14,
+        /// <summary>
+        /// The accounting package: "Mikro V15", "Mikro V14" or "WorkGroup".
+        /// </summary>
+        EntegrasyonPaketi = 15,
+        MikroFirmaKodu = 16,
+        MikroDonemNo = 17,
+        HaftaSonu = 18,
+        OlmayanCariEkle = 19,
+        TemsilciBazindaCalis = 20,
+        MikroSevkiyat = 21,
+        /// <summary>
+        /// Connection string of the accounting package's database, which holds the staging tables.
+        /// </summary>
+        ConnectionMikro = 22,
     }
 }

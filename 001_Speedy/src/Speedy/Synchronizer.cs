@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Text;
 using System.Data.SqlClient;
 using System.Data;
+using TORRIFEN.Functions;
 
 namespace Speedy
 {

@@ -1,5 +1,6 @@
 using System.Data;
 using System.Data.SqlClient;
+using TORRIFEN.Functions;
 
 namespace Speedy
 {
@@ -33,13 +34,13 @@ namespace Speedy
 
             string USYNCHRO = "";
 
-            // An exact, case-sensitive match on the ProgramType setting. Any other value leaves
+            // An exact, case-sensitive match on the EntegrasyonPaketi setting. Any other value leaves
             // USYNCHRO empty, and sqlinstance is never assigned.
-            if (Config.GetConfig.GetValue(CParams.ProgramType) == "Mikro V15")
+            if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "Mikro V15")
                 USYNCHRO = "Mikro V15";
-            else if (Config.GetConfig.GetValue(CParams.ProgramType) == "WorkGroup")
+            else if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "WorkGroup")
                 USYNCHRO = "WorkGroup";
-            else if (Config.GetConfig.GetValue(CParams.ProgramType) == "Mikro V14")
+            else if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "Mikro V14")
                 USYNCHRO = "Mikro V14";
 
             if (USYNCHRO == "WorkGroup")
@@ -51,7 +52,7 @@ namespace Speedy
         }
 
         /// <summary>
-        /// When ProgramType matched none of the three values, sqlinstance is null here and this
+        /// When EntegrasyonPaketi matched none of the three values, sqlinstance is null here and this
         /// call throws NullReferenceException.
         /// </summary>
         public override DataTable AllData()

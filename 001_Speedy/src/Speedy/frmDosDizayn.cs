@@ -5,6 +5,7 @@ using DevExpress.XtraEditors;
 using System.Drawing;
 using System.ComponentModel;
 using System.Windows.Forms;
+using Strings = TORRIFEN.Strings;
 
 namespace Speedy
 {
@@ -946,6 +947,7 @@ namespace Speedy
 		public frmDosDizayn()
 		{
 			InitializeComponent();
+			this.panelControl1.ContextMenuStrip = this.ContextMenuStrip1;
 		}
 
 		private void xtraTabControl1_SelectedPageChanged(object sender, DevExpress.XtraTab.TabPageChangedEventArgs e)
@@ -1154,7 +1156,8 @@ namespace Speedy
 			// to the port or share and deleted; a share path (one containing "\\") gets
 			// "matbuu.prn" appended, any other text such as LPT1 or COM1 is used as the copy
 			// target as is.
-			StreamWriter sw = new StreamWriter(Application.StartupPath.Substring(0, 1) + ":\\matbuu.prn", false);
+			string prn = Path.Combine(Path.GetPathRoot(Application.StartupPath), "matbuu.prn");
+			StreamWriter sw = new StreamWriter(prn, false);
 			int rakam = 0;
 			switch (tip)
 			{
@@ -1308,17 +1311,17 @@ namespace Speedy
 			sw.Close();
             // The ruler is written without a trailing newline, so it runs straight into row 1 on
             // the same printed line.
-            if (System.IO.File.Exists(Application.StartupPath.Substring(0, 1) + ":\\matbuu.prn"))
+            if (System.IO.File.Exists(prn))
             {
                 if (cmb_printer.Text.IndexOf("\\\\") > -1)
                 {
-                    System.IO.File.Copy(Application.StartupPath.Substring(0, 1) + ":\\matbuu.prn", cmb_printer.Text + "\\matbuu.prn", true);
+                    System.IO.File.Copy(prn, cmb_printer.Text + "\\matbuu.prn", true);
                 }
                 else
                 {
-                    System.IO.File.Copy(Application.StartupPath.Substring(0, 1) + ":\\matbuu.prn", cmb_printer.Text, true);
+                    System.IO.File.Copy(prn, cmb_printer.Text, true);
                 }
-                System.IO.File.Delete(Application.StartupPath.Substring(0, 1) + ":\\matbuu.prn");
+                System.IO.File.Delete(prn);
             }
 		}
 	

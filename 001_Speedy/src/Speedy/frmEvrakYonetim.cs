@@ -5,6 +5,7 @@ using Speedy;
 using DevExpress.XtraGrid;
 using DevExpress.XtraGrid.Columns;
 using DevExpress.XtraGrid.Views.Grid;
+using TORRIFEN.Functions;
 
 namespace Speedy
 {
@@ -17,18 +18,18 @@ namespace Speedy
             string ServerTipi = "";
             // Only these three exact strings are recognised; any other value leaves sqlinstance
             // null.
-            if (Config.GetConfig.GetValue(CParams.SERVER_TYPE) == "Mikro V15")
+            if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "Mikro V15")
                 ServerTipi = "Mikro V15";
-            else if (Config.GetConfig.GetValue(CParams.SERVER_TYPE) == "WorkGroup")
+            else if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "WorkGroup")
                 ServerTipi = "WorkGroup";
-            else if (Config.GetConfig.GetValue(CParams.SERVER_TYPE) == "Mikro V14")
+            else if (Config.GetConfig.GetValue(CParams.EntegrasyonPaketi) == "Mikro V14")
                 ServerTipi = "Mikro V14";
 
             // Only WorkGroup takes its firm and period codes from config.
             if(ServerTipi=="WorkGroup"){
                 sqlinstance = new syncWorkGrup();
-                sqlinstance.FrimaKod = Config.GetConfig.GetValue(CParams.SQL_DB);
-                sqlinstance.DonemKod = Config.GetConfig.GetValue(CParams.WG_DONEMKODU);
+                sqlinstance.FrimaKod = Config.GetConfig.GetValue(CParams.MikroFirmaKodu);
+                sqlinstance.DonemKod = Config.GetConfig.GetValue(CParams.MikroDonemNo);
             }
             else if(ServerTipi=="Mikro V15")
                 sqlinstance = new syncMikroV12();
