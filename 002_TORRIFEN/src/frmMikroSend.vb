@@ -80,7 +80,7 @@ Public Class frmMikroSend
 
     End Sub
     Private Sub frmMikroSend_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        worker.CancelAsync()
+        If worker.WorkerSupportsCancellation Then worker.CancelAsync()
     End Sub
     Private Sub frmMikroSend_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MdlMain._CariRouteListesi = Nothing
