@@ -110,8 +110,8 @@ Public Class frmDepoSevk
         ' Yes closes it with the entries kept.
         If Onay = Windows.Forms.DialogResult.No Then
             LastChangeRollback()
-            Dim sira As Integer = CInt(Functions.Config.GetConfig.GetValue(Functions.CParams.EvrSira, "1"))
-            Functions.Config.GetConfig.Add(Functions.CParams.EvrSira, CStr(sira - 1))
+            Dim sira As Integer = CInt(Functions.Config.GetConfig.GetValue(Functions.CParams.SevkSira, "1"))
+            Functions.Config.GetConfig.Add(Functions.CParams.SevkSira, CStr(sira - 1))
         ElseIf Onay = Windows.Forms.DialogResult.Cancel Then
             e.Cancel = True
         End If
@@ -463,9 +463,9 @@ Public Class frmDepoSevk
                 Dim kdv As Decimal = 0
                 Dim kdvlitutar As Decimal = 0
                 Dim fiyat As String = ""
-                Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-                Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, 1))
-                Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+                Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+                Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, 1))
+                Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
                 Dim tipKod As Byte = CType(_evrakTip, Byte)
                 Dim cins As Byte = 5
                 If _evrakTip = Tip.Giris Then cins = 4
@@ -615,9 +615,9 @@ Public Class frmDepoSevk
             Dim kdvlitutar As Decimal = 0
             Dim tutar As Decimal = 0
             Dim fiyat As String = ""
-            Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-            Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, 1))
-            Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+            Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+            Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, 1))
+            Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
 
             Dim tipKod As Byte = CType(_evrakTip, Byte)
             Dim cins As Byte = 5
@@ -678,9 +678,9 @@ Public Class frmDepoSevk
             tutar = adet + kdvlitutar
             tutar = Format(tutar, _maximumDigitFormat)
 
-            carikod = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-            evrsira = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, "1"))
-            tarih = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+            carikod = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+            evrsira = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, "1"))
+            tarih = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
 
             stokHareket.hareketEkle(Sira, cins, tipKod, satir, Functions.Cevir.DateToString(Now), skod, Functions.Cevir.Parse(Of Decimal)(Me.miktar.Text), Format(Me.fiyat, _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, adet, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
             gridData.Rows.Add(ad.Text, Me.miktar.Text, Sira, satir, skod)
