@@ -493,7 +493,6 @@ Public Class frmDepoSevk
                         kdv = C1FlexGrid1.Item(idx, 7)
                         If Not C1FlexGrid1.Item(idx, 4) Is DBNull.Value Then
                             fiyat = Format(C1FlexGrid1.Item(idx, 4), _maximumDigitFormat)
-                            fiyat = fiyat.Replace(",", ".")
                             adet = Functions.Cevir.Parse(Of Decimal)(fiyat)
                         End If
 
@@ -516,9 +515,11 @@ Public Class frmDepoSevk
                             miktar = Format(C1FlexGrid1.Item(idx, 3), _maximumDigitFormat)
                         End If
 
-                        ' The new stock is column 3 minus the entered quantity: a negative result
-                        ' rejects the row, a positive one updates the stock record, and exactly
-                        ' zero removes it.
+                        ' The new stock is column 3 minus the entered quantity (plus it for a
+                        ' load): a negative result rejects the row, a positive one updates the
+                        ' stock record, and exactly zero removes it.
+                        Dim kalan As Decimal = miktar - adet
+                        If _evrakTip = Tip.Giris Then kalan = miktar + adet
                         If adet = 0 Then
                             stokmiktar.stokMiktarSil(stokKod, _depoKod)
                             If comboHedefDepo.SelectedIndex > -1 Then
@@ -535,11 +536,11 @@ Public Class frmDepoSevk
                                 Exit For
                             End If
                         Else
-                            If (miktar - adet) < 0 Then
+                            If kalan < 0 Then
                                 Me.C1FlexGrid1.Item(idx, 4) = DBNull.Value
                                 MsgBox(Me.C1FlexGrid1.Item(idx, 2) & " İçin Girmiş Olduğunuz Miktar Araçtaki Stoktan Daha Fazla")
-                            ElseIf (miktar - adet) > 0 Then
-                                stokmiktar.stokMiktarGuncelle(stokKod, _depoKod, miktar - adet)
+                            ElseIf kalan > 0 Then
+                                stokmiktar.stokMiktarGuncelle(stokKod, _depoKod, kalan)
                                 If comboHedefDepo.SelectedIndex > -1 Then
                                     Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")
                                     stokHareket.hareketEkle(sira, cins, tipKod, 1, Functions.Cevir.DateToString(Now), stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
@@ -663,9 +664,7 @@ Public Class frmDepoSevk
             End If
 
 
-            ' Commas are turned into dots before parsing, so "1,5" and "1.5" reach the same parse.
             fiyat = Me.miktar.Text
-            fiyat = fiyat.Replace(",", ".")
             ' adet holds the net amount here, not a count: price times quantity. Example: fiyat
             ' 2.50 and quantity "4" give adet 10.00; with kdv 8, kdvlitutar is 0.80 and tutar
             ' 10.80.
