@@ -81,6 +81,7 @@ Module MdlMain
 
         '_YazdirilmadanCikilmansin
         _YazdirilmadanCikilmansin = CBool(Config.GetConfig.GetValue(CParams.SipFatListesi, False))
+        _kmKontrol = CBool(Config.GetConfig.GetValue(CParams.KmKontrol, False))
 
         ApplicationStartupPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         If (File.Exists(ApplicationStartupPath & "\kdvlist")) Then

@@ -24,6 +24,8 @@ namespace TORRIFEN.Functions
         IadeSira,
         IadeTarih,
         IskontoMatris,
+        /// <summary>"True": leaving a customer for the list first asks the closing reason and km (FrmCariKapanis).</summary>
+        KmKontrol,
         KontrolFaturaSil,
         KontrolFiyat,
         KontrolIskonto,
