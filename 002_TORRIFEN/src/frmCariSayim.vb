@@ -93,7 +93,7 @@ Public Class frmCariSayim
     End Sub
 
     Private Sub txtMiktar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMiktar.TextChanged
-        If Me.txtKalan.Text <> String.Empty Then
+        If Me.txtKalan.Text <> String.Empty And Me.txtMiktar.Text <> String.Empty Then
             Try
                 Dim ikalan As Decimal = Decimal.Parse(Me.txtKalan.Text)
                 ' Sold is remaining minus shelf count, e.g. 10 - 4 = 6. When remaining is zero or
