@@ -110,8 +110,8 @@ Public Class frmDepoSevk
         ' Yes closes it with the entries kept.
         If Onay = Windows.Forms.DialogResult.No Then
             LastChangeRollback()
-            Dim sira As Integer = CInt(Functions.Config.GetConfig.GetValue(Functions.CParams.EvrSira, "1"))
-            Functions.Config.GetConfig.Add(Functions.CParams.EvrSira, CStr(sira - 1))
+            Dim sira As Integer = CInt(Functions.Config.GetConfig.GetValue(Functions.CParams.SevkSira, "1"))
+            Functions.Config.GetConfig.Add(Functions.CParams.SevkSira, CStr(sira - 1))
         ElseIf Onay = Windows.Forms.DialogResult.Cancel Then
             e.Cancel = True
         End If
@@ -463,9 +463,9 @@ Public Class frmDepoSevk
                 Dim kdv As Decimal = 0
                 Dim kdvlitutar As Decimal = 0
                 Dim fiyat As String = ""
-                Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-                Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, 1))
-                Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+                Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+                Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, 1))
+                Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
                 Dim tipKod As Byte = CType(_evrakTip, Byte)
                 Dim cins As Byte = 5
                 If _evrakTip = Tip.Giris Then cins = 4
@@ -493,7 +493,6 @@ Public Class frmDepoSevk
                         kdv = C1FlexGrid1.Item(idx, 7)
                         If Not C1FlexGrid1.Item(idx, 4) Is DBNull.Value Then
                             fiyat = Format(C1FlexGrid1.Item(idx, 4), _maximumDigitFormat)
-                            fiyat = fiyat.Replace(",", ".")
                             adet = Functions.Cevir.Parse(Of Decimal)(fiyat)
                         End If
 
@@ -516,9 +515,11 @@ Public Class frmDepoSevk
                             miktar = Format(C1FlexGrid1.Item(idx, 3), _maximumDigitFormat)
                         End If
 
-                        ' The new stock is column 3 minus the entered quantity: a negative result
-                        ' rejects the row, a positive one updates the stock record, and exactly
-                        ' zero removes it.
+                        ' The new stock is column 3 minus the entered quantity (plus it for a
+                        ' load): a negative result rejects the row, a positive one updates the
+                        ' stock record, and exactly zero removes it.
+                        Dim kalan As Decimal = miktar - adet
+                        If _evrakTip = Tip.Giris Then kalan = miktar + adet
                         If adet = 0 Then
                             stokmiktar.stokMiktarSil(stokKod, _depoKod)
                             If comboHedefDepo.SelectedIndex > -1 Then
@@ -535,11 +536,11 @@ Public Class frmDepoSevk
                                 Exit For
                             End If
                         Else
-                            If (miktar - adet) < 0 Then
+                            If kalan < 0 Then
                                 Me.C1FlexGrid1.Item(idx, 4) = DBNull.Value
                                 MsgBox(Me.C1FlexGrid1.Item(idx, 2) & " İçin Girmiş Olduğunuz Miktar Araçtaki Stoktan Daha Fazla")
-                            ElseIf (miktar - adet) > 0 Then
-                                stokmiktar.stokMiktarGuncelle(stokKod, _depoKod, miktar - adet)
+                            ElseIf kalan > 0 Then
+                                stokmiktar.stokMiktarGuncelle(stokKod, _depoKod, kalan)
                                 If comboHedefDepo.SelectedIndex > -1 Then
                                     Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")
                                     stokHareket.hareketEkle(sira, cins, tipKod, 1, Functions.Cevir.DateToString(Now), stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
@@ -615,9 +616,9 @@ Public Class frmDepoSevk
             Dim kdvlitutar As Decimal = 0
             Dim tutar As Decimal = 0
             Dim fiyat As String = ""
-            Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-            Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, 1))
-            Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+            Dim carikod As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+            Dim evrsira As Integer = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, 1))
+            Dim tarih As String = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
 
             Dim tipKod As Byte = CType(_evrakTip, Byte)
             Dim cins As Byte = 5
@@ -663,9 +664,7 @@ Public Class frmDepoSevk
             End If
 
 
-            ' Commas are turned into dots before parsing, so "1,5" and "1.5" reach the same parse.
             fiyat = Me.miktar.Text
-            fiyat = fiyat.Replace(",", ".")
             ' adet holds the net amount here, not a count: price times quantity. Example: fiyat
             ' 2.50 and quantity "4" give adet 10.00; with kdv 8, kdvlitutar is 0.80 and tutar
             ' 10.80.
@@ -678,9 +677,9 @@ Public Class frmDepoSevk
             tutar = adet + kdvlitutar
             tutar = Format(tutar, _maximumDigitFormat)
 
-            carikod = Functions.Config.GetConfig().GetValue(Functions.CParams.BayiKod, "")
-            evrsira = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.EvrSira, "1"))
-            tarih = Functions.Config.GetConfig().GetValue(Functions.CParams.Tarih, Functions.Cevir.DateToString(Now))
+            carikod = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSeri, "")
+            evrsira = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, "1"))
+            tarih = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
 
             stokHareket.hareketEkle(Sira, cins, tipKod, satir, Functions.Cevir.DateToString(Now), skod, Functions.Cevir.Parse(Of Decimal)(Me.miktar.Text), Format(Me.fiyat, _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, adet, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
             gridData.Rows.Add(ad.Text, Me.miktar.Text, Sira, satir, skod)
