@@ -65,9 +65,9 @@ Public Class DbCHareket
 
             Select Case evrTip
                 Case EvrakTipi.Satis
-                    evrakSeri = Config.GetConfig.GetValue(CParams.SatisSeri)
-                    evrakSira = Config.GetConfig.GetValue(CParams.SatisSira, "1")
-                    stTarih = Config.GetConfig.GetValue(CParams.SatisTarih, tarih)
+                    evrakSeri = Config.GetConfig.GetValue(CParams.FaturaSeri)
+                    evrakSira = Config.GetConfig.GetValue(CParams.FaturaSira, "1")
+                    stTarih = Config.GetConfig.GetValue(CParams.FaturaTarih, tarih)
                 Case EvrakTipi.Siparis
                     evrakSeri = Config.GetConfig.GetValue(CParams.SiparisSeri)
                     evrakSira = Config.GetConfig.GetValue(CParams.SiparisSira, "1")
