@@ -398,12 +398,12 @@ Public Class DbShareket
                     Sayac = Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT sd_dp_stk_id FROM WT_STOKDEPOZITO WHERE (sd_dp_stk_id = {0})", depozito))
                     If Sayac = 0 Then
                         mikt_diger = Factory.Nesne.ExecScalar(Of Decimal)(String.Format("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE (sm_stok_id = '{0}') AND (sm_depo_id = '{1}')", depozito, _depoID))
-                        ' A stored quantity of 0 is treated the same as a missing row and takes
-                        ' the insert branch. For example, 40 in stock plus a line of 5 gives 45.
-                        If mikt_diger <> 0 Then
-                            Factory.Nesne.ExecQuery(String.Format("UPDATE   WT_STOKMIKTAR SET sm_miktar = '{0}' WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", mikt + mikt_diger, depozito, _depoID))
+                        ' An existing row, even one at 0, is added to; only a missing row is
+                        ' inserted. For example, 40 in stock plus a line of 5 gives 45.
+                        If Factory.Nesne.ExecScalar(Of Integer)("SELECT COUNT(*) FROM WT_STOKMIKTAR WHERE sm_stok_id = @stok AND sm_depo_id = @depo", Prm.Get("@stok", depozito, SqlDbType.Int), Prm.Get("@depo", _depoID, SqlDbType.Int)) > 0 Then
+                            Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "UPDATE   WT_STOKMIKTAR SET sm_miktar = '{0}' WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", mikt + mikt_diger, depozito, _depoID))
                         Else
-                            Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', '{2}')", _depoID, depozito, mikt))
+                            Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', '{2}')", _depoID, depozito, mikt))
                         End If
                     Else
                         Dim verilen As Decimal = 0
@@ -543,10 +543,10 @@ Public Class DbShareket
 
             If _aracStok = 0 Then
                 stok_miktarı = Factory.Nesne.ExecScalar(Of Decimal)(String.Format("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE (sm_stok_id = '{0}') AND (sm_depo_id = '{1}')", stkId, _depoID))
-                If stok_miktarı <> 0 Then
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE   WT_STOKMIKTAR SET sm_miktar = {0} WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", stkMikt + stok_miktarı, stkId, _depoID))
+                If Factory.Nesne.ExecScalar(Of Integer)("SELECT COUNT(*) FROM WT_STOKMIKTAR WHERE sm_stok_id = @stok AND sm_depo_id = @depo", Prm.Get("@stok", stkId, SqlDbType.Int), Prm.Get("@depo", _depoID, SqlDbType.Int)) > 0 Then
+                    Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "UPDATE   WT_STOKMIKTAR SET sm_miktar = {0} WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", stkMikt + stok_miktarı, stkId, _depoID))
                 Else
-                    Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', {2})", _depoID, stkId, stkMikt))
+                    Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', {2})", _depoID, stkId, stkMikt))
                 End If
             End If
 
@@ -730,10 +730,10 @@ Public Class DbShareket
                 If _aracStok = 0 Then
                     Dim stok_miktarı As Decimal = 0
                     stok_miktarı = Factory.Nesne.ExecScalar(Of Decimal)(String.Format("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE (sm_stok_id = '{0}') AND (sm_depo_id = '{1}')", stkid, _depoID))
-                    If stok_miktarı <> 0 Then
-                        Factory.Nesne.ExecQuery(String.Format("UPDATE   WT_STOKMIKTAR SET sm_miktar = {0} WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", shr_miktar + stok_miktarı, stkid, _depoID))
+                    If Factory.Nesne.ExecScalar(Of Integer)("SELECT COUNT(*) FROM WT_STOKMIKTAR WHERE sm_stok_id = @stok AND sm_depo_id = @depo", Prm.Get("@stok", stkid, SqlDbType.Int), Prm.Get("@depo", _depoID, SqlDbType.Int)) > 0 Then
+                        Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "UPDATE   WT_STOKMIKTAR SET sm_miktar = {0} WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", shr_miktar + stok_miktarı, stkid, _depoID))
                     Else
-                        Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', {2})", _depoID, stkid, shr_miktar))
+                        Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "INSERT INTO WT_STOKMIKTAR(sm_depo_id, sm_stok_id, sm_miktar)VALUES ('{0}', '{1}', {2})", _depoID, stkid, shr_miktar))
                     End If
                 End If
                 Try
