@@ -809,7 +809,7 @@ Public Class FrmFatura
         satirToplami = tutar + kdvTutar - vergiHesaplamaMatrahi
         satirToplami = Format(satirToplami, _maximumDigitFormat)
         ' The line total is added before RiskLimitKontrol so the check sees the invoice including
-        ' this line; it is taken back out when the check fails.
+        ' this line; it is taken back out when the check fails or the van is short.
         AktifFaturaTutari = AktifFaturaTutari + satirToplami
 
         If Not RiskLimitKontrol() Then
@@ -882,6 +882,7 @@ Public Class FrmFatura
                 Else
                     MsgBox("Araçta Yeterince Stok Bulunmamakta")
                     kntrl = False
+                    AktifFaturaTutari = AktifFaturaTutari - satirToplami
                 End If
             ElseIf _aracStok = 1 Then
                 ' In this mode there is no availability check; after the line is written the
@@ -1142,6 +1143,7 @@ Public Class FrmFatura
                 Else
                     MsgBox("Araçta Yeterince Stok Bulunmamakta")
                     kntrl = False
+                    AktifFaturaTutari = AktifFaturaTutari - satirToplami
                 End If
             ElseIf _aracStok = 1 Then
                 shkt.hareketEkle(sira, 2, fis, satir, tpk, _skod, _miktar, _fiyat, indirimMiktari, _isk2, _isk3, _isk4, _isk5, _kdv, kampanyaId, snfId, proje, tevkifatTipi, tutar, kdvTutar, vergiHesaplamaMatrahi, satirToplami, _depoKod, "", seriFirma, siraNoMuhasebe, CDate(ftrTarihi), tevkifat, tevkifatTutari, 0)
