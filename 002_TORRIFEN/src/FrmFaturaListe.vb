@@ -318,11 +318,12 @@ Public Class FrmFaturaListe
         Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         Dim Appli As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        ' Layout (.hed) files are looked up in the directory the executable runs from.
+        ' Layout files, named as DizaynListele lists them (*.HED), are looked up in the directory the
+        ' executable runs from.
         Dim pth As String = System.IO.Path.GetDirectoryName(Appli.Location) + "\"
 
         If tsrm.SelectedIndex > -1 And Me.C1FlexGrid1.Row > 0 Then
-            Dim pth1 As String = pth & tsrm.Text & ".hed"
+            Dim pth1 As String = pth & tsrm.Text & ".HED"
 
             ' If the layout file is missing, nothing is printed and no message is shown.
             If File.Exists(pth1) Then
