@@ -217,7 +217,7 @@ Public Class FrmCariList
             DataGrid1.Refresh()
 
             If DataGrid1.VisibleRowCount > 1 Then
-                Dim index As Integer = 1
+                Dim index As Integer = 0
                 routeBul(DataGrid1(index, 1), CheckBox1.Checked)
                 If _cariKod <> "" And _cariAd <> "" Then
                     Dim yeniForm As New FrmCariAnaMenu
