@@ -59,8 +59,8 @@ Public Class DbSiparis
                         ' If fewer than two rows come back, both amounts stay 0, so any positive
                         ' quantity counts as over stock.
                         If stokTable.Rows.Count > 1 Then
-                            depoMiktar = Cevir.Parse(Of Decimal)(stokTable.Rows(0)(0))
-                            genelMiktar = Cevir.Parse(Of Decimal)(stokTable.Rows(1)(0))
+                            depoMiktar = Cevir.Parse(Of Decimal)(stokTable.Rows(1)(0))
+                            genelMiktar = Cevir.Parse(Of Decimal)(stokTable.Rows(0)(0))
                         End If
                     Catch ex As Exception
                         Logging.GetLog.ErrorLog(ex)

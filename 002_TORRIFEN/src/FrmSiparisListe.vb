@@ -216,7 +216,7 @@ Public Class FrmSiparisListe
         If tsrm.SelectedIndex > -1 Then
 
 
-            Dim tsrF As String = pth & tsrm.Text & ".hed"
+            Dim tsrF As String = pth & tsrm.Text & ".HED"
 
             ' Nothing prints when the file is missing or no order row is selected.
             If System.IO.File.Exists(tsrF) And C1FlexGrid1.Row > 0 Then
