@@ -253,9 +253,9 @@ Public Class FrmIade
         ' becomes "2,5". Decimal.Parse throws on text that is not a number.
         Me.txt_miktar.Text = Me.txt_miktar.Text.Replace(".", ",")
         Me.txt_fiyat.Text = Me.txt_fiyat.Text.Replace(".", ",")
-        Dim bilgikod As String = Config.GetConfig.GetValue(CParams.y1, "")
-        Dim cihazkod As Integer = CInt(Config.GetConfig.GetValue(CParams.y2, CStr(1)))
-        Dim txttarih As String = Config.GetConfig.GetValue(CParams.y4, Cevir.DateToString(Now))
+        Dim bilgikod As String = Config.GetConfig.GetValue(CParams.IadeSeri, "")
+        Dim cihazkod As Integer = CInt(Config.GetConfig.GetValue(CParams.IadeSira, CStr(1)))
+        Dim txttarih As String = Config.GetConfig.GetValue(CParams.IadeTarih, Cevir.DateToString(Now))
 
         Dim miktar As Decimal = Decimal.Parse(Me.txt_miktar.Text)
         ' Tag holds the barcode's unit multiplier, set in UrunBilgileri. Stock and the saved line

@@ -51,6 +51,8 @@ Public Class FrmIadeListe
                 End If
             Next
         End If
+        ' Else the designs beside the program, which Yazdır opens, as the other lists show them.
+        If tsrm.Items.Count = 0 Then tsrm.Items.AddRange(DizaynListele())
         ' With no layout files the box stays empty and printing shows the prompt.
         If Me.tsrm.Items.Count > 0 Then Me.tsrm.SelectedIndex = 0
         toplamMiktar()
@@ -179,13 +181,13 @@ Public Class FrmIadeListe
 
     Private Sub btn_yazdir_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_yazdir.Click
         Cursor.Current = Cursors.WaitCursor
-        ' The layout is read from the application folder as the chosen name plus ".hed". The list
-        ' itself is filled from .tsrm files in \My Documents.
+        ' The layout is read from the application folder as the chosen name plus ".HED". The list
+        ' itself is filled from .tsrm files in \My Documents, else from those designs.
         Dim filepath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\"
         ' Both a chosen layout and a data row are needed. If the .hed file is missing, nothing is
         ' printed and no message is shown.
         If tsrm.SelectedIndex > -1 And C1FlexGrid1.Row > 0 Then
-            Dim filename As String = filepath & tsrm.Text & ".hed"
+            Dim filename As String = filepath & tsrm.Text & ".HED"
             If File.Exists(filename) Then
                 Dim _prnnsm As New DosPrint()
                 _prnnsm.PlasiyerKodu = _saticiKod

@@ -79,7 +79,7 @@ Public Class DbCHareket
                 Case EvrakTipi.Iade
                     evrakSeri = Config.GetConfig.GetValue(CParams.IadeSeri)
                     evrakSira = Config.GetConfig.GetValue(CParams.IadeSira, "1")
-                    stTarih = Config.GetConfig.GetValue(CParams.TahsilatTarih, tarih)
+                    stTarih = Config.GetConfig.GetValue(CParams.IadeTarih, tarih)
                 Case Else
                     evrakSeri = ""
                     ' This is converted to the string "1", so the parse below still succeeds.
