@@ -12,8 +12,8 @@ Public Class frmYeniTahsilat
     Public sira, satir, evrak_satir As Integer
     Public eski_evrak As Boolean = False
     ''' <summary>
-    ''' This value only ever grows here. Nothing in this form resets it, so it carries across saves
-    ''' while the form stays open.
+    ''' The document's total: it grows with each save while the form stays open, and an edit starts
+    ''' it from the lines the document keeps.
     ''' </summary>
     Private toplamTahsilat As Decimal
 
@@ -140,9 +140,9 @@ Public Class frmYeniTahsilat
         TxtCek.Text = ""
         txtKeside.Text = ""
         txtSube.Text = ""
-        ' Resetting through Text sets both pickers to the current date and time.
-        DateTimePicker1.Text = Now
-        DateTimePicker2.Text = Now
+        ' Resetting Value sets both pickers to the current date and time.
+        DateTimePicker1.Value = Now
+        DateTimePicker2.Value = Now
         cekTutar.Text = ""
         cekTip.SelectedIndex = 1
         ' SelectedIndex 0 would throw on an empty bank list.
@@ -198,6 +198,7 @@ Public Class frmYeniTahsilat
         If eski_evrak Then
             eski_evrak = False
             nesne.hareketSil(sira, evrak_satir)
+            toplamTahsilat = Cevir.Parse(Of Decimal)(cariHareket.cariHarOz(sira)(4))
         End If
         ' The new line always goes after the highest existing one. For example, if maxSatir
         ' returns 3, the line is saved as 4.
@@ -376,7 +377,7 @@ Public Class frmYeniTahsilat
             txtSube.Text = ""
             TxtCek.Text = ""
             cekTutar.Text = ""
-            DateTimePicker2.Text = Now
+            DateTimePicker2.Value = Now
 
         ElseIf TabControl1.SelectedIndex = 3 Then
             nesne.hareketSil(sira, satir + 3)
@@ -386,7 +387,7 @@ Public Class frmYeniTahsilat
             txt_sube.Text = ""
         ElseIf TabControl1.SelectedIndex = 4 Then
             nesne.hareketSil(sira, satir + 4)
-            DateTimePicker1.Text = Now
+            DateTimePicker1.Value = Now
             senetTutar.Text = ""
         End If
         Dim cariHareket As New DbCHareket
