@@ -98,7 +98,7 @@ INSERT INTO MERCHANT_ROUTE VALUES (1, 1, 201, 1, 1, 1, 1), (2, 1, 202, 1, 2, 1, 
 CREATE TABLE DEVICE_PARAMETERS (DEVICE_ID INTEGER, PARAMETER_CODE TEXT, PARAMETER_VALUE TEXT);
 INSERT INTO DEVICE_PARAMETERS VALUES
   (1, 'PlasiyerNo', 'P01'), (1, 'Depo', '2'), (1, 'CikisSifresi', '4321'), (1, 'RouteBaglantisi', 'Plasiyere Bagli'),
-  (1, 'AracStok', 'Evet'), (1, 'OndalikBasamakSayisi', '2'), (1, 'SatisSeri', 'A'), (1, 'Responsibility', 'SRM1'),
+  (1, 'AracStok', 'Evet'), (1, 'OndalikBasamakSayisi', '2'), (1, 'Responsibility', 'SRM1'),
   (1, 'cashCode', '100'), (2, 'PlasiyerNo', 'P02'), (2, 'Depo', '1');
 CREATE TABLE PROMOTION_HEADER (CODE INTEGER, NAME TEXT, TYPE INTEGER, DISCOUNT_RATE REAL, DISCOUNT_TOTAL REAL, "LIMIT" REAL,
   AMOUNT INTEGER, PROMOTION_AMOUNT INTEGER);

@@ -153,11 +153,11 @@ namespace System.Data.SqlServerCe
             return decimal.Round(d, 4, MidpointRounding.AwayFromZero) + 0.0000m;
         }
 
-        /// <summary>Dates are stored as DateFormat; text the app wrote itself is read in its culture.</summary>
+        /// <summary>Dates are stored as DateFormat; text the app wrote itself is read as SQL CE reads a date literal (month/day/year), else in its culture.</summary>
         static object ParseDate(string s)
         {
             DateTime d;
-            if (DateTime.TryParseExact(s, new[] { DateFormat, "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd" }, CultureInfo.InvariantCulture, DateTimeStyles.None, out d)
+            if (DateTime.TryParseExact(s, new[] { DateFormat, "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd", "M/d/yyyy H:mm:ss", "M/d/yyyy" }, CultureInfo.InvariantCulture, DateTimeStyles.None, out d)
                 || DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.None, out d))
                 return d;
             return s;

@@ -101,10 +101,13 @@ namespace TORRIFEN.Tests
             Insert(db, trn, 3);
             trn.Rollback();
             trn.Connection.Close();
+            // A date literal as frmYeniTahsilat writes a cheque's date: month/day/year.
+            db.ExecQuery("UPDATE WT_CHAREKET SET char_tarih = '12/1/2026 10:30:00' WHERE char_sira = 2");
             DataTable t = db.FillData("SELECT char_id, char_sira, char_tarih, char_meblag, char_send_state FROM WT_CHAREKET ORDER BY char_sira");
             Assert.Equal(2, t.Rows.Count);
             Assert.Equal(new DateTime(2026, 12, 15), t.Rows[0]["char_tarih"]);
             Assert.Equal(11.8m, t.Rows[1]["char_meblag"]);
+            Assert.Equal(new DateTime(2026, 12, 1, 10, 30, 0), t.Rows[1]["char_tarih"]);
             Assert.Equal(false, t.Rows[1]["char_send_state"]);
             Assert.ThrowsAny<Exception>(() => Insert(db, db.OpenTrn(), 1));
         }

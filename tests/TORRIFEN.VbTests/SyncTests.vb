@@ -137,7 +137,9 @@ Public Class SyncTests
         MdlMain._cariKod = "C001"
         MdlMain._cariAdresNo = 1
         Dim tarih As String = Cevir.DateToString(Now)
-        ' An invoice with two lines (FrmFatura.faturaEkle: 10 x 11 and 2 x 25, VAT 10).
+        ' An invoice with two lines (FrmFatura.faturaEkle: 10 x 11 and 2 x 25, VAT 10), in the
+        ' series frmBelgeGiris stores.
+        Config.GetConfig.Add(CParams.FaturaSeri, "A")
         Dim sira As Integer = Math.Max(New DbCHareket().maxSira, New DbShareket().maxSira)
         Dim satirlar As New DbShareket
         MdlMain._fatKayit = False
