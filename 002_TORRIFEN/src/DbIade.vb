@@ -137,7 +137,7 @@ Public Class DbIade
             If miktar = stokikiktar Then
                 Factory.Nesne.ExecQuery(String.Format("DELETE FROM WT_STOKMIKTAR WHERE sm_depo_id= '{0}' AND  sm_stok_id = '{1}'", MdlMain._depoID, _stkId))
             ElseIf miktar < stokikiktar Then
-                Factory.Nesne.ExecQuery(String.Format("UPDATE WT_STOKMIKTAR SET sm_miktar = '{0}' WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", stokikiktar - miktar, _stkId, MdlMain._depoID))
+                Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "UPDATE WT_STOKMIKTAR SET sm_miktar = '{0}' WHERE     (sm_stok_id = '{1}') AND (sm_depo_id = '{2}')", stokikiktar - miktar, _stkId, MdlMain._depoID))
             End If
             ' The return row is deleted last, in a separate statement, so a failure here leaves
             ' the stock already adjusted and the return row still present.

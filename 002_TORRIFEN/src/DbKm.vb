@@ -18,7 +18,7 @@ Public Class DbKm
             sid = Factory.Nesne.ExecScalar(Of Integer)("SELECT  s_id FROM WT_SATICI WHERE (s_kod = @kod)", Prm.Get("@kod", If(sKod, String.Empty), SqlDbType.NVarChar))
             Dim prmTarih As New SqlCeParameter("@tarih", SqlDbType.DateTime)
             prmTarih.Value = Now
-            Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_KM(km_s_id, km_cr_id,km_cr_aid, km_saat, km, km_statu) VALUES ('{0}','{1}',{2},@tarih,'{3}','{4}')", sid, cid, adresNo, km, statu), prmTarih)
+            Factory.Nesne.ExecQuery(String.Format(Globalization.CultureInfo.InvariantCulture, "INSERT INTO WT_KM(km_s_id, km_cr_id,km_cr_aid, km_saat, km, km_statu) VALUES ('{0}','{1}',{2},@tarih,'{3}','{4}')", sid, cid, adresNo, km, statu), prmTarih)
 
         Catch ex As Exception
             Logging.GetLog.ErrorLog(ex)
