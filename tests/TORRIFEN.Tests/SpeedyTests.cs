@@ -108,6 +108,12 @@ namespace TORRIFEN.Tests
                 Assert.Equal("Serbest", ust[2, 1]);
                 Assert.Equal("12", alt[1, 3].ToString());
                 Assert.Equal("LPT1", Field<WorkGroup.Controls.WgComboBox>(form, "cmb_printer").Text);
+
+                // The test page goes to the chosen printer path.
+                string printer = Path.Combine(Path.GetTempPath(), "dizayn-test.prn");
+                Field<WorkGroup.Controls.WgComboBox>(form, "cmb_printer").Text = printer;
+                Call(form, "CpiToolStripMenuItem_Click", null, EventArgs.Empty);
+                Assert.True(new FileInfo(printer).Length > 0);
             }
         }
 
