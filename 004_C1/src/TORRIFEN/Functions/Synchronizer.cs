@@ -126,7 +126,7 @@ namespace TORRIFEN.Functions
         {
             public string Mesaj, Tablo;
             public string[] Anahtar, Filtre;
-            public bool Kimlikli, Artimli;
+            public bool Kimlikli, Artimli, Paketli;
             public Func<ISql, string> Sorgu;
 
             public Indirme(string mesaj, string tablo, string anahtar, Func<ISql, string> sorgu, params string[] filtre)
@@ -189,7 +189,7 @@ namespace TORRIFEN.Functions
                     new Indirme("Döviz kurları alınıyor...", "WT_DOVIZ", "doviz_kisa_ad", s => s.DovizSql) { Kimlikli = true },
                     new Indirme("Vergi oranları alınıyor...", "WT_VERGI", "", s => s.VergiOranlari) { Kimlikli = true },
                     new Indirme("Bankalar alınıyor...", "WT_BANKA", "banka_kod", s => s.BankaSql),
-                    new Indirme("Satış şartları alınıyor...", "WT_CARIFIYAT", "cf_stok_id,cf_cari_id", s => s.SatisSartiListesi, depo, bugun),
+                    new Indirme("Satış şartları alınıyor...", "WT_CARIFIYAT", "cf_stok_id,cf_cari_id", s => s.SatisSartiListesi, depo, bugun) { Paketli = true },
                     new Indirme("İskonto matrisleri alınıyor...", "WT_ISKONTOMATRIS", "isk_id", s => s.IskontoMatrisleri),
                     new Indirme("Cari föyleri alınıyor...", "WT_CARIFOY", "", s => s.CariFoySql)
                 };
@@ -267,6 +267,14 @@ namespace TORRIFEN.Functions
                 foreach (string satir in satirlar)
                 {
                     string[] alan = Ayir(satir);
+                    // WorkSql.SatisSartiListesi packs the price and its five discounts into one
+                    // ';'-joined field, followed by the VAT rate that WT_CARIFIYAT has no column for.
+                    if (indirme.Paketli && alan.Length == 4 && alan[2] != null && alan[2].IndexOf(';') >= 0)
+                    {
+                        List<string> acik = new List<string> { alan[0], alan[1] };
+                        acik.AddRange(alan[2].Split(';'));
+                        alan = acik.ToArray();
+                    }
                     int atla = Math.Max(0, alan.Length - kolonlar.Count), n = alan.Length - atla;
                     if (indirme.Anahtar.Length > 0)
                     {
