@@ -271,6 +271,9 @@ Public Class BelgeTests
         Dim toplam As String = "SELECT char_meblag FROM WT_CHAREKET WHERE char_cins = 3"
         Dim bakiye As String = "SELECT cr_anlik_bakiye FROM WT_CARI WHERE cr_kod = 'C001'"
         MusteriAc("C001", Function(m) m.tahs)
+        ' The empty list: a tap and Yazdır find no row.
+        Dokun(Acik(Of FrmTahsilatListe).ExGridView2)
+        Acik(Of FrmTahsilatListe).btnPrint.PerformClick()
         seri = "T"
         Acik(Of FrmTahsilatListe).btn_yeni.PerformClick()
         Dim tah As frmYeniTahsilat = Acik(Of frmYeniTahsilat)()

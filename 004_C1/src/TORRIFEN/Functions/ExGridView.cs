@@ -36,6 +36,15 @@ namespace TORRIFEN.Functions
             }
         }
 
+        /// <summary>
+        /// -1 while the grid has no rows, as the forms check it; Mono's DataGrid reports row 0.
+        /// </summary>
+        public new int CurrentRowIndex
+        {
+            get { return RowCount == 0 ? -1 : base.CurrentRowIndex; }
+            set { base.CurrentRowIndex = value; }
+        }
+
         public ExGridView() : base()
         {
             list = new List<DataGridTextBoxColumn>();
