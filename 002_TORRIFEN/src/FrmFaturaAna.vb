@@ -552,8 +552,13 @@ Public Class FrmFaturaAna
                         frm.sira = sira
                         frm.satir = ExGridView1(ExGridView1.CurrentRowIndex, 0)
                         frm.stokmiktarkontrolsuz = True
-                        frm.UrunBilgileri(ExGridView1(ExGridView1.CurrentRowIndex, 2), ExGridView1(ExGridView1.CurrentRowIndex, 6), ExGridView1(ExGridView1.CurrentRowIndex, 14), ExGridView1(ExGridView1.CurrentRowIndex, 15), ExGridView1(ExGridView1.CurrentRowIndex, 16))
+                        ' A line without a campaign holds its three discounts in isk1 to isk3 (columns 13
+                        ' to 15), as faturaEkle shifts them; a campaign line in isk2 to isk4.
+                        Dim isk As Integer = If(ExGridView1(ExGridView1.CurrentRowIndex, 12) Is DBNull.Value, 13, 14)
+                        frm.UrunBilgileri(ExGridView1(ExGridView1.CurrentRowIndex, 2), ExGridView1(ExGridView1.CurrentRowIndex, 6), ExGridView1(ExGridView1.CurrentRowIndex, isk), ExGridView1(ExGridView1.CurrentRowIndex, isk + 1), ExGridView1(ExGridView1.CurrentRowIndex, isk + 2))
                         frm.txt_miktar.Text = ExGridView1(ExGridView1.CurrentRowIndex, 4)
+                        ' The saved quantity is already in base units: no barcode's unit factor applies.
+                        frm.txt_barkod.Tag = Nothing
                         AktifFaturaTutari = Convert.ToDecimal(txt_genel.Text)
                         ' This line's column 11 is taken out of the running total, so the edit
                         ' form can add the edited line back without counting it twice.

@@ -188,6 +188,9 @@ Public Class FaturaTests
 
     <Fact>
     Public Sub DiscountsCascadeVatAndWithholdingAreTotalledAndTheRiskLimitStopsALine()
+        ' S1 also has a box barcode of 24, which sorts above the one it is sold with.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_BARKOD VALUES ('9690001', 1, 2)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_BIRIM (birim_kod, birim_stk_id, birim_ad, birim_katsayi) VALUES (2, 1, 'Koli', 24)")
         Dim ana As FrmFaturaAna = YeniFatura(
             Sub(f)
                 Satir(f, "8690001", "")
@@ -206,6 +209,16 @@ Public Class FaturaTests
         Assert.Equal(148.09D, MdlMain.AktifFaturaTutari)
         ' Gross 140, discount 14,50, VAT 22,59, withholding 13,85: 140 + 22,59 - 14,50 - 13,85.
         Assert.Equal({"140,00", "14,50", "125,50", "22,59", "13,85", "134,24"}, {ana.txt_toplam, ana.txt_iskonto, ana.txt_ara, ana.txt_kdv, ana.txtTevkifat, ana.txt_genel}.Select(Function(t) t.Text))
+
+        ' Editing the S1 line (double-click) and saving it again keeps its quantity and discounts.
+        MdlMain._crRiskLimiti = 0
+        ana.ExGridView1.CurrentRowIndex = 0
+        Cagir(ana, "ExGridView1_DoubleClick", ana.ExGridView1, EventArgs.Empty)
+        Dim duzelt As FrmFatura = Acik(Of FrmFatura)()
+        Assert.Equal({"10,0000", "5,0000", "0,0000"}, {duzelt.txtIsk1.Text, duzelt.txtIsk2.Text, duzelt.txtIsk3.Text})
+        duzelt.btn_kaydet.PerformClick()
+        Assert.Equal(3, mesajlar.Count)
+        Assert.Equal("2.0|10.0|5.0|0.0|100.89", Deger(Of String)("SELECT shar_stk_miktar || '|' || shar_isk1 || '|' || shar_isk2 || '|' || shar_isk3 || '|' || shar_tutar FROM WT_SHAREKET WHERE shar_stk_id = 1"))
     End Sub
 
     <Fact>
