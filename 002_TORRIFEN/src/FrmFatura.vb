@@ -870,7 +870,8 @@ Public Class FrmFatura
                     If stokMiktar = miktar Then
                         stokmiktarsorgu.stokMiktarSil(skod, _depoKod)
                     Else
-                        stokmiktarsorgu.stokMiktarGuncelle(skod, _depoKod, stokMiktar - miktar)
+                        ' Read again, as free goods of the item itself have just come off it.
+                        stokmiktarsorgu.stokMiktarGuncelle(skod, _depoKod, stokmiktarsorgu.isStokMiktar(skod, _depoKod) - miktar)
                     End If
                     Dim car As DbCHareket = New DbCHareket
                     ' The customer movement is added only when hareketKontrol finds none for sira,
@@ -1132,7 +1133,7 @@ Public Class FrmFatura
                     If stokMiktar = _miktar Then
                         stokmiktarsorgu.stokMiktarSil(_skod, _depoKod)
                     Else
-                        stokmiktarsorgu.stokMiktarGuncelle(_skod, _depoKod, stokMiktar - _miktar)
+                        stokmiktarsorgu.stokMiktarGuncelle(_skod, _depoKod, stokmiktarsorgu.isStokMiktar(_skod, _depoKod) - _miktar)
                     End If
                     Dim car As DbCHareket = New DbCHareket
                     If car.hareketKontrol(sira) = False Then

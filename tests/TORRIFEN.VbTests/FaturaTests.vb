@@ -184,6 +184,12 @@ Public Class FaturaTests
         ana.ExGridView1.CurrentRowIndex = 5
         ana.btn_cikar.PerformClick()
         Assert.Equal("90.0|772.0", Deger(Of String)("SELECT GROUP_CONCAT(sm_miktar, '|') FROM WT_STOKMIKTAR WHERE sm_stok_id IN (3, 4)"))
+
+        ' Free goods of the item sold: both the line and its free goods come off its stock.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (31, 'K31', 6, 10, 5, 100, 5, 1)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (31, 4, 4, 5)")
+        Satir(fatura, "8690004", "12", "K31")
+        Assert.Equal(772D - 12 - 2, Deger(Of Decimal)("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id = 4"))
     End Sub
 
     <Fact>
@@ -223,6 +229,9 @@ Public Class FaturaTests
 
     <Fact>
     Public Sub BarcodesSearchesBulkSelectionAndTheVehicleStockCheck()
+        ' Campaign 40 gives S4 itself free, 1 for each 2.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (40, 'K40', 6, 0, 0, 0, 2, 1)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (40, 4, 4, 5)")
         Dim fatura As New FrmFatura With {.sira = New DbCHareket().maxSira()}
         fatura.Show()
         Satir(fatura, "999")                ' unknown: nothing found, so nothing to save
@@ -244,14 +253,14 @@ Public Class FaturaTests
         fatura.cmbFiltre.SelectedIndex = 1 : fatura.txtFilter.Text = "" : fatura.Button2.PerformClick()
         Dim grid = fatura.C1FlexGrid1
         For i As Integer = 1 To grid.Rows.Count - 1
-            If grid(i, 0) = "S4" Then grid(i, 3) = 4D
+            If grid(i, 0) = "S4" Then grid(i, 3) = 4D : grid(i, 4) = "40"
             If grid(i, 0) = "S2" Then grid(i, 3) = 1D
         Next
         fatura.Button3.PerformClick()
         Assert.Equal({"Ürün adını boş geçemezsiniz!", "Araçta Yeterince Stok Bulunmamakta", "İşlem Tamamlandı !"}, mesajlar)
-        Assert.Equal("2:5.5|4:4.0", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM (SELECT * FROM WT_SHAREKET ORDER BY shar_stk_id)"))
-        ' S2 is sold out: its stock row stays, at 0.
-        Assert.Equal("0.0|996.0", Deger(Of String)("SELECT GROUP_CONCAT(sm_miktar, '|') FROM (SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id IN (2, 4) ORDER BY sm_stok_id)"))
+        Assert.Equal("2:5.5|4:4.0|4:2.0", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM (SELECT * FROM WT_SHAREKET ORDER BY shar_stk_id, shar_satir)"))
+        ' S2 is sold out: its stock row stays, at 0; S4 gives 4 and 2 free.
+        Assert.Equal("0.0|994.0", Deger(Of String)("SELECT GROUP_CONCAT(sm_miktar, '|') FROM (SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id IN (2, 4) ORDER BY sm_stok_id)"))
     End Sub
 
     Private Shared Function Liste(ByVal fatura As FrmFatura, ByVal kolon As String) As String()
