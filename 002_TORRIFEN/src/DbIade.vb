@@ -97,6 +97,8 @@ Public Class DbIade
                         Logging.GetLog.ErrorLog(ex)
                     End Try
                 End Using
+                ' The old quantity leaves the van's stock; the caller then adds the new one.
+                Factory.Nesne.ExecQuery("UPDATE WT_STOKMIKTAR SET sm_miktar = sm_miktar - @eski WHERE sm_stok_id = @stok AND sm_depo_id = @depo", Prm.Get("@eski", miktar1, SqlDbType.Money), Prm.Get("@stok", siid, SqlDbType.Int), Prm.Get("@depo", MdlMain._depoID, SqlDbType.Int))
 
                 Dim prmMiktar As New SqlCeParameter("@miktar", SqlDbType.Money)
                 prmMiktar.Value = miktar

@@ -42,7 +42,8 @@ Public Class FrmIade
             Dim iadeDB As New DbIade
             sira = iadeDB.maxSira()
         End If
-        Me.iadeCesit.SelectedIndex = 0
+        ' Likewise a type the list set for an edited line is kept.
+        If Me.iadeCesit.SelectedIndex < 0 Then Me.iadeCesit.SelectedIndex = 0
         Me.txt_barkod.Focus()
     End Sub
 
@@ -217,9 +218,8 @@ Public Class FrmIade
     End Sub
 
     Private Sub btn_kaydet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_kaydet.Click
-        ' Index 1 is "Bozuk", so this button saves nothing for that type. Enter in the quantity
-        ' box calls kaydet directly and does not pass through this check.
-        If Me.iadeCesit.SelectedIndex <> 1 Then
+        ' Saves once a type is chosen, "Bozuk" as well as "İade", as Enter in the quantity box does.
+        If Me.iadeCesit.SelectedIndex <> -1 Then
             kaydet()
         End If
 

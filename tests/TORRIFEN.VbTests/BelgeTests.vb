@@ -242,7 +242,8 @@ Public Class BelgeTests
         Enter(iade.txt_miktar, "3")
         iade.iadeCesit.Text = "Bozuk"
         Enter(iade.txt_barkod, "8690000000011")
-        Enter(iade.txt_miktar, "2")
+        iade.txt_miktar.Text = "2"
+        iade.btn_kaydet.PerformClick()
         ' Each line has the return dialog's series and number, its goods go back to the van, and the
         ' balance falls by their value with VAT.
         Assert.Equal(2D, Sayi("SELECT COUNT(*) FROM WT_IADE WHERE iade_evrak_seri = 'I' AND iade_evrak_sira = 1"))
@@ -256,6 +257,15 @@ Public Class BelgeTests
         liste.C1FlexGrid1.Row = 1
         liste.btn_yazdir.PerformClick()
         Assert.Equal({"Meyve Suyu 1  3,00", "Maden Suyu 2  2,00"}, File.ReadAllLines(Bluebird.Printer.Printer.OutputFile).Where(Function(s) s.Contains(",00")))
+        ' Editing a line keeps its kind, and the van holds the new quantity in place of the old.
+        liste.C1FlexGrid1.Row = 2
+        Dokun(liste.C1FlexGrid1, "OnDoubleClick")
+        iade = Acik(Of FrmIade)()
+        Assert.Equal("Bozuk", iade.iadeCesit.Text)
+        Enter(iade.txt_miktar, "5")
+        Assert.Equal(New Object() {"Bozuk", 47D}, {Factory.Nesne.ExecScalar(Of String)("SELECT iade_cesit FROM WT_IADE WHERE iade_sira = 2"), Sayi(stok & "101")})
+        iade.iadeListe.PerformClick()
+        liste = Acik(Of FrmIadeListe)()
         Config.GetConfig.Add(CParams.fazla_teslimat_izni, "false")
         liste.C1FlexGrid1.Row = 2
         liste.btn_sil.PerformClick()
