@@ -304,7 +304,8 @@ Public Class frmYeniTahsilat
                     End If
                 End If
         End Select
-
+        ' satir is kept as the base that the tab's index is added to, as Sil and the list's edit read it.
+        satir -= TabControl1.SelectedIndex
 
         ' The first save for a document inserts its account movement and later saves update it.
         ' Both write the running toplamTahsilat, not the amount of the line just added.
@@ -356,8 +357,8 @@ Public Class frmYeniTahsilat
         End If
     End Sub
     ''' <summary>
-    ''' Deletes the line and clears the selected tab's fields. The account movement amount is left
-    ''' unchanged, and only the balance is recomputed.
+    ''' Deletes the line and clears the selected tab's fields. The document's total, which the
+    ''' delete rewrote from the lines left, is taken back into the form, and the balance recomputed.
     ''' </summary>
     Private Sub tahsilatSil()
         Dim bakiye() As Decimal
@@ -391,6 +392,7 @@ Public Class frmYeniTahsilat
             senetTutar.Text = ""
         End If
         Dim cariHareket As New DbCHareket
+        toplamTahsilat = Cevir.Parse(Of Decimal)(cariHareket.cariHarOz(sira)(4))
         _cariYeni = cariHareket.cariBakiyeGuncelle(_cariKod)
 
         bakiye = GetBakiye(0, _cariKod)

@@ -292,6 +292,12 @@ Public Class BelgeTests
         tah.cmbBanka.SelectedIndex = 1
         Enter(tah.kartTutar, "50")
         Assert.Equal({150D, 850D}, {Sayi(toplam), Sayi(bakiye)})
+        ' The form's Sil takes back the line just saved on its tab, and the document's total with it.
+        Dokun(tah.PictureBox1)
+        Assert.Equal({100D, 900D}, {Sayi(toplam), Sayi(bakiye)})
+        tah.cmbBanka.SelectedIndex = 1
+        Enter(tah.kartTutar, "50")
+        Assert.Equal({150D, 850D}, {Sayi(toplam), Sayi(bakiye)})
         Assert.Equal("B02", Factory.Nesne.ExecScalar(Of String)("SELECT tah_banka_ad FROM WT_TAHSILAT WHERE tah_cesit = 'Kredi Kartı'"))
         Dokun(tah.PictureBox4)
         Dim liste As FrmTahsilatListe = Acik(Of FrmTahsilatListe)()
