@@ -122,6 +122,11 @@ Public Class FrmTahsilatListe
                 frm.evrak_satir = CType(ExGridView1.Item(ExGridView1.CurrentRowIndex, 1), Integer)
                 frm.eski_evrak = True
                 frm.sira = ExGridView1.Item(ExGridView1.CurrentRowIndex, 0)
+                ' The document opened becomes the current one, as the document dialog makes a new one,
+                ' so a header made again for its only line keeps its own date, series and number.
+                GetConfig.Add(CParams.TahsilatTarih, ExGridView2.Item(ExGridView2.CurrentRowIndex, 0))
+                GetConfig.Add(CParams.TahsilatSeri, ExGridView2.Item(ExGridView2.CurrentRowIndex, 1))
+                GetConfig.Add(CParams.TahsilatSira, ExGridView2.Item(ExGridView2.CurrentRowIndex, 2))
 
                 ' satir is column 1 minus the index of the matching tab. For example, a "Çek" row
                 ' with 7 in column 1 gives satir 5 and opens tab 2.

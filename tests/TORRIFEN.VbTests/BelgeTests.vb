@@ -325,6 +325,13 @@ Public Class BelgeTests
         Assert.Equal("Kredi Kartı", liste.ExGridView1(0, 2))
         liste.btn_sil.PerformClick()
         Assert.Equal({120D, 880D}, {Sayi(toplam), Sayi(bakiye)})
+        ' Editing its only line keeps the document's own series, number and date while a later one is current.
+        Config.GetConfig.Add(CParams.TahsilatSira, "2")
+        Config.GetConfig.Add(CParams.TahsilatTarih, Today.AddDays(1))
+        liste.ExGridView1.CurrentRowIndex = 0
+        Dokun(liste.ExGridView1, "OnDoubleClick")
+        Enter(Acik(Of frmYeniTahsilat).txt_nakit, "90")
+        Assert.Equal("T|1|90|" & Today.ToString("yyyy-MM-dd"), Factory.Nesne.ExecScalar(Of String)("SELECT char_evr_seri || '|' || char_evr_sira || '|' || CAST(char_meblag AS INT) || '|' || SUBSTR(char_tarih, 1, 10) FROM WT_CHAREKET WHERE char_cins = 3"))
     End Sub
 
     <Fact>
