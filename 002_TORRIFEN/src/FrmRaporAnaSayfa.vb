@@ -334,9 +334,9 @@ Public Class FrmRaporAnaSayfa
 
             yeniBakiyeDec = 0
             For i As Integer = 0 To tbl.Rows.Count - 1
-                ' Rows with no customer name are skipped. A missing old or current balance counts
-                ' as 0 in the new balance. For example, old 150 and current -40 give a new balance
-                ' of 110.
+                ' Rows with no customer name are skipped. A missing balance counts as 0. The current
+                ' balance already holds the old one (cariBakiyeGuncelle), so it is the new balance;
+                ' while it is 0 (nothing since Veri Alma) the old one is, as RiskLimitKontrol reads them.
                 If tbl.Rows(i).Item(0) IsNot System.DBNull.Value Then
                     If tbl.Rows(i).Item(1) IsNot System.DBNull.Value Then
                         eskibakiyedec = tbl.Rows(i).Item(1)
@@ -348,7 +348,7 @@ Public Class FrmRaporAnaSayfa
                     Else
                         anlikbakiyedec = 0
                     End If
-                    yeniBakiyeDec = eskibakiyedec + anlikbakiyedec
+                    yeniBakiyeDec = If(anlikbakiyedec = 0, eskibakiyedec, anlikbakiyedec)
                     satir(0) = tbl.Rows(i).Item(0)
                     satir(1) = tbl.Rows(i).Item(1)
                     satir(2) = tbl.Rows(i).Item(2)

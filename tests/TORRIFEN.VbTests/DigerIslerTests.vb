@@ -305,7 +305,11 @@ Public Class DigerIslerTests
         Assert.Equal(New Object() {"Yıldız Market", 15D, 15D}, {tablo().Rows(0)(0), CDec(tablo().Rows(0)(1)), CDec(tablo().Rows(0)(6))})
         Calistir(f, "PictureBox4_Click", f, EventArgs.Empty)
         Assert.Equal("Cari Bakiye Raporu", sekme.TabPages(1).Text)
-        Assert.Equal(1000D + CDec(tablo().Rows(0)(2)), CDec(tablo().Rows(0)(3)))
+        Assert.Equal({1000D, 0D, 1000D}, {CDec(tablo().Rows(0)(1)), CDec(tablo().Rows(0)(2)), CDec(tablo().Rows(0)(3))})
+        ' Once the documents refresh it, the current balance holds the whole of it: 1000 - 15 - 84.975 + 22.22.
+        cHareket.cariBakiyeGuncelle("C001")
+        Calistir(f, "PictureBox4_Click", f, EventArgs.Empty)
+        Assert.Equal({1000D, 922.245D, 922.245D}, {CDec(tablo().Rows(0)(1)), CDec(tablo().Rows(0)(2)), CDec(tablo().Rows(0)(3))})
         Assert.Single(mesajlar)
         f.Close()
     End Sub
