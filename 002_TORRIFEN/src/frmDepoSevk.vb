@@ -524,7 +524,7 @@ Public Class frmDepoSevk
                             stokmiktar.stokMiktarSil(stokKod, _depoKod)
                             If comboHedefDepo.SelectedIndex > -1 Then
                                 Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")
-                                stokHareket.hareketEkle(sira, cins, tipKod, 1, Functions.Cevir.DateToString(Now), stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
+                                stokHareket.hareketEkle(sira, cins, tipKod, 1, tarih, stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
                                 ' Each bulk row gets its own sira and is written as satir 1.
                                 sira += 1
                                 refreshNeed = True
@@ -543,7 +543,7 @@ Public Class frmDepoSevk
                                 stokmiktar.stokMiktarGuncelle(stokKod, _depoKod, kalan)
                                 If comboHedefDepo.SelectedIndex > -1 Then
                                     Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")
-                                    stokHareket.hareketEkle(sira, cins, tipKod, 1, Functions.Cevir.DateToString(Now), stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
+                                    stokHareket.hareketEkle(sira, cins, tipKod, 1, tarih, stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
                                     sira += 1
                                     refreshNeed = True
                                 Else
@@ -555,7 +555,7 @@ Public Class frmDepoSevk
                                 stokmiktar.stokMiktarSil(stokKod, _depoKod)
                                 If comboHedefDepo.SelectedIndex > -1 Then
                                     Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")
-                                    stokHareket.hareketEkle(sira, cins, tipKod, 1, Functions.Cevir.DateToString(Now), stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
+                                    stokHareket.hareketEkle(sira, cins, tipKod, 1, tarih, stokKod, adet, Format(C1FlexGrid1.Item(idx, 6), _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, kdvsiztutar, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
                                     sira += 1
                                     refreshNeed = True
                                 Else
@@ -681,7 +681,7 @@ Public Class frmDepoSevk
             evrsira = CInt(Functions.Config.GetConfig().GetValue(Functions.CParams.SevkSira, "1"))
             tarih = Functions.Config.GetConfig().GetValue(Functions.CParams.SevkTarih, Functions.Cevir.DateToString(Now))
 
-            stokHareket.hareketEkle(Sira, cins, tipKod, satir, Functions.Cevir.DateToString(Now), skod, Functions.Cevir.Parse(Of Decimal)(Me.miktar.Text), Format(Me.fiyat, _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, adet, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
+            stokHareket.hareketEkle(Sira, cins, tipKod, satir, tarih, skod, Functions.Cevir.Parse(Of Decimal)(Me.miktar.Text), Format(Me.fiyat, _maximumDigitFormat), 0, 0, 0, 0, 0, kdv, 0, "", 0, 0, adet, kdvlitutar, 0, tutar, kaynak, hedef, carikod, evrsira, CDate(tarih), 0, 0, 0)
             gridData.Rows.Add(ad.Text, Me.miktar.Text, Sira, satir, skod)
             Dim yeniekledigi As Satir = New Satir()
             yeniekledigi.satir = satir

@@ -122,11 +122,12 @@ Public Class DigerIslerTests
 
     ''' <summary>
     ''' A main-menu key (2 load, 3 unload), then frmBelgeGiris as the salesman fills it: the series,
-    ''' the number it proposes on entering the box, Enter.
+    ''' a date two days back, the number it proposes on entering the box, Enter.
     ''' </summary>
     Private Function SevkAc(ByVal tus As Keys, ByVal seri As String) As frmDepoSevk
         dialoglar.Enqueue(Sub(f)
                               Ctl(Of Control)(f, "txtSeri").Text = seri
+                              Ctl(Of DateTimePicker)(f, "dteTarih").Value = Today.AddDays(-2)
                               Calistir(f, "ExTextBox2_GotFocus", f, EventArgs.Empty)
                               Calistir(f, "txtSira_KeyDown", f, New KeyEventArgs(Keys.Enter))
                           End Sub)
@@ -158,8 +159,9 @@ Public Class DigerIslerTests
         Gir(f, "barkod", "8690000000011", "barkod_KeyDown")
         Gir(f, "miktar", "10", "miktar_KeyDown")
         Assert.Equal(52D, Stok(101))
-        ' One line of the document the dialog numbered: from the chosen depot into the van.
-        Assert.Equal("4|0|10.0|AY|1|1|2|111.1", Deger(Of String)("SELECT shar_cins || '|' || shar_tip || '|' || shar_stk_miktar || '|' || shar_evrak_seri || '|' || shar_evrak_sira || '|' || shar_kdepo || '|' || shar_hdepo || '|' || shar_tutar FROM WT_SHAREKET"))
+        ' One line of the document the dialog numbered and dated: from the chosen depot into the van.
+        Dim gun As String = Today.AddDays(-2).ToString("yyyy-MM-dd")
+        Assert.Equal("4|0|10.0|AY|1|1|2|111.1|" & gun, Deger(Of String)("SELECT shar_cins || '|' || shar_tip || '|' || shar_stk_miktar || '|' || shar_evrak_seri || '|' || shar_evrak_sira || '|' || shar_kdepo || '|' || shar_hdepo || '|' || shar_tutar || '|' || SUBSTR(shar_tarih, 1, 10) FROM WT_SHAREKET"))
         ' Toplu Yükleme: a load adds to the van, whatever the van held.
         TopluMiktar(f, "Meyve", 30D)
         Assert.True(CBool(Ctl(Of C1FlexGrid)(f, "C1FlexGrid1")(1, 5)))
@@ -176,7 +178,7 @@ Public Class DigerIslerTests
         f.Close()
         Assert.True(f.IsDisposed)
         Assert.Equal(42D, Stok(101))
-        Assert.Equal(1, Deger(Of Integer)("SELECT COUNT(*) FROM WT_SHAREKET WHERE shar_cins = 4"))
+        Assert.Equal("1|" & gun, Deger(Of String)("SELECT COUNT(*) || '|' || MIN(SUBSTR(shar_tarih, 1, 10)) FROM WT_SHAREKET WHERE shar_cins = 4"))
         Assert.Equal("0", ayarlar("SevkSira"))
     End Sub
 
