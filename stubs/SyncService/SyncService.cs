@@ -295,7 +295,9 @@ namespace SyncService
         /// <summary>
         /// Rewrites the T-SQL forms that the handheld's queries use and SQLite lacks: WITH (NOLOCK),
         /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, the table
-        /// function fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n.
+        /// function fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n; and those of the
+        /// back office's (001 Speedy): GETDATE(), CAST(… AS date) and a date literal 'yyyy-M-d' that
+        /// is not zero-padded (MikroSql's @Tarih).
         /// </summary>
         public static string Translate(string sql)
         {
@@ -305,6 +307,16 @@ namespace SyncService
             sql = Regex.Replace(sql, @"\bdbo\.", "", ic);
             sql = Regex.Replace(sql, @"CONVERT\s*\(\s*DATETIME\s*,\s*'([^']*)'\s*,\s*102\s*\)", m => "'" + m.Groups[1].Value.Replace('.', '-') + "'", ic);
             sql = Regex.Replace(sql, @"\bISNULL\s*\(", "IFNULL(", ic);
+            sql = Regex.Replace(sql, @"\bGETDATE\s*\(\s*\)", "datetime('now', 'localtime')", ic);
+            sql = Regex.Replace(sql, @"'(\d{4})-(\d{1,2})-(\d{1,2})'", m => "'" + m.Groups[1].Value + "-" +
+                m.Groups[2].Value.PadLeft(2, '0') + "-" + m.Groups[3].Value.PadLeft(2, '0') + "'");
+            Match cast;
+            for (int from = 0; (cast = Regex.Match(sql.Substring(from), @"\bCAST\s*\(", ic)).Success; from += cast.Index + 1)
+            {
+                int start = from + cast.Index + cast.Length, end = Closing(sql, start);
+                Match date = Regex.Match(sql.Substring(start, end - start), @"^(.*)\s+AS\s+date\s*$", ic | RegexOptions.Singleline);
+                if (date.Success && end < sql.Length) sql = sql.Substring(0, from + cast.Index) + "date(" + date.Groups[1].Value + ")" + sql.Substring(end + 1);
+            }
             sql = Regex.Replace(sql, @"\bfn_WinSat_CariFoy\s*\(\s*'(\d{4})(\d\d)(\d\d)'\s*,\s*'(\d{4})(\d\d)(\d\d)'\s*\)",
                 "(SELECT * FROM CARI_FOY WHERE tarih >= '$1-$2-$3' AND tarih < date('$4-$5-$6', '+1 day'))", ic);
             sql = Regex.Replace(sql, @"\bLIMIT\b", "\"LIMIT\"", ic);
@@ -312,18 +324,27 @@ namespace SyncService
             Match top;
             while ((top = Regex.Match(sql, @"\bSELECT\s+TOP\s+(\d+)\s", ic)).Success)
             {
-                int depth = 0, end = top.Index + top.Length;
-                for (bool quoted = false; end < sql.Length; end++)
-                {
-                    char c = sql[end];
-                    if (c == '\'') quoted = !quoted;
-                    else if (!quoted && c == '(') depth++;
-                    else if (!quoted && c == ')' && depth-- == 0) break;
-                }
+                int end = Closing(sql, top.Index + top.Length);
                 sql = sql.Substring(0, top.Index) + "SELECT " + sql.Substring(top.Index + top.Length, end - top.Index - top.Length) +
                     " LIMIT " + top.Groups[1].Value + sql.Substring(end);
             }
             return sql;
+        }
+
+        /// <summary>
+        /// Where the parenthesis open before start closes (outside quotes), or the end of the text.
+        /// </summary>
+        static int Closing(string sql, int start)
+        {
+            int depth = 0, end = start;
+            for (bool quoted = false; end < sql.Length; end++)
+            {
+                char c = sql[end];
+                if (c == '\'') quoted = !quoted;
+                else if (!quoted && c == '(') depth++;
+                else if (!quoted && c == ')' && depth-- == 0) break;
+            }
+            return end;
         }
 
         /// <summary>
