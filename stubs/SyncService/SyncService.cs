@@ -50,12 +50,14 @@ namespace SyncService
         readonly HttpListener listener = new HttpListener();
         readonly string files;
         readonly Thread thread;
+        readonly TdsServer tds;
 
         /// <summary>
         /// Opens (or makes from data.sql) folder/server.db, serves folder/files, and listens on
-        /// http://localhost:port/ until disposed.
+        /// http://localhost:port/, and with a tdsPort for SQL Server's TDS on 127.0.0.1:tdsPort,
+        /// until disposed.
         /// </summary>
-        public SyncServer(int port, string folder)
+        public SyncServer(int port, string folder, int tdsPort = 0)
         {
             Directory.CreateDirectory(folder);
             files = Path.Combine(folder, "files");
@@ -82,10 +84,12 @@ namespace SyncService
             listener.Start();
             thread = new Thread(Serve) { IsBackground = true };
             thread.Start();
+            if (tdsPort > 0) tds = new TdsServer(tdsPort);
         }
 
         public void Dispose()
         {
+            if (tds != null) tds.Dispose();
             listener.Close();
             thread.Join(2000);
             Db.Close();
@@ -101,7 +105,7 @@ namespace SyncService
                 using (HttpListenerResponse res = ctx.Response)
                 {
                     string body;
-                    try { body = Envelope(Handle(ctx.Request)); }
+                    try { lock (Db) body = Envelope(Handle(ctx.Request)); }
                     catch (Exception ex)
                     {
                         res.StatusCode = 500;
@@ -480,15 +484,18 @@ namespace SyncService
     static class Program
     {
         /// <summary>
-        /// SyncService.exe [port] [folder]: port 5370 and the program's folder by default.
+        /// SyncService.exe [port] [folder] [tdsPort]: port 5370 and the program's folder by default,
+        /// and no TDS listener without a tdsPort.
         /// </summary>
         static void Main(string[] args)
         {
             int port = args.Length > 0 ? int.Parse(args[0]) : 5370;
             string folder = args.Length > 1 ? args[1] : AppDomain.CurrentDomain.BaseDirectory;
-            using (new SyncServer(port, folder))
+            int tdsPort = args.Length > 2 ? int.Parse(args[2]) : 0;
+            using (new SyncServer(port, folder, tdsPort))
             {
                 Console.WriteLine("SyncService: http://localhost:{0}/WebService.asmx, data in {1}. Enter stops it.", port, Path.GetFullPath(folder));
+                if (tdsPort > 0) Console.WriteLine("SQL Server (TDS): Data Source=127.0.0.1,{0}", tdsPort);
                 if (Console.ReadLine() == null) Thread.Sleep(Timeout.Infinite);
             }
         }
