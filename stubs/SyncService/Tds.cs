@@ -105,6 +105,8 @@ namespace SyncService
             {
                 if (!Fill(header)) return null;
                 type = header[0];
+                // RESETCONNECTION: a pooled connection taken again starts with no transaction.
+                if ((header[1] & 0x08) != 0 && transaction != 0) EndTransaction("ROLLBACK");
                 byte[] body = new byte[(header[2] << 8 | header[3]) - 8];
                 if (!Fill(body)) return null;
                 message.Write(body, 0, body.Length);
