@@ -326,7 +326,8 @@ namespace SyncService
             while (rd.Read())
             {
                 object[] row = new object[count];
-                for (int i = 0; i < count; i++) row[i] = rd.IsDBNull(i) ? null : rd.GetValue(i);
+                // Mono.Data.Sqlite gives a column declared REAL as float; its double keeps every digit.
+                for (int i = 0; i < count; i++) row[i] = rd.IsDBNull(i) ? null : rd.GetValue(i) is float ? rd.GetDouble(i) : rd.GetValue(i);
                 rows.Add(row);
             }
             Kind[] kinds = new Kind[count];
