@@ -411,14 +411,14 @@ namespace SyncService
     }
 
     /// <summary>
-    /// Unit price of the stock's latest purchase (sth_tip 0).
+    /// Unit price of the stock's latest purchase (sth_tip 0, not a return).
     /// </summary>
     [SqliteFunction(Name = "fn_SonNetAlisFiyati", Arguments = 1, FuncType = FunctionType.Scalar)]
     class SonNetAlisFiyati : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
-            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_miktar <> 0 " +
+            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_normal_iade = 0 AND sth_miktar <> 0 " +
                 "ORDER BY sth_tarih DESC LIMIT 1", a[0]);
             return v == DBNull.Value ? (object)0.0 : v;
         }

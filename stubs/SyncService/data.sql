@@ -40,11 +40,13 @@ INSERT INTO STOK_SATIS_FIYAT_LISTELERI VALUES
   ('S002', 1, 0, 25.75, 0, ''), ('S003', 1, 0, 1.5, 1, 'B2');
 
 CREATE TABLE STOK_HAREKETLERI (sth_tarih DATETIME, sth_stok_kod TEXT, sth_tip INTEGER, sth_giris_depo_no INTEGER,
-  sth_cikis_depo_no INTEGER, sth_miktar REAL, sth_tutar REAL); -- sth_tip: 0 purchase, 1 sale, 2 transfer
+  sth_cikis_depo_no INTEGER, sth_miktar REAL, sth_tutar REAL, sth_cari_kodu TEXT, sth_normal_iade INTEGER);
+  -- sth_tip: 0 in (purchase, or a return with sth_normal_iade 1), 1 out (sale), 2 transfer
 INSERT INTO STOK_HAREKETLERI VALUES
-  ('2024-01-11 08:00:00', 'S001', 0, 1, 0, 240, 1680), ('2024-01-12 08:00:00', 'S001', 2, 2, 1, 48, 0),
-  ('2024-01-13 08:00:00', 'S001', 1, 0, 2, 6, 60), ('2024-01-11 08:00:00', 'S002', 0, 1, 0, 120, 2160),
-  ('2024-01-12 08:00:00', 'S002', 2, 2, 1, 24, 0), ('2024-02-02 08:00:00', 'S003', 0, 1, 0, 500, 500);
+  ('2024-01-11 08:00:00', 'S001', 0, 1, 0, 240, 1680, '', 0), ('2024-01-12 08:00:00', 'S001', 2, 2, 1, 48, 0, '', 0),
+  ('2024-01-13 08:00:00', 'S001', 1, 0, 2, 6, 60, 'C001', 0), ('2024-01-11 08:00:00', 'S002', 0, 1, 0, 120, 2160, '', 0),
+  ('2024-01-12 08:00:00', 'S002', 2, 2, 1, 24, 0, '', 0), ('2024-02-02 08:00:00', 'S003', 0, 1, 0, 500, 500, '', 0),
+  ('2024-01-14 08:00:00', 'S001', 0, 1, 0, 1, 10, 'C001', 1);
 
 CREATE TABLE DEPOLAR (dep_RECno INTEGER, dep_no INTEGER, dep_adi TEXT);
 INSERT INTO DEPOLAR VALUES (1, 1, 'Merkez Depo'), (2, 2, 'Araç 34 ABC 01');
@@ -95,6 +97,8 @@ CREATE TABLE MERCHANT_ROUTE (ID INTEGER, MERCHANT_ID INTEGER, CUSTOMER_ID INTEGE
   WEEK_NO INTEGER, DAY_NO INTEGER);
 INSERT INTO MERCHANT_ROUTE VALUES (1, 1, 201, 1, 1, 1, 1), (2, 1, 202, 1, 2, 1, 1), (3, 1, 201, 1, 1, 1, 3),
   (4, 2, 202, 1, 1, 1, 2);
+CREATE TABLE VISIT_CLOSE_REASON (CODE INTEGER, NAME TEXT);
+INSERT INTO VISIT_CLOSE_REASON VALUES (1, 'Satış Yapıldı'), (2, 'Sipariş Alındı'), (3, 'Müşteri Kapalı'), (4, 'İhtiyaç Yok');
 CREATE TABLE DEVICE_PARAMETERS (DEVICE_ID INTEGER, PARAMETER_CODE TEXT, PARAMETER_VALUE TEXT);
 INSERT INTO DEVICE_PARAMETERS VALUES
   (1, 'PlasiyerNo', 'P01'), (1, 'Depo', '2'), (1, 'CikisSifresi', '4321'), (1, 'RouteBaglantisi', 'Plasiyere Bagli'),

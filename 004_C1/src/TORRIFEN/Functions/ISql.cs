@@ -19,6 +19,8 @@ namespace TORRIFEN.Functions
         string DovizSql { get; }
         string KampanyaSql { get; }
         string RouteSql { get; }
+        string KapamaSebepSql { get; }
+        string CariSatisSql { get; }
         string SaticiSql { get; }
         string StokSql { get; }
         string StokDepoMiktarSql { get; }

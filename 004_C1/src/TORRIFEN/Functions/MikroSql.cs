@@ -136,6 +136,24 @@ namespace TORRIFEN.Functions
             }
         }
 
+		public virtual string KapamaSebepSql
+		{
+			get {return "SELECT     CODE, NAME " +
+                 " FROM         VISIT_CLOSE_REASON";}
+		}
+
+		public virtual string CariSatisSql
+		{
+			get {
+                // The single queued value is the merchant code: each item's quantity sold to each
+                // customer on his route, sales (out, normal) less returns (in, return).
+                return string.Format("SELECT     sth_stok_kod, sth_cari_kodu, SUM(CASE WHEN sth_tip = 1 AND sth_normal_iade = 0 THEN sth_miktar " +
+                    "WHEN sth_tip = 0 AND sth_normal_iade = 1 THEN -sth_miktar ELSE 0 END) AS miktar FROM STOK_HAREKETLERI WITH (NOLOCK) " +
+                    "WHERE (sth_cari_kodu IN (SELECT t2.cari_kod FROM MERCHANT_ROUTE AS t1 INNER JOIN CARI_HESAPLAR AS t2 ON t1.CUSTOMER_ID = t2.cari_RECno " +
+                    "INNER JOIN MERCHANT ON t1.MERCHANT_ID = MERCHANT.ID WHERE (MERCHANT.CODE = N'{0}'))) GROUP BY sth_stok_kod, sth_cari_kodu", Filter);
+            }
+		}
+
 		public virtual string SaticiSql
 		{
 			get {return "SELECT     MERCHANT.ID, MERCHANT.CODE, MERCHANT.NAME, VEHICLE.CODE AS arac FROM " +

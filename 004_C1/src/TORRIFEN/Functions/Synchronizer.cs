@@ -182,6 +182,8 @@ namespace TORRIFEN.Functions
                     new Indirme("Cariler alınıyor...", "WT_CARI", "cr_kod", s => s.CariSql),
                     new Indirme("Cari adresleri alınıyor...", "WT_CADRES", "ca_id,ca_no", s => s.CariAdresSql, tarih) { Artimli = true },
                     new Indirme("Rut listesi alınıyor...", "WT_ROUTE", "c_id,ca_id,c_hafta,c_gun", s => s.RouteSql, Ayar(CParams.PlasiyerNo, "")),
+                    new Indirme("Cari satışları alınıyor...", "WT_CARISATIS", "stk_kod,cari_kod", s => s.CariSatisSql, Ayar(CParams.PlasiyerNo, "")),
+                    new Indirme("Kapama sebepleri alınıyor...", "WT_KAPAMASEBEP", "kapama_kod", s => s.KapamaSebepSql),
                     new Indirme("Satıcılar alınıyor...", "WT_SATICI", "s_kod", s => s.SaticiSql),
                     new Indirme("Kampanyalar alınıyor...", "WT_KAMPANYA", "kmp_id", s => s.KampanyaSql),
                     new Indirme("Stok kampanyaları alınıyor...", "WT_STOKKAMPANYA", "sk_kmp_id,sk_stk_id", s => s.StokKampanyaSql) { Kimlikli = true },
