@@ -294,8 +294,9 @@ namespace SyncService
 
         /// <summary>
         /// Rewrites the T-SQL forms that the handheld's queries use and SQLite lacks: WITH (NOLOCK),
-        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, the table
-        /// function fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n.
+        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, CAST(… AS
+        /// decimal(p,s)) (rounded to s places, as SQL Server does), the table function
+        /// fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n.
         /// </summary>
         public static string Translate(string sql)
         {
@@ -305,6 +306,7 @@ namespace SyncService
             sql = Regex.Replace(sql, @"\bdbo\.", "", ic);
             sql = Regex.Replace(sql, @"CONVERT\s*\(\s*DATETIME\s*,\s*'([^']*)'\s*,\s*102\s*\)", m => "'" + m.Groups[1].Value.Replace('.', '-') + "'", ic);
             sql = Regex.Replace(sql, @"\bISNULL\s*\(", "IFNULL(", ic);
+            sql = Regex.Replace(sql, @"\bCAST\s*\(((?:[^()']|'[^']*'|\((?<d>)|\)(?<-d>))*?)(?(d)(?!))\s+AS\s+decimal\s*\(\s*\d+\s*,\s*(\d+)\s*\)\s*\)", "ROUND($1, $2)", ic);
             sql = Regex.Replace(sql, @"\bfn_WinSat_CariFoy\s*\(\s*'(\d{4})(\d\d)(\d\d)'\s*,\s*'(\d{4})(\d\d)(\d\d)'\s*\)",
                 "(SELECT * FROM CARI_FOY WHERE tarih >= '$1-$2-$3' AND tarih < date('$4-$5-$6', '+1 day'))", ic);
             sql = Regex.Replace(sql, @"\bLIMIT\b", "\"LIMIT\"", ic);

@@ -6,13 +6,14 @@
 CREATE TABLE STOK_ANA_GRUPLARI (san_RECno INTEGER, san_kod TEXT, san_isim TEXT);
 INSERT INTO STOK_ANA_GRUPLARI VALUES (1, 'ICE', 'İçecek'), (2, 'GDA', 'Gıda');
 
+-- sto_birimN_katsayi: one base unit in unit N (a box of 24: 1/24); MikroSql.BirimSql divides sto_birim1_katsayi by it.
 CREATE TABLE STOKLAR (sto_RECno INTEGER, sto_kod TEXT, sto_isim TEXT, sto_toptan_vergi INTEGER, sto_anagrup_kod TEXT,
   sto_lastup_date DATETIME, sto_birim1_ad TEXT, sto_birim1_katsayi REAL, sto_birim2_ad TEXT, sto_birim2_katsayi REAL,
   sto_birim3_ad TEXT, sto_birim3_katsayi REAL, sto_birim4_ad TEXT, sto_birim4_katsayi REAL,
   sto_KasaIskontoOrani REAL, sto_Tevkifat_turu INTEGER, sto_otvuygulama INTEGER, sto_otvtutar REAL);
 INSERT INTO STOKLAR VALUES
-  (101, 'S001', 'Maden Suyu 200 ml', 2, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 24, '', 0, '', 0, 0, 0, 0, 0),
-  (102, 'S002', 'Meyve Suyu 1 L', 3, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 12, '', 0, '', 0, 0, 0, 0, 0),
+  (101, 'S001', 'Maden Suyu 200 ml', 2, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 1.0 / 24, '', 0, '', 0, 0, 0, 0, 0),
+  (102, 'S002', 'Meyve Suyu 1 L', 3, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 1.0 / 12, '', 0, '', 0, 0, 0, 0, 0),
   (103, 'S003', 'Bisküvi', 2, 'GDA', '2024-02-01 12:00:00', 'Paket', 1, '', 0, '', 0, '', 0, 5, 0, 0, 0),
   (104, 'X001', 'Barkodsuz Ürün', 2, 'GDA', '2024-02-01 12:00:00', 'Adet', 1, '', 0, '', 0, '', 0, 0, 0, 0, 0);
 
@@ -96,14 +97,15 @@ INSERT INTO VEHICLE VALUES (1, '34ABC01', 1), (2, '34XYZ02', 2);
 CREATE TABLE MERCHANT_ROUTE (ID INTEGER, MERCHANT_ID INTEGER, CUSTOMER_ID INTEGER, ADDRESS_ID INTEGER, VISIT_NO INTEGER,
   WEEK_NO INTEGER, DAY_NO INTEGER);
 INSERT INTO MERCHANT_ROUTE VALUES (1, 1, 201, 1, 1, 1, 1), (2, 1, 202, 1, 2, 1, 1), (3, 1, 201, 1, 1, 1, 3),
-  (4, 2, 202, 1, 1, 1, 2);
+  (4, 2, 202, 1, 1, 1, 2), (5, 1, 201, 1, 1, 1, 2), (6, 1, 201, 1, 1, 1, 4), (7, 1, 201, 1, 1, 1, 5), (8, 1, 201, 1, 1, 1, 6),
+  (9, 1, 201, 1, 1, 1, 7);
 CREATE TABLE VISIT_CLOSE_REASON (CODE INTEGER, NAME TEXT);
 INSERT INTO VISIT_CLOSE_REASON VALUES (1, 'Satış Yapıldı'), (2, 'Sipariş Alındı'), (3, 'Müşteri Kapalı'), (4, 'İhtiyaç Yok');
 CREATE TABLE DEVICE_PARAMETERS (DEVICE_ID INTEGER, PARAMETER_CODE TEXT, PARAMETER_VALUE TEXT);
 INSERT INTO DEVICE_PARAMETERS VALUES
   (1, 'PlasiyerNo', 'P01'), (1, 'Depo', '2'), (1, 'CikisSifresi', '4321'), (1, 'RouteBaglantisi', 'Plasiyere Bagli'),
   (1, 'AracStok', 'Evet'), (1, 'OndalikBasamakSayisi', '2'), (1, 'Responsibility', 'SRM1'),
-  (1, 'cashCode', '100'), (2, 'PlasiyerNo', 'P02'), (2, 'Depo', '1');
+  (1, 'cashCode', '100'), (1, 'SiparisMiktar', 'Uyar & Devam et'), (1, 'KmKontrol', 'True'), (2, 'PlasiyerNo', 'P02'), (2, 'Depo', '1');
 CREATE TABLE PROMOTION_HEADER (CODE INTEGER, NAME TEXT, TYPE INTEGER, DISCOUNT_RATE REAL, DISCOUNT_TOTAL REAL, "LIMIT" REAL,
   AMOUNT INTEGER, PROMOTION_AMOUNT INTEGER);
 INSERT INTO PROMOTION_HEADER VALUES (1, '10 Alana 1 Bedava', 1, 0, 0, 0, 10, 1);

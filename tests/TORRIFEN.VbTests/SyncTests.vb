@@ -108,7 +108,7 @@ Public Class SyncTests
 
         Assert.Equal("Veri alma tamamlandı.", Aktar(frmMikroSend.Tip.VeriAl))
         Dim adetler As New Dictionary(Of String, Integer) From {{"WT_STOK", 3}, {"WT_BARKOD", 4}, {"WT_CARI", 2}, {"WT_CADRES", 2},
-            {"WT_ROUTE", 3}, {"WT_DEPO", 2}, {"WT_STOKMIKTAR", 6}, {"WT_SATICI", 2}, {"WT_BANKA", 2}, {"WT_CARIFOY", 3}}
+            {"WT_ROUTE", 8}, {"WT_DEPO", 2}, {"WT_STOKMIKTAR", 6}, {"WT_SATICI", 2}, {"WT_BANKA", 2}, {"WT_CARIFOY", 3}}
         For Each tablo As KeyValuePair(Of String, Integer) In adetler
             Assert.True(tablo.Value = Say("SELECT COUNT(*) FROM " & tablo.Key), tablo.Key)
         Next
