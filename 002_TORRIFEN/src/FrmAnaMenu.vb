@@ -364,6 +364,9 @@ Public Class FrmAnaMenu
         Dim f As New frmMikroSend
         f.Islem = frmMikroSend.Tip.VeriAl
         f.ShowDialog()
+        ' The settings, salesman and depot Veri Alma brought are taken into use as Load does.
+        MdlMain.InitSettings()
+        Call New DbSatici().saticiOzellikler()
 
     End Sub
  

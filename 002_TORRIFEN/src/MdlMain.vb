@@ -89,9 +89,9 @@ Module MdlMain
             Dim str As String
             While (_control.Peek() > -1)
                 str = _control.ReadLine()
-                ' Each line is "<int>-<bool>", for example "8-True". Add throws on a repeated key,
-                ' including keys loaded by an earlier call.
-                kdvDahilHaricList.Add(CInt(str.Split("-"c)(0)), CBool(str.Split("-"c)(1)))
+                ' Each line is "<int>-<bool>", for example "8-True"; a key read by an earlier call
+                ' takes the new value.
+                kdvDahilHaricList(CInt(str.Split("-"c)(0))) = CBool(str.Split("-"c)(1))
             End While
             _control.Close()
         End If

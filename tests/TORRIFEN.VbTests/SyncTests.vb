@@ -9,7 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' Veri Alma and Veri Gönderme as the main menu runs them (frmMikroSend shown modally, closing
 ''' itself when the Synchronizer is done), against the SyncService stand-in started here on a
-''' port of its own with a fresh server.db, after the program's start on a fresh TORRIFEN.sdf.
+''' port of its own with a fresh server.db, after the program's start on a fresh TORRIFEN.sdf; and
+''' the jobs that then run on what Veri Alma brought, in the same session.
 ''' </summary>
 Public Class SyncTests
     Implements IDisposable
@@ -19,7 +20,11 @@ Public Class SyncTests
     Private ReadOnly sunucuKlasor As String = Path.Combine(Path.GetTempPath(), "SyncTests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly ayarlar As Dictionary(Of String, String) = AyarSozlugu()
     Private ReadOnly eskiAyarlar As New Dictionary(Of String, String)(ayarlar)
-    Private ReadOnly eskiCari As Object() = {MdlMain._cariKod, MdlMain._cariAdresNo, MdlMain._fatKayit, MdlMain._tahKayit}
+    Private ReadOnly eskiCari As Object() = {MdlMain._cariKod, MdlMain._cariAdresNo, MdlMain._fatKayit, MdlMain._tahKayit, MdlMain._cariAd}
+    Private ReadOnly acikFormlar As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+    Private ReadOnly mesajlar As New List(Of String)
+    Private WithEvents saat As New Timer With {.Interval = 50}
+    Private ReadOnly menu As New FrmAnaMenu
     Private sunucu As SyncService.SyncServer
 
     Public Sub New()
@@ -32,7 +37,8 @@ Public Class SyncTests
         Config.GetConfig.Add(CParams.SRV_URL, Adres)
         ' The Synchronizer is one for the whole run: it reads the address again, as at a start.
         Synchronizer.Get.Initialize()
-        GetType(FrmAnaMenu).GetMethod("FrmAnaMenu_Load", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New FrmAnaMenu, {Nothing, EventArgs.Empty})
+        Calistir(menu, "FrmAnaMenu_Load", Nothing, EventArgs.Empty)
+        saat.Start()
     End Sub
 
     ''' <summary>
@@ -40,6 +46,11 @@ Public Class SyncTests
     ''' program's folder as they were.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        saat.Dispose()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(acikFormlar).ToArray()
+            f.Dispose()
+        Next
+        menu.Dispose()
         If sunucu IsNot Nothing Then sunucu.Dispose()
         ayarlar.Clear()
         For Each ayar As KeyValuePair(Of String, String) In eskiAyarlar
@@ -57,6 +68,9 @@ Public Class SyncTests
         MdlMain._cariAdresNo = eskiCari(1)
         MdlMain._fatKayit = eskiCari(2)
         MdlMain._tahKayit = eskiCari(3)
+        MdlMain._cariAd = eskiCari(4)
+        MdlMain._siparisMiktar = 0 : MdlMain._depoID = 0 : MdlMain._depoAd = "" : MdlMain._saticiId = -1 : MdlMain._saticiKod = "" : MdlMain._saticiAd = ""
+        MdlMain._CariRouteListesi = Nothing
         Directory.Delete(sunucuKlasor, True)
     End Sub
 
@@ -96,6 +110,38 @@ Public Class SyncTests
 
     Private Shared Function Say(ByVal sql As String) As Integer
         Return Factory.Nesne.ExecScalar(Of Integer)(sql)
+    End Function
+
+    ''' <summary>A private method or event handler of a form, as the form's events call it.</summary>
+    Private Shared Sub Calistir(ByVal nesne As Object, ByVal ad As String, ByVal ParamArray args As Object())
+        nesne.GetType().GetMethod(ad, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(nesne, args)
+    End Sub
+
+    ''' <summary>Types text into a box of the form and presses Enter there (its KeyDown handler).</summary>
+    Private Shared Sub Gir(ByVal f As Form, ByVal kutu As String, ByVal metin As String, ByVal handler As String)
+        f.Controls.Find(kutu, True)(0).Text = metin
+        Calistir(f, handler, f, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ''' <summary>Answers each message box with OK as it opens and keeps its text.</summary>
+    Private Sub saat_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles saat.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Tag Is Nothing).ToArray()
+            f.Tag = True
+            mesajlar.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+            f.DialogResult = DialogResult.OK
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Veri Alma from the main menu, then customer C001 opened from the route, as the route list
+    ''' opens it, with its menu.
+    ''' </summary>
+    Private Function VeriAlVeMusteri() As FrmCariAnaMenu
+        Calistir(menu, "picVeriAl_Click", menu, EventArgs.Empty)
+        MdlMain.routeBul("C001", False)
+        Dim cariMenu As New FrmCariAnaMenu
+        cariMenu.Show()
+        Return cariMenu
     End Function
 
     <Fact>
@@ -169,6 +215,49 @@ Public Class SyncTests
 
         Assert.Equal("Gönderilecek evrak yok.", Aktar(frmMikroSend.Tip.VeriBosalt))
         Assert.Equal({"2"}, Sunucuda("SELECT COUNT(*) FROM INVOICE_HEADER"))
+    End Sub
+
+    <Fact>
+    Public Sub FirstSessionSellsByBarcodeAndByTheBoxRightAfterVeriAlma()
+        Calistir(menu, "picVeriAl_Click", menu, EventArgs.Empty)
+        Assert.Equal({2, 1}, {MdlMain._depoID, MdlMain._saticiId})
+        ' Key 1 opens today's route, whichever day it is; Enter opens the customer it names.
+        Calistir(menu, "FrmAnaMenu_KeyDown", menu, New KeyEventArgs(Keys.D1))
+        Gir(Application.OpenForms.OfType(Of FrmCariList)().Single(), "txtCari", "C001", "txtCari_KeyDown")
+        Assert.Equal("C001", MdlMain._cariKod)
+        Dim fatura As New FrmFatura With {.sira = New DbCHareket().maxSira()}
+        fatura.Show()
+        ' A piece, then a box (Koli) of 24.
+        For Each barkod As String In {"8690000000011", "8690000000028"}
+            Gir(fatura, "txt_barkod", barkod, "txt_barkod_KeyDown")
+            fatura.txt_miktar.Text = "1"
+            fatura.btn_kaydet.PerformClick()
+        Next
+        Assert.Empty(mesajlar)
+        Assert.Equal("1.0|24.0", Factory.Nesne.ExecScalar(Of String)("SELECT GROUP_CONCAT(shar_stk_miktar, '|') FROM (SELECT shar_stk_miktar FROM WT_SHAREKET WHERE shar_stk_id = 101 ORDER BY shar_satir)"))
+        Assert.Equal(42 - 25, Say("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id = 101 AND sm_depo_id = 2"))
+    End Sub
+
+    <Fact>
+    Public Sub VisitCloseListsTheDownloadedReasonsAndSavesTheKm()
+        Calistir(VeriAlVeMusteri(), "btnAnaListe_Click", Nothing, EventArgs.Empty)
+        Dim f As FrmCariKapanis = Application.OpenForms.OfType(Of FrmCariKapanis)().Single()
+        Assert.Equal({"1-Satış Yapıldı", "2-Sipariş Alındı", "3-Müşteri Kapalı", "4-İhtiyaç Yok"}, f.kapamaSebebi.Items.Cast(Of String)())
+        f.kapamaSebebi.SelectedIndex = 2
+        Gir(f, "km", "1250", "km_KeyDown")
+        Assert.Empty(mesajlar)
+        Assert.Equal("1|201|3|1250", Factory.Nesne.ExecScalar(Of String)("SELECT km_s_id || '|' || km_cr_id || '|' || km_statu || '|' || CAST(km AS int) FROM WT_KM"))
+    End Sub
+
+    <Fact>
+    Public Sub ShelfCountTakesKalanFromTheDownloadedCustomerSales()
+        Calistir(VeriAlVeMusteri(), "PictureBox1_Click", Nothing, EventArgs.Empty)
+        Dim f As frmCariSayim = Application.OpenForms.OfType(Of frmCariSayim)().Single()
+        ' C001 bought 6 of S001 and gave 1 back.
+        Gir(f, "txtBarkod", "8690000000011", "txtBarkod_KeyDown")
+        Assert.Equal(5D, CDec(f.txtKalan.Text))
+        f.txtMiktar.Text = "2"
+        Assert.Equal(3D, CDec(f.txtSatis.Text))
     End Sub
 
     <Fact>
