@@ -258,6 +258,12 @@ Public Class SyncTests
         Assert.Equal(5D, CDec(f.txtKalan.Text))
         f.txtMiktar.Text = "2"
         Assert.Equal(3D, CDec(f.txtSatis.Text))
+        ' The back office sells C001 four more; a second Veri Alma in the session brings them.
+        Sunucuda("INSERT INTO STOK_HAREKETLERI (sth_tarih, sth_stok_kod, sth_tip, sth_cikis_depo_no, sth_miktar, sth_cari_kodu, sth_normal_iade) " &
+                 "VALUES ('2024-01-20 08:00:00', 'S001', 1, 2, 4, 'C001', 0)")
+        Calistir(menu, "picVeriAl_Click", menu, EventArgs.Empty)
+        Gir(f, "txtBarkod", "8690000000011", "txtBarkod_KeyDown")
+        Assert.Equal(9D, CDec(f.txtKalan.Text))
     End Sub
 
     <Fact>
