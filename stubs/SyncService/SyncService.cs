@@ -298,8 +298,9 @@ namespace SyncService
 
         /// <summary>
         /// Rewrites the T-SQL forms that the handheld's queries use and SQLite lacks: WITH (NOLOCK),
-        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, the table
-        /// function fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n.
+        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, CAST(… AS
+        /// decimal(p,s)) (rounded to s places, as SQL Server does), the table function
+        /// fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n.
         /// </summary>
         public static string Translate(string sql)
         {
@@ -309,6 +310,7 @@ namespace SyncService
             sql = Regex.Replace(sql, @"\bdbo\.", "", ic);
             sql = Regex.Replace(sql, @"CONVERT\s*\(\s*DATETIME\s*,\s*'([^']*)'\s*,\s*102\s*\)", m => "'" + m.Groups[1].Value.Replace('.', '-') + "'", ic);
             sql = Regex.Replace(sql, @"\bISNULL\s*\(", "IFNULL(", ic);
+            sql = Regex.Replace(sql, @"\bCAST\s*\(((?:[^()']|'[^']*'|\((?<d>)|\)(?<-d>))*?)(?(d)(?!))\s+AS\s+decimal\s*\(\s*\d+\s*,\s*(\d+)\s*\)\s*\)", "ROUND($1, $2)", ic);
             sql = Regex.Replace(sql, @"\bfn_WinSat_CariFoy\s*\(\s*'(\d{4})(\d\d)(\d\d)'\s*,\s*'(\d{4})(\d\d)(\d\d)'\s*\)",
                 "(SELECT * FROM CARI_FOY WHERE tarih >= '$1-$2-$3' AND tarih < date('$4-$5-$6', '+1 day'))", ic);
             sql = Regex.Replace(sql, @"\bLIMIT\b", "\"LIMIT\"", ic);
@@ -415,14 +417,14 @@ namespace SyncService
     }
 
     /// <summary>
-    /// Unit price of the stock's latest purchase (sth_tip 0).
+    /// Unit price of the stock's latest purchase (sth_tip 0, not a return).
     /// </summary>
     [SqliteFunction(Name = "fn_SonNetAlisFiyati", Arguments = 1, FuncType = FunctionType.Scalar)]
     class SonNetAlisFiyati : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
-            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_miktar <> 0 " +
+            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_normal_iade = 0 AND sth_miktar <> 0 " +
                 "ORDER BY sth_tarih DESC LIMIT 1", a[0]);
             return v == DBNull.Value ? (object)0.0 : v;
         }
