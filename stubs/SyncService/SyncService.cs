@@ -298,8 +298,9 @@ namespace SyncService
 
         /// <summary>
         /// Rewrites the T-SQL forms that the handheld's queries use and SQLite lacks: WITH (NOLOCK),
-        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, the table
-        /// function fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n; and those of the
+        /// three-part names and dbo., CONVERT(DATETIME, 'yyyy.MM.dd', 102), ISNULL, CAST(… AS
+        /// decimal(p,s)) (rounded to s places, as SQL Server does), the table function
+        /// fn_WinSat_CariFoy, LIMIT as a column name, N'…', string + and TOP n; and those of the
         /// back office's (001 Speedy): GETDATE(), CAST(… AS date) and a date literal 'yyyy-M-d' that
         /// is not zero-padded (MikroSql's @Tarih).
         /// </summary>
@@ -321,6 +322,7 @@ namespace SyncService
                 Match date = Regex.Match(sql.Substring(start, end - start), @"^(.*)\s+AS\s+date\s*$", ic | RegexOptions.Singleline);
                 if (date.Success && end < sql.Length) sql = sql.Substring(0, from + cast.Index) + "date(" + date.Groups[1].Value + ")" + sql.Substring(end + 1);
             }
+            sql = Regex.Replace(sql, @"\bCAST\s*\(((?:[^()']|'[^']*'|\((?<d>)|\)(?<-d>))*?)(?(d)(?!))\s+AS\s+decimal\s*\(\s*\d+\s*,\s*(\d+)\s*\)\s*\)", "ROUND($1, $2)", ic);
             sql = Regex.Replace(sql, @"\bfn_WinSat_CariFoy\s*\(\s*'(\d{4})(\d\d)(\d\d)'\s*,\s*'(\d{4})(\d\d)(\d\d)'\s*\)",
                 "(SELECT * FROM CARI_FOY WHERE tarih >= '$1-$2-$3' AND tarih < date('$4-$5-$6', '+1 day'))", ic);
             sql = Regex.Replace(sql, @"\bLIMIT\b", "\"LIMIT\"", ic);
@@ -436,14 +438,14 @@ namespace SyncService
     }
 
     /// <summary>
-    /// Unit price of the stock's latest purchase (sth_tip 0).
+    /// Unit price of the stock's latest purchase (sth_tip 0, not a return).
     /// </summary>
     [SqliteFunction(Name = "fn_SonNetAlisFiyati", Arguments = 1, FuncType = FunctionType.Scalar)]
     class SonNetAlisFiyati : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
-            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_miktar <> 0 " +
+            object v = SyncServer.Scalar("SELECT sth_tutar / sth_miktar FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tip = 0 AND sth_normal_iade = 0 AND sth_miktar <> 0 " +
                 "ORDER BY sth_tarih DESC LIMIT 1", a[0]);
             return v == DBNull.Value ? (object)0.0 : v;
         }

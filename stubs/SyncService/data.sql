@@ -6,13 +6,14 @@
 CREATE TABLE STOK_ANA_GRUPLARI (san_RECno INTEGER, san_kod TEXT, san_isim TEXT);
 INSERT INTO STOK_ANA_GRUPLARI VALUES (1, 'ICE', 'İçecek'), (2, 'GDA', 'Gıda');
 
+-- sto_birimN_katsayi: one base unit in unit N (a box of 24: 1/24); MikroSql.BirimSql divides sto_birim1_katsayi by it.
 CREATE TABLE STOKLAR (sto_RECno INTEGER, sto_kod TEXT, sto_isim TEXT, sto_toptan_vergi INTEGER, sto_anagrup_kod TEXT,
   sto_lastup_date DATETIME, sto_birim1_ad TEXT, sto_birim1_katsayi REAL, sto_birim2_ad TEXT, sto_birim2_katsayi REAL,
   sto_birim3_ad TEXT, sto_birim3_katsayi REAL, sto_birim4_ad TEXT, sto_birim4_katsayi REAL,
   sto_KasaIskontoOrani REAL, sto_Tevkifat_turu INTEGER, sto_otvuygulama INTEGER, sto_otvtutar REAL);
 INSERT INTO STOKLAR VALUES
-  (101, 'S001', 'Maden Suyu 200 ml', 2, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 24, '', 0, '', 0, 0, 0, 0, 0),
-  (102, 'S002', 'Meyve Suyu 1 L', 3, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 12, '', 0, '', 0, 0, 0, 0, 0),
+  (101, 'S001', 'Maden Suyu 200 ml', 2, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 1.0 / 24, '', 0, '', 0, 0, 0, 0, 0),
+  (102, 'S002', 'Meyve Suyu 1 L', 3, 'ICE', '2024-01-10 09:00:00', 'Adet', 1, 'Koli', 1.0 / 12, '', 0, '', 0, 0, 0, 0, 0),
   (103, 'S003', 'Bisküvi', 2, 'GDA', '2024-02-01 12:00:00', 'Paket', 1, '', 0, '', 0, '', 0, 5, 0, 0, 0),
   (104, 'X001', 'Barkodsuz Ürün', 2, 'GDA', '2024-02-01 12:00:00', 'Adet', 1, '', 0, '', 0, '', 0, 0, 0, 0, 0);
 
@@ -45,11 +46,14 @@ CREATE TABLE STOK_HAREKETLERI (sth_tarih DATETIME, sth_stok_kod TEXT, sth_tip IN
   sth_odeme_op INTEGER, sth_plasiyer_kodu TEXT, sth_stok_srm_merkezi TEXT, sth_iskonto1 REAL, sth_iskonto2 REAL,
   sth_iskonto3 REAL, sth_iskonto4 REAL, sth_iskonto5 REAL, sth_vergi_pntr INTEGER, sth_belge_no TEXT, sth_firmano INTEGER,
   sth_subeno INTEGER, sth_adres_no INTEGER, sth_tevkifat_turu INTEGER, sth_har_doviz_cinsi INTEGER, sth_har_doviz_kuru REAL,
-  sth_cari_kodu TEXT, sth_normal_iade INTEGER); -- sth_tip: 0 purchase, 1 sale, 2 transfer
-INSERT INTO STOK_HAREKETLERI (sth_tarih, sth_stok_kod, sth_tip, sth_giris_depo_no, sth_cikis_depo_no, sth_miktar, sth_tutar) VALUES
-  ('2024-01-11 08:00:00', 'S001', 0, 1, 0, 240, 1680), ('2024-01-12 08:00:00', 'S001', 2, 2, 1, 48, 0),
-  ('2024-01-13 08:00:00', 'S001', 1, 0, 2, 6, 60), ('2024-01-11 08:00:00', 'S002', 0, 1, 0, 120, 2160),
-  ('2024-01-12 08:00:00', 'S002', 2, 2, 1, 24, 0), ('2024-02-02 08:00:00', 'S003', 0, 1, 0, 500, 500);
+  sth_cari_kodu TEXT, sth_normal_iade INTEGER);
+  -- sth_tip: 0 in (purchase, or a return with sth_normal_iade 1), 1 out (sale), 2 transfer
+INSERT INTO STOK_HAREKETLERI (sth_tarih, sth_stok_kod, sth_tip, sth_giris_depo_no, sth_cikis_depo_no, sth_miktar, sth_tutar, sth_cari_kodu,
+  sth_normal_iade) VALUES
+  ('2024-01-11 08:00:00', 'S001', 0, 1, 0, 240, 1680, '', 0), ('2024-01-12 08:00:00', 'S001', 2, 2, 1, 48, 0, '', 0),
+  ('2024-01-13 08:00:00', 'S001', 1, 0, 2, 6, 60, 'C001', 0), ('2024-01-11 08:00:00', 'S002', 0, 1, 0, 120, 2160, '', 0),
+  ('2024-01-12 08:00:00', 'S002', 2, 2, 1, 24, 0, '', 0), ('2024-02-02 08:00:00', 'S003', 0, 1, 0, 500, 500, '', 0),
+  ('2024-01-14 08:00:00', 'S001', 0, 1, 0, 1, 10, 'C001', 1);
 
 CREATE TABLE DEPOLAR (dep_RECno INTEGER, dep_no INTEGER, dep_adi TEXT);
 INSERT INTO DEPOLAR VALUES (1, 1, 'Merkez Depo'), (2, 2, 'Araç 34 ABC 01');
@@ -119,7 +123,10 @@ INSERT INTO VEHICLE VALUES (1, '34ABC01', 1), (2, '34XYZ02', 2);
 CREATE TABLE MERCHANT_ROUTE (ID INTEGER PRIMARY KEY AUTOINCREMENT, MERCHANT_ID INTEGER, CUSTOMER_ID INTEGER, ADDRESS_ID INTEGER, VISIT_NO INTEGER,
   WEEK_NO INTEGER, DAY_NO INTEGER);
 INSERT INTO MERCHANT_ROUTE VALUES (1, 1, 201, 1, 1, 1, 1), (2, 1, 202, 1, 2, 1, 1), (3, 1, 201, 1, 1, 1, 3),
-  (4, 2, 202, 1, 1, 1, 2);
+  (4, 2, 202, 1, 1, 1, 2), (5, 1, 201, 1, 1, 1, 2), (6, 1, 201, 1, 1, 1, 4), (7, 1, 201, 1, 1, 1, 5), (8, 1, 201, 1, 1, 1, 6),
+  (9, 1, 201, 1, 1, 1, 7);
+CREATE TABLE VISIT_CLOSE_REASON (CODE INTEGER, NAME TEXT);
+INSERT INTO VISIT_CLOSE_REASON VALUES (1, 'Satış Yapıldı'), (2, 'Sipariş Alındı'), (3, 'Müşteri Kapalı'), (4, 'İhtiyaç Yok');
 CREATE TABLE DEVICE_PARAMETERS (DEVICE_ID INTEGER, PARAMETER_CODE TEXT, PARAMETER_VALUE TEXT);
 -- the codes the back office writes a device's documents with (001 Synchronizer.TerminalBilgi)
 INSERT INTO DEVICE_PARAMETERS VALUES (1, 'Store', '2'), (1, 'checkCode', '101'), (1, 'billCode', '102'), (1, 'creditcardCode', 'B01'),
@@ -128,7 +135,7 @@ INSERT INTO DEVICE_PARAMETERS VALUES (1, 'Store', '2'), (1, 'checkCode', '101'),
 INSERT INTO DEVICE_PARAMETERS VALUES
   (1, 'PlasiyerNo', 'P01'), (1, 'Depo', '2'), (1, 'CikisSifresi', '4321'), (1, 'RouteBaglantisi', 'Plasiyere Bagli'),
   (1, 'AracStok', 'Evet'), (1, 'OndalikBasamakSayisi', '2'), (1, 'Responsibility', 'SRM1'),
-  (1, 'cashCode', '100'), (2, 'PlasiyerNo', 'P02'), (2, 'Depo', '1');
+  (1, 'cashCode', '100'), (1, 'SiparisMiktar', 'Uyar & Devam et'), (1, 'KmKontrol', 'True'), (2, 'PlasiyerNo', 'P02'), (2, 'Depo', '1');
 CREATE TABLE PROMOTION_HEADER (CODE INTEGER, NAME TEXT, TYPE INTEGER, DISCOUNT_RATE REAL, DISCOUNT_TOTAL REAL, "LIMIT" REAL,
   AMOUNT INTEGER, PROMOTION_AMOUNT INTEGER);
 INSERT INTO PROMOTION_HEADER VALUES (1, '10 Alana 1 Bedava', 1, 0, 0, 0, 10, 1);
