@@ -452,15 +452,17 @@ namespace SyncService
     }
 
     /// <summary>
-    /// Quantity in a depot up to a date: what came in to it less what went out of it.
+    /// Quantity in a depot up to a date: what came in to it less what went out of it. A line in
+    /// (sth_tip 0) or out (1) names its depot as both, as the back office writes it; a transfer (2)
+    /// goes out of one and into the other.
     /// </summary>
     [SqliteFunction(Name = "fn_DepodakiMiktar", Arguments = 3, FuncType = FunctionType.Scalar)]
     class DepodakiMiktar : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
-            return SyncServer.Scalar("SELECT IFNULL(SUM(CASE WHEN sth_giris_depo_no = @1 THEN sth_miktar ELSE 0 END) - " +
-                "SUM(CASE WHEN sth_cikis_depo_no = @1 THEN sth_miktar ELSE 0 END), 0) FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tarih <= @2",
+            return SyncServer.Scalar("SELECT IFNULL(SUM(CASE WHEN sth_giris_depo_no = @1 AND sth_tip <> 1 THEN sth_miktar ELSE 0 END) - " +
+                "SUM(CASE WHEN sth_cikis_depo_no = @1 AND sth_tip <> 0 THEN sth_miktar ELSE 0 END), 0) FROM STOK_HAREKETLERI WHERE sth_stok_kod = @0 AND sth_tarih <= @2",
                 a[0], a[1], a[2]);
         }
     }

@@ -29,12 +29,14 @@ namespace TORRIFEN.Tests
         readonly string folder = Path.Combine(Path.GetTempPath(), "BackOfficeTests-" + Guid.NewGuid().ToString("N"));
         readonly int port = FreePort();
         readonly SyncService.SyncServer server;
+        readonly TORRIFEN.Functions.TorrifenService.WebService service;
         readonly string[] oldSettings = Array.ConvertAll(Settings, s => Config.GetConfig.GetValue(s));
 
         public BackOfficeTests()
         {
             int tds = FreePort();
             server = new SyncService.SyncServer(port, folder, tds);
+            service = new TORRIFEN.Functions.TorrifenService.WebService { Url = "http://localhost:" + port + "/WebService.asmx" };
             Config.GetConfig.Add(Speedy.CParams.ConnectionMikro, "Data Source=127.0.0.1," + tds + ";User ID=sa;Password=sa");
             Config.GetConfig.Add(Speedy.CParams.EntegrasyonPaketi, "Mikro V15");
         }
@@ -69,7 +71,6 @@ namespace TORRIFEN.Tests
         void Upload()
         {
             string now = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
-            var service = new TORRIFEN.Functions.TorrifenService.WebService { Url = "http://localhost:" + port + "/WebService.asmx" };
             service.SaveInvoiceHeader(new[] { Row(1, 0, "S001", 10, 11, 0, 0, 0, 0, 0, 10, 0, 110, 121, 0, 1, 0, 0),
                 Row(2, 0, "S002", 2, 25, 10, 0, 0, 0, 0, 10, 5, 50, 49.5, 0, 1, 0, 0) },
                 new[] { Row(1, 21, "A", 7, "C001", now, 160, 15.5, 5, 170.5, "2", "SRM1", "", "", 1, 1) });
@@ -126,6 +127,12 @@ namespace TORRIFEN.Tests
             Assert.Equal(new[] { "21 1 Aktarıldı", "30 1 Aktarıldı" }, Rows("SELECT DOCUMENT_TYPE, SAVED_FLAG, DESCRIPTION FROM INVOICE_HEADER ORDER BY ID"));
             Assert.Equal(new[] { "0 1 Aktarıldı", "40 1 Aktarıldı" }, Rows("SELECT DISTINCT DOCUMENT_TYPE, SAVED_FLAG, DESCRIPTION FROM STOCK_MOVEMENT ORDER BY 1"));
             Assert.Equal(new[] { "7 7" }, Rows("SELECT COUNT(DISTINCT ID), COUNT(DISTINCT DAY_NO) FROM MERCHANT_ROUTE WHERE CUSTOMER_ID = 203 AND MERCHANT_ID = 1"));
+            // The next Veri Alma's van stock (depot 2): S001 48 - 6 before, 10 sold, 24 loaded; S002 24, 2 sold, 2 back, 12 loaded.
+            ISql depo = new MikroV15Sql();
+            depo.Filter = "2";
+            depo.Filter = "2000.01.01";
+            depo.Filter = "S";
+            Assert.Equal(new[] { "101 56", "102 36", "103 0" }, service.DownloadData(depo.StokDepoMiktarSql).Select(r => string.Join(" ", r.Split('\t').Take(2))));
 
             // Uploaded again, the same series and numbers are found in Mikro and nothing is written twice.
             Rows("UPDATE INVOICE_HEADER SET SAVED_FLAG = 0");
