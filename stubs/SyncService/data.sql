@@ -1,7 +1,8 @@
 -- Back-office data of the SyncService stand-in (see README.md): the Mikro V15 tables and columns
 -- that TORRIFEN.Functions.MikroSql reads and the back office (001 syncMikroV12) writes, the TORRIFEN
--- server tables, and the upload tables that the back office (001 Synchronizer.EvrakAktar) reads. Plain SQLite, a few rows each; dates are
--- text 'yyyy-MM-dd HH:mm:ss'. The dbo.fn_* functions are computed from these tables by the service.
+-- server tables, and the upload tables that the back office (001 Synchronizer.EvrakAktar) reads.
+-- Plain SQLite, a few rows each; dates are text 'yyyy-MM-dd HH:mm:ss'. The dbo.fn_* functions are
+-- computed from these tables by the service.
 
 CREATE TABLE STOK_ANA_GRUPLARI (san_RECno INTEGER, san_kod TEXT, san_isim TEXT);
 INSERT INTO STOK_ANA_GRUPLARI VALUES (1, 'ICE', 'İçecek'), (2, 'GDA', 'Gıda');
