@@ -35,25 +35,25 @@ namespace Speedy
                 SetValue(value.ToString());
 
             else if (value != null && !String.IsNullOrEmpty(value.ToString())) {
-                string type = DataType.ToString().ToLower();
+                string type = DataType.ToString().ToLowerInvariant();
 
-                // The case labels use dotless "ı", so the Int32 and Int16 cases match only when
-                // the current culture lowercases "I" to "ı".
+                // The type name is lowercased with the invariant culture, so the case labels
+                // match in any current culture.
                 switch (type) {
                     case "system.decimal":
-                        // Only digit-only text passes, so "-5" or "3.5" is silently skipped and
-                        // the old value kept.
+                        // Only digit-only text, with or without a leading minus, passes, so "3.5"
+                        // is silently skipped and the old value kept.
                         if (DigitControl(value.ToString()))
                             SetValue(Convert.ToDecimal(value));
                         break;
 
-                    case "system.ınt32":
+                    case "system.int32":
                         if (DigitControl(value.ToString()))
                             SetValue(Convert.ToInt32(value));
                         break;
 
 
-					case "system.ınt16":
+					case "system.int16":
                         if (DigitControl(value.ToString()))
                             SetValue(Convert.ToInt16(value));
                         break;
@@ -65,8 +65,11 @@ namespace Speedy
                         break;
 
                     case "system.boolean":
-                        if (DigitControl(value.ToString()))
-                            SetValue(Convert.ToBoolean(value));
+                        bool parsed;
+                        if (Boolean.TryParse(value.ToString(), out parsed))
+                            SetValue(parsed);
+                        else if (DigitControl(value.ToString()))
+                            SetValue(Convert.ToDecimal(value) != 0);
                         break;
                     // Digit-only text above 255, such as "300", passes the check and
                     // Convert.ToByte throws an OverflowException.
@@ -80,10 +83,12 @@ namespace Speedy
         }
 
         /// <summary>
-        /// Empty text returns true, but SetValue never passes it. char.IsDigit also accepts Unicode
-        /// decimal digits.
+        /// Empty text returns true, but SetValue never passes it. A leading minus is allowed.
+        /// char.IsDigit also accepts Unicode decimal digits.
         /// </summary>
         private bool DigitControl(string value) { 
+            if (value.Length > 1 && value[0] == '-')
+                value = value.Substring(1);
             char[] kontrol = value.ToCharArray();
 
             for (int k = 0; k < kontrol.Length; k++) { 
@@ -109,17 +114,17 @@ namespace Speedy
         /// returns that field's default, such as 0 or a null string.
         /// </summary>
         public object Read() {
-            switch (this.DataType.ToString().ToLower()) {
+            switch (this.DataType.ToString().ToLowerInvariant()) {
                 case "system.string":
                     return ReadString();
 
                 case "system.decimal":
                     return ReadDecimal();
 
-                case "system.ınt32":
+                case "system.int32":
                     return ReadInt32();
 
-                case "system.ınt16":
+                case "system.int16":
                     return ReadInt16();
 				case "system.datetime":
                     return ReadDate();
@@ -192,11 +197,11 @@ namespace Speedy
 
 
         /// <summary>
-        /// MinValue stands for "no value". These labels use dotted "i", so Int32 and Int16 match
-        /// only when the culture lowercases "I" to "i". Byte has no case and gives null.
+        /// MinValue stands for "no value". The type name is lowercased with the invariant culture,
+        /// so Int32 and Int16 match in any culture. Byte has no case and gives null.
         /// </summary>
         public object DefaultValue() {
-            switch (this.DataType.ToString().ToLower()) {
+            switch (this.DataType.ToString().ToLowerInvariant()) {
                 case "system.string":
                     return String.Empty;
                
@@ -305,14 +310,11 @@ namespace Speedy
         #region IComparer<Column> Members
 
         /// <summary>
-        /// Equal names give 1 and any other pair gives 0. A null x or y throws.
+        /// Orders by Name, and equal names give 0. A null x or y throws.
         /// </summary>
         public int Compare(Column x, Column y)
         {
-            if (x.Name == y.Name)
-                return 1;
-            else
-                return 0;
+            return String.CompareOrdinal(x.Name, y.Name);
         }
 
         #endregion
