@@ -65,7 +65,7 @@ namespace TORRIFEN.Tests
 
         /// <summary>
         /// What Veri Gönderme sends: an invoice of two lines (the second 10 % off, VAT 10: 160 - 5 +
-        /// 15.5), a collection of 100 cash and a 50.5 cheque, a return of two S002 and a load of the
+        /// 15.5) whose note holds one colon, a collection of 100 cash and a 50.5 cheque, a return of two S002 and a load of the
         /// van (depot 2) from depot 1.
         /// </summary>
         void Upload()
@@ -73,7 +73,7 @@ namespace TORRIFEN.Tests
             string now = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
             service.SaveInvoiceHeader(new[] { Row(1, 0, "S001", 10, 11, 0, 0, 0, 0, 0, 10, 0, 110, 121, 0, 1, 0, 0),
                 Row(2, 0, "S002", 2, 25, 10, 0, 0, 0, 0, 10, 5, 50, 49.5, 0, 1, 0, 0) },
-                new[] { Row(1, 21, "A", 7, "C001", now, 160, 15.5, 5, 170.5, "2", "SRM1", "", "", 1, 1) });
+                new[] { Row(1, 21, "A", 7, "C001", now, 160, 15.5, 5, 170.5, "2", "SRM1", "Teslim: kapıda", "", 1, 1) });
             service.SaveInvoiceHeader(new[] { Row(0, "", 0, "", "", now, "", "", "", 100), Row(2, "", 0, "Ziraat", "Kadıköy", now, "Yıldız", "CK-1", "", 50.5) },
                 new[] { Row(1, 30, "T", 8, "C001", now, 0, 0, 0, 150.5, "2", "SRM1", "", "", 0, 1) });
             service.SaveStockMovement(new[] { Row(1, 0, "I", 9, 1, "S002", 2, 25.75, "C001", "2", "", now, 0, 0, 0, 0, 0, 10, 1) });
@@ -120,7 +120,7 @@ namespace TORRIFEN.Tests
             string cari = "SELECT cha_evrakno_seri, cha_evrakno_sira, cha_evrak_tip, cha_tip, cha_cinsi, cha_normal_Iade, cha_meblag, cha_aratoplam, " +
                 "cha_ft_iskonto1, cha_vergi3, cha_vade, cha_kasa_hizkod, cha_trefno FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri IS NOT NULL " +
                 "ORDER BY cha_evrakno_seri, cha_satir_no";
-            string[] cariSatirlari = { "A 7 63 0 6 0 170.5 160 5 16 30 100 ", "I 9 0 1 6 1 56.65 51.5 0 5.15 0 100 ",
+            string[] cariSatirlari = { "A 7 63 0 6 0 170.5 160 5 15.5 30 100 ", "I 9 0 1 6 1 56.65 51.5 0 5.15 0 100 ",
                 "T 8 1 1 0 0 100     100 ", "T 8 1 1 2 0 50.5     101 Cek-000001" };
             Assert.Equal(stokSatirlari, Rows(stok));
             Assert.Equal(cariSatirlari, Rows(cari));

@@ -748,17 +748,16 @@ namespace Speedy
             #region Açıklama kesme
             // The description can carry a package number between colons, in the form
             // "text:number:text". The middle part becomes paketNo and is removed from the text
-            // that is sent. With exactly one colon, index 2 does not exist and an
-            // IndexOutOfRangeException is thrown. A middle part that is not numeric makes
-            // Convert.ToInt32 throw. Without any colon, paketNo stays 1 and the text is used as
-            // is.
-            if (aciklama.Split(':').Length > 1)
+            // that is sent. With fewer than two colons, or a middle part that is not numeric,
+            // paketNo stays 1 and the text is used as is.
+            int paketOku;
+            if (aciklama.Split(':').Length > 2 && int.TryParse(aciklama.Replace("null", "1").Split(':')[1].Trim(), out paketOku))
             {
                 // The literal "null" is turned into "1" before parsing, so a package number
-                // written as null becomes 1 instead of failing Convert.ToInt32. The "null"
+                // written as null becomes 1 instead of failing to parse. The "null"
                 // replacement applies only to the number; the text halves are taken from the
                 // original string.
-                paketNo = Convert.ToInt32(aciklama.Replace("null", "1").Split(':')[1].Trim());
+                paketNo = paketOku;
                 ackls = aciklama.Split(':')[0].Trim() + ':' + aciklama.Split(':')[2].Trim();
             }
             else
@@ -821,12 +820,6 @@ namespace Speedy
                         tevkifat.Add(GetTevkifatText(kdvSirasi(kdv), tevkifatTurKod), tevkifatTutar);
                     }
                 }
-                // Every line adds amount * price * rate / 100 to its VAT slot, and this is taken
-                // before any discount. Example: 10 units at 5.00 with 18% VAT add 9.00 to the
-                // slot, whatever the discounts are. Only slots 0 to 5 are passed on to
-                // CariHarKaydet, so a VAT order above 5 is accumulated but never sent.
-                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += (toplam * kdv) / 100;
-                else kdvLister.Add(kdvSirasi(kdv), (toplam * kdv) / 100);
                 // The five discounts cascade, each one applied to what remains after the previous
                 // ones. Example: a total of 100 with rates 10 and 5 gives 10.00, then 5% of 90 =
                 // 4.50, so 85.50 is left. Reordering these lines changes every amount after the
@@ -844,6 +837,13 @@ namespace Speedy
                 topIndirim5 += indirim5Tutar;
 
 
+
+                // Every line adds its amount after all five discounts times rate / 100 to its VAT
+                // slot. Example: 10 units at 5.00 with 18% VAT and no discount add 9.00 to the
+                // slot. Only slots 0 to 5 are passed on to
+                // CariHarKaydet, so a VAT order above 5 is accumulated but never sent.
+                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100;
+                else kdvLister.Add(kdvSirasi(kdv), ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100);
 
                 // seviyeler must hold at least four entries; the first four are passed as the
                 // stock movement type codes for each line.
@@ -1022,11 +1022,12 @@ namespace Speedy
             string ackls;
             
             #region Açıklama kesme
-            if (aciklama.Split(':').Length>1)
+            int paketOku;
+            if (aciklama.Split(':').Length > 2 && int.TryParse(aciklama.Replace("null", "1").Split(':')[1].Trim(), out paketOku))
             {
-                // Unlike the sales version, "null" is not replaced here, so a description like
-                // "x:null:y" makes Convert.ToInt32 throw and stops the whole run.
-                paketNo = Convert.ToInt32(aciklama.Split(':')[1].Trim());
+                // As in the sales version, "null" is read as 1, and a middle part that is not
+                // numeric leaves paketNo at 1 and the text as is.
+                paketNo = paketOku;
                 ackls = aciklama.Split(':')[0].Trim() + ':' + aciklama.Split(':')[2].Trim();
             }
             else
@@ -1077,13 +1078,13 @@ namespace Speedy
                         tevkifat.Add(GetTevkifatText(kdvSirasi(kdv), tevkifatTurKod), tevkifatTutar);
                     }
                 }
-                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += (toplam * kdv) / 100;
-                else kdvLister.Add(kdvSirasi(kdv), (toplam * kdv) / 100);
                 indirim1Tutar = iskoto_tutar(toplam, indirim1);
                 indirim2Tutar = iskoto_tutar((toplam - indirim1Tutar), indirim2);
                 indirim3Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar), indirim3);
                 indirim4Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar), indirim4);
                 indirim5Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar), indirim5);
+                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100;
+                else kdvLister.Add(kdvSirasi(kdv), ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100);
 
                 topIndirim1 += indirim1Tutar;
                 topIndirim2 += indirim2Tutar;
@@ -1502,13 +1503,13 @@ namespace Speedy
                 decimal toplam = amount * line_price;
                 ara_toplam += toplam;
                 int paketNo = Convert.ToInt32(dt.Rows[i]["ADRES_NO"]);
-                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += (toplam * kdv) / 100;
-                else kdvLister.Add(kdvSirasi(kdv), (toplam * kdv) / 100);
                 decimal indirim1Tutar = iskoto_tutar(toplam, indirim1);
                 decimal indirim2Tutar = iskoto_tutar((toplam - indirim1Tutar), indirim2);
                 decimal indirim3Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar), indirim3);
                 decimal indirim4Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar), indirim4);
                 decimal indirim5Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar), indirim5);
+                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100;
+                else kdvLister.Add(kdvSirasi(kdv), ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100);
 
                 indirim1Top += indirim1Tutar;
                 indirim2Top += indirim2Tutar;
@@ -1593,13 +1594,13 @@ namespace Speedy
                 decimal toplam = amount * line_price;
                 ara_toplam += toplam;
                 int paketNo = Convert.ToInt32(dt.Rows[i]["ADRES_NO"]);
-                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += (toplam * kdv) / 100;
-                else kdvLister.Add(kdvSirasi(kdv), (toplam * kdv) / 100);
                 decimal indirim1Tutar = iskoto_tutar(toplam, indirim1);
                 decimal indirim2Tutar = iskoto_tutar((toplam - indirim1Tutar), indirim2);
                 decimal indirim3Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar), indirim3);
                 decimal indirim4Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar), indirim4);
                 decimal indirim5Tutar = iskoto_tutar((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar), indirim5);
+                if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100;
+                else kdvLister.Add(kdvSirasi(kdv), ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100);
 
                 indirim1Top += indirim1Tutar;
                 indirim2Top += indirim2Tutar;
