@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.Data.SqlClient;
+using System.Globalization;
 using TORRIFEN.Functions;
 
 namespace Speedy
@@ -177,9 +178,9 @@ namespace Speedy
             adpt.Dispose();
             bld.Dispose();
 
-            // The comma is turned into a dot, but Convert.ToDecimal in Run reads the string with
-            // the current culture, so the result depends on the machine's locale.
-            string a = tutar.ToString().Replace(",", ".");
+            // The amount is written with the invariant culture, and Run reads it back the same
+            // way, so the result does not depend on the machine's locale.
+            string a = tutar.ToString(CultureInfo.InvariantCulture).Replace(",", ".");
 
             return a;
         }
@@ -225,19 +226,15 @@ namespace Speedy
             value = bs.Command(OdenecekCekler());
             bs.Kaydet("Ödenecek Çekler", value);
 
-            // Kinds 27 and 21 at position 0 appear twice, and kind 27 at position 4 is repeated as
-            // well, so those amounts are counted more than once; NakitTahsilatToplam adds 8, 9 and
-            // 27 on top of them.
+            // NakitTahsilatToplam adds 8, 9 and 27 on top of the kinds listed here.
             value =
             bs.Command(tahsilatToplam("char_create_date;0;15;0;<>;;")) +
             bs.Command(tahsilatToplam("char_create_date;3;27;0;=;;")) +
             bs.Command(tahsilatToplam("char_create_date;2;27;0;=;;")) +
             bs.Command(tahsilatToplam("char_create_date;4;27;0;=;;")) +
-            bs.Command(tahsilatToplam("char_create_date;4;27;0;=;;")) +
             bs.Command(tahsilatToplam("char_create_date;0;21;0;=;;")) +
             bs.Command(NakitTahsilatToplam()) +
-            bs.Command(tahsilatToplam("char_create_date;0;27;0;=;;")) +
-            bs.Command(tahsilatToplam("char_create_date;0;21;0;=;;"));
+            bs.Command(tahsilatToplam("char_create_date;0;27;0;=;;"));
             bs.Kaydet("Toplam Tahsilat", value);
 
             // This equals part of the total above, so the cash figure stays a subset of it.
@@ -267,7 +264,7 @@ namespace Speedy
             value = bs.Command(vadesiGelenCekler());
             bs.Kaydet("Vadesi Gelen M. Çekleri", value);
 
-            value = Convert.ToDecimal(kasaNakitMevcudu());
+            value = Convert.ToDecimal(kasaNakitMevcudu(), CultureInfo.InvariantCulture);
             bs.Kaydet("Kasa Nakit Mevcudu", value);
 
             value = bs.Command(OdencekKrediKarti());
