@@ -124,7 +124,7 @@ namespace Speedy
 		{
             // The strings are the table's column names and can differ from the property names, as
             // with sendFlag (SENT_FLAG) and grandTotal (GENERAL_TOTAL).
-            createDate = new Column(typeof(string), "CREATE_DATE");
+            createDate = new Column(typeof(DateTime), "CREATE_DATE");
 			updateDate = new Column(typeof(DateTime), "UPDATE_DATE");
 			savedFlag = new Column(typeof(bool), "SAVED_FLAG");
 			sendFlag = new Column(typeof(bool), "SENT_FLAG");
