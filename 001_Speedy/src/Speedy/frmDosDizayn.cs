@@ -1387,9 +1387,9 @@ namespace Speedy
 						string[] alfa = null;
 						string klm_adi = "";
 						string grd_deg = "";
-						int kolon = 0;
-						int satir = 0;
-						int uzunluk = 0;
+						object kolon = null;
+						object satir = null;
+						object uzunluk = null;
 						int Satir_Birlestirme = 0;
 						bool printFooter = false;
 						while (tr1.Peek() > -1)
@@ -1401,9 +1401,9 @@ namespace Speedy
 							alfa = Satir1.Split(';');
 							klm_adi = alfa[0];
 							grd_deg = alfa[1];
-							kolon = int.Parse(alfa[2]);
-							satir = int.Parse(alfa[3]);
-							uzunluk = int.Parse(alfa[4]);
+							kolon = string.IsNullOrEmpty(alfa[2]) ? null : (object)int.Parse(alfa[2]);
+							satir = string.IsNullOrEmpty(alfa[3]) ? null : (object)int.Parse(alfa[3]);
+							uzunluk = string.IsNullOrEmpty(alfa[4]) ? null : (object)int.Parse(alfa[4]);
 							printFooter = bool.Parse(alfa[6]);
 
 							if (!string.IsNullOrEmpty(alfa[5])) Satir_Birlestirme = int.Parse(alfa[5]);
