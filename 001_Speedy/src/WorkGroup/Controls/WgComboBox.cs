@@ -45,8 +45,8 @@ namespace WorkGroup.Controls
             // SelectedIndex is -1 when nothing is chosen, which also covers an empty list.
             if(SelectedIndex>-1)
             {
-               // The whole Items entry is returned, not its stored value.
-               return Elemanlar[SelectedIndex];
+               // The stored value of the selected entry is returned.
+               return Elemanlar[SelectedIndex].Value;
             }
             // With no selection the result is an empty string rather than null.
             return "";
@@ -156,6 +156,11 @@ namespace WorkGroup.Controls
     {
         string _text;
         object _value;
+
+        public object Value
+        {
+            get { return _value; }
+        }
 
         public Items(string text,object value)
         {
