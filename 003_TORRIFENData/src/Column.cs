@@ -124,10 +124,11 @@ namespace TORRIFEN.Data
                                         SetValue(Convert.ToByte(value));
                                     break;
                                 case System.Data.SqlDbType.Bit:
-                                    // A bool prints as "True" or "False" and fails the digit
-                                    // check. Only numeric input reaches Convert.ToBoolean.
-                                    if (DigitControl(value.ToString()))
-                                        SetValue(Convert.ToBoolean(value));
+                                    // A bool is stored as is. Numeric input is true when non-zero.
+                                    if (value is bool)
+                                        SetValue((bool)value);
+                                    else if (DigitControl(value.ToString()))
+                                        SetValue(Convert.ToDecimal(value) != 0);
                                     break;
                                 case System.Data.SqlDbType.Char:
                                     break;
@@ -180,11 +181,14 @@ namespace TORRIFEN.Data
 
         /// <summary>
         /// Accepts only digits, '.' and ','. Both separators count as digits, so "12.5" is checked
-        /// as "1205" and passes. A sign or exponent fails, so "-5" or "1e3" is ignored. The parse
-        /// that follows uses the current culture and can still throw on a string that passed.
+        /// as "1205" and passes. A leading minus is allowed. An exponent fails, so "1e3" is ignored.
+        /// The parse that follows uses the current culture and can still throw on a string that
+        /// passed.
         /// </summary>
         private bool DigitControl(string value)
         {
+            if (value.Length > 1 && value[0] == '-')
+                value = value.Substring(1);
             char[] digits = value.Replace('.', '0').Replace(',', '0').ToCharArray();
             for (int i = 0; i < digits.Length; i++)
             {

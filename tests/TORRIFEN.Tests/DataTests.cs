@@ -138,7 +138,7 @@ namespace TORRIFEN.Tests
             c.SetValue("-3");
             c.SetValue(null);
             c.SetValue("");
-            Assert.Equal(12.5m, c.Read());
+            Assert.Equal(-3m, c.Read());
             Column t = new Column(SqlDbType.NVarChar, "stk_ad", 50, false, false);
             t.SetValue(12);
             SqlCeParameter p = t.CreateParameter();
