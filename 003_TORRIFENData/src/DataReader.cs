@@ -37,14 +37,16 @@ namespace TORRIFEN.Data
         /// <summary>
         /// Closing the reader is the only step that returns the command's connection, so callers
         /// must close or dispose it rather than drop it. The order clears parameters, closes the
-        /// connection, disposes the command, then closes the inner reader.
+        /// connection unless the command runs in a transaction, disposes the command, then closes
+        /// the inner reader.
         /// </summary>
         public override void Close()
         {
             // Parameters are cleared before the command is disposed, so nothing from this query
             // carries over if the same parameter objects are reused.
             cmdInstance.Parameters.Clear();
-            cmdInstance.Connection.Close();
+            if (cmdInstance.Transaction == null)
+                cmdInstance.Connection.Close();
             cmdInstance.Dispose();
             rd.Close();
         }
