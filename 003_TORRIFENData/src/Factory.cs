@@ -76,6 +76,8 @@ namespace TORRIFEN.Data
                     return String.Empty;
                 case "System.Int32":
                     return 0;
+                case "System.Int64":
+                    return Convert.ToInt64(0);
                 case "System.Int16":
                     return Convert.ToInt16(0);
                 case "System.DateTime":
@@ -376,6 +378,7 @@ namespace TORRIFEN.Data
             SqlCeConnection cn = (SqlCeConnection)trn.Connection;
             using (SqlCeCommand comm = new SqlCeCommand(query, cn))
             {
+                comm.Transaction = trn;
                 comm.Parameters.AddRange(prm);
                 using (SqlCeDataAdapter da = new SqlCeDataAdapter(comm))
                 {
