@@ -216,17 +216,18 @@ namespace TORRIFEN
             if (where_fields.Count > 0)
             {
                 sb.Append(" WHERE (");
+                Queue<Operator> ops = new Queue<Operator>(_operator);
                 foreach (QueryItem w in where_fields)
                 {
                     // Conditions after the last queued operator get no And/Or and are padded with
                     // four spaces instead.
-                    if (_operator.Count > 0)
+                    if (ops.Count > 0)
                     {
                         w.Alias = string.Empty;
 
-                        // Dequeue removes the operator from the queue, so it is used by this
-                        // rendering only.
-                        switch (_operator.Dequeue())
+                        // Dequeue removes the operator from a copy of the queue, so every
+                        // rendering sees all operators.
+                        switch (ops.Dequeue())
                         {
                             case Operator.And:
                                 sb.Append("(" + w.ToString() + ") and ");
