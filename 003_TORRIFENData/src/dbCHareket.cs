@@ -75,6 +75,7 @@ namespace TORRIFEN.Data
             AddColumn(Seri);
             AddColumn(Cins);
             AddColumn(Tip);
+            AddColumn(Tarih);
             AddColumn(AraTutar);
             AddColumn(KdvTutar);
             AddColumn(IskontoTutar);
