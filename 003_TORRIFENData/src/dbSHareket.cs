@@ -100,6 +100,7 @@ namespace TORRIFEN.Data
             AddColumn(Iskonto4);
             AddColumn(Iskonto5);
             AddColumn(KdvOran);
+            AddColumn(KampanyaId);
             AddColumn(DovizAdi);
             AddColumn(DovizKur);
             AddColumn(DovizTutar);
