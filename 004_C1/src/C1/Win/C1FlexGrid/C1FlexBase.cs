@@ -512,8 +512,8 @@ namespace C1.Win.C1FlexGrid
                     if (grid != null)
                     {
                         // The caption is the text in column 0. It is empty when there are no fixed
-                        // rows, and a set is then ignored.
-                        if (grid._rows._fixed > 0)
+                        // columns, and a set is then ignored.
+                        if (grid._cols._fixed > 0)
                         {
                             return grid.GetDataDisplay(SafeIndex, 0);
                         }
@@ -528,7 +528,7 @@ namespace C1.Win.C1FlexGrid
                     GridModel grid = _coll._grid;
                     if (grid != null)
                     {
-                        if (grid._rows._fixed > 0)
+                        if (grid._cols._fixed > 0)
                         {
                             grid.SetData(SafeIndex, 0, value, false);
                         }
