@@ -267,10 +267,11 @@ namespace C1.Win.C1FlexGrid
 			// The list closes up after each removal, so the same index is removed count times.
 			for (int i=0; i<count; i++)
 			{
-				((RowCol)_items[index]).Detach();
-				// This path detaches each column, but does not touch row cell data or data
-				// indices, unlike RemoveAt.
-				_items.RemoveAt(index);
+				RowCol rc = (RowCol)_items[index];
+				// This path removes row cell data and updates data indices through RemoveAt,
+				// then detaches each column.
+				RemoveAt(index);
+				rc.Detach();
 			}
 			SetDirty();
 			NotifyViews(GridChangedTypeEnum.ColRemoved, index, -1);
