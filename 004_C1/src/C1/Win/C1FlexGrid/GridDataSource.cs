@@ -458,7 +458,7 @@ namespace C1.Win.C1FlexGrid
             _view.TopRow = GridRowIndex(firstVisibleRow);
             if (RecordIndex(_view.TopRow) != _currencyManager.Position)
             {
-                _currencyManager.Position = _view.TopRow;
+                _currencyManager.Position = RecordIndex(_view.TopRow);
             }
         }
         /// <summary>
