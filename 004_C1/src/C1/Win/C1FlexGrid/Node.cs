@@ -559,9 +559,9 @@ namespace C1.Win.C1FlexGrid
 					}
 					i = TargetNode._row.SafeIndex + 1; // insert position
 
-					// The insert position falls inside the moved block when the target is this
-					// node's own descendant, so that move is refused.
-					if (i >= span.X && i <= span.Y)
+					// The insert position falls inside or just past the moved block when the target
+					// is this node's own descendant, so that move is refused.
+					if (i >= span.X && i <= span.Y + 1)
 					{
 						return false;
 					}
