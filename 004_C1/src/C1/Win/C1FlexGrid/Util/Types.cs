@@ -146,7 +146,7 @@ namespace C1.Win.C1FlexGrid.Util
 					// The offsets strip the five characters of "Font(" and the closing ')'. Size
 					// is read with the invariant culture, to match ToString.
 					data = data.Substring(5, data.Length - 6);	// Remove Font(...)
-					String[] p = data.Split(new char[] { ',' });	// Name,Size,Style
+					String[] p = data.Split(new char[] { ',' }, 3);	// Name,Size,Style
 					return new Font(p[0], float.Parse(p[1], CultureInfo.InvariantCulture), 
 						(FontStyle)Enum.Parse(typeof(FontStyle), p[2], true));
 				}
