@@ -24,12 +24,12 @@ namespace TORRIFEN.Functions
                 int index = 0;
                 if (DataSource != null)
                 {
-                    // For a DataView this counts the underlying table's rows, not the rows visible
-                    // through the view's filter.
+                    // For a DataView this counts the rows visible through the view's filter, not
+                    // the underlying table's rows.
                     if (DataSource is DataTable)
                         return ((DataTable)DataSource).Rows.Count;
                     else if(DataSource is DataView)
-                        return ((DataView)DataSource).Table.Rows.Count;
+                        return ((DataView)DataSource).Count;
                 }
 
                 return index;
@@ -58,7 +58,7 @@ namespace TORRIFEN.Functions
         
         public string SelectedValue(int columnIndex)
         {
-            if (DataSource != null)
+            if (DataSource != null && CurrentRowIndex >= 0)
                 return this[CurrentRowIndex, columnIndex].ToString();
             else
                 return string.Empty;
@@ -136,11 +136,10 @@ namespace TORRIFEN.Functions
                 }
                 else if (DataSource is DataView)
                 {
-                    // This totals every row of the underlying table, including rows hidden by the
-                    // view's filter.
-                    for (int i = 0; i < ((DataView)DataSource).Table.Rows.Count; i++)
+                    // This totals only the rows visible through the view's filter.
+                    for (int i = 0; i < ((DataView)DataSource).Count; i++)
                     {
-                        top += Cevir.Parse<decimal>(((DataView)DataSource).Table.Rows[i][ColumnIndex], 0);
+                        top += Cevir.Parse<decimal>(((DataView)DataSource)[i][ColumnIndex], 0);
                     }
                 }
             }
