@@ -243,7 +243,7 @@ namespace TORRIFEN.Functions
             {
                 // An empty or null value queues nothing; it never clears values already waiting in
                 // the queue.
-                if (string.IsNullOrEmpty(value)) Filter.Remove(0, Filter.Length);
+                if (string.IsNullOrEmpty(value)) return;
                 else Filters.Enqueue(value);
             }
         }
