@@ -22,7 +22,7 @@ namespace TORRIFEN.Functions
             get
             {
                 return string.Format("SELECT     PW_" + _FirmaKod + "_BIRIM.birim_kod, PW_" + _FirmaKod + "_BIRIM.stok_id, PW_" + _FirmaKod + "_BIRIM.birim_adi, PW_" + _FirmaKod + "_BIRIM.katsayi " +
-                                    "FROM PW_" + _FirmaKod + "_BIRIM INNER JOIN PW_" + _FirmaKod + "_STOK ON PW_" + _FirmaKod + "_BIRIM.stok_id = PW_" + _FirmaKod + "_STOK.stok_id WHERE (PW_" + _FirmaKod + "_STOK.update_user >= CONVERT(DATETIME, '{0}', 102))", Filter);
+                                    "FROM PW_" + _FirmaKod + "_BIRIM INNER JOIN PW_" + _FirmaKod + "_STOK ON PW_" + _FirmaKod + "_BIRIM.stok_id = PW_" + _FirmaKod + "_STOK.stok_id WHERE (PW_" + _FirmaKod + "_STOK.update_date >= CONVERT(DATETIME, '{0}', 102))", Filter);
             }
         }
         public string CariAdresSql { get { return string.Format("SELECT PW_" + _FirmaKod + "_CARI.cari_id, PW_" + _FirmaKod + "_CADRES.adr_kod, PW_" + _FirmaKod + "_CADRES.adr_adres, PW_" + _FirmaKod + "_CADRES.adr_tel1, " +
@@ -54,9 +54,9 @@ namespace TORRIFEN.Functions
         {
             get
             {
-                return string.Format("SELECT stok_id, CAST(dbo.PW_" + _FirmaKod + "_" + _DonemKod + "_Stok_Eldeki_Miktar2(stok_id, dbo.PW_" + _FirmaKod + "_Depo_Id('{0}'), '1900-01-01', '2012-01-01') AS decimal(16, 2)) AS miktar, " +
+                return string.Format("SELECT stok_id, CAST(dbo.PW_" + _FirmaKod + "_" + _DonemKod + "_Stok_Eldeki_Miktar2(stok_id, dbo.PW_" + _FirmaKod + "_Depo_Id('{0}'), '1900-01-01', '2900-01-01') AS decimal(16, 2)) AS miktar, " +
                                     "CAST(dbo.PW_" + _FirmaKod + "_" + _DonemKod + "_Stok_Eldeki_Miktar2(stok_id, -1, '1900-01-01', '2900-01-01') AS decimal(16, 2)) AS toplam " +
-                                    "FROM PW_" + _FirmaKod + "_STOK WHERE (update_date = CONVERT(DATETIME, '{1}', 102)) AND (stok_id IN (SELECT stok_id FROM PW_" + _FirmaKod + "_BARKOD))", Filter, Filter);
+                                    "FROM PW_" + _FirmaKod + "_STOK WHERE (update_date >= CONVERT(DATETIME, '{1}', 102)) AND (stok_id IN (SELECT stok_id FROM PW_" + _FirmaKod + "_BARKOD))", Filter, Filter);
             }
         }
         public string StokMiktarSql { get { return "SELECT PW_" + _FirmaKod + "_STOK.stok_id, PW_" + _FirmaKod + "_DEPO.depo_id,CAST(dbo.PW_" + _FirmaKod + "_" + _DonemKod + "_Stok_Eldeki_Miktar2(PW_" + _FirmaKod + "_STOK.stok_id,PW_" + _FirmaKod + "_DEPO.depo_id,'1900-01-01','2900-01-01') AS DECIMAL (16,2)) AS miktar " +
