@@ -5,7 +5,7 @@ Imports TORRIFEN.Functions
 Imports Xunit
 
 ''' <summary>
-''' A salesman's work at a customer (issue 6): route list and statement, orders, returns and
+''' A salesman's work at a customer: route list and statement, orders, returns and
 ''' collections, through the forms' own code on a TORRIFEN.sdf made by the program's start, holding
 ''' the rows Veri Alma brings from the sync stand-in's demo data (van depot 2, salesman P01).
 ''' </summary>
