@@ -65,9 +65,9 @@ namespace Speedy
                 {
                     // Display texts are compared, so the result follows the columns' display
                     // format rather than the raw date values.
-                    string category = View.GetRowCellDisplayText(e.RowHandle, View.Columns["Belge Tarihi"]);
-                    string departure = View.GetRowCellDisplayText(e.RowHandle, View.Columns["Aktarım Tarihi"]);
-                    if (category != departure)
+                    string belgeTarihi = View.GetRowCellDisplayText(e.RowHandle, View.Columns["Belge Tarihi"]);
+                    string aktarimTarihi = View.GetRowCellDisplayText(e.RowHandle, View.Columns["Aktarım Tarihi"]);
+                    if (belgeTarihi != aktarimTarihi)
                     {
                         e.Appearance.BackColor = System.Drawing.Color.Red;
                         e.Appearance.BackColor2 = System.Drawing.Color.White;
