@@ -768,21 +768,21 @@ namespace Speedy
             // in CariHarKaydet never throw KeyNotFoundException, even for a document with no lines
             // or a single rate.
             for (int k = 0; k < 10; k++) kdvLister.Add(k, 0);
-            int[] seviyeler;
+            int[] stokHarEvrak;
             // When MikroSevkiyat is "true", stock lines are written with the dispatch-note
             // document types and the current account movement below is skipped. In that mode the
             // invoice produces only stock lines. Both checks read the same setting, so they must
             // stay in agreement.
             if (Config.GetConfig.GetValue(CParams.MikroSevkiyat).ToLower()== "true")
             {
-                seviyeler = instance.SatisIrsaliyesi_StokHar_EvrakTipi;
+                stokHarEvrak = instance.SatisIrsaliyesi_StokHar_EvrakTipi;
             }
             else
             {
-                seviyeler = instance.SatisFaturasi_StokHar_EvrakTipi;
+                stokHarEvrak = instance.SatisFaturasi_StokHar_EvrakTipi;
             }
             
-            int[] adimlar = instance.SatisFaturasi_CariHar_EvrakTipi;
+            int[] cariHarEvrak = instance.SatisFaturasi_CariHar_EvrakTipi;
             Dictionary<string, decimal> tevkifat = new Dictionary<string, decimal>();
             for (int i = 0; i < dt.Rows.Count; i++)
             {
@@ -845,9 +845,9 @@ namespace Speedy
                 if (kdvLister.ContainsKey(kdvSirasi(kdv))) kdvLister[kdvSirasi(kdv)] += ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100;
                 else kdvLister.Add(kdvSirasi(kdv), ((toplam - indirim1Tutar - indirim2Tutar - indirim3Tutar - indirim4Tutar - indirim5Tutar) * kdv) / 100);
 
-                // seviyeler must hold at least four entries; the first four are passed as the
+                // stokHarEvrak must hold at least four entries; the first four are passed as the
                 // stock movement type codes for each line.
-                instance.SharEkle(seviyeler[0], seviyeler[1], seviyeler[2], seviyeler[3],
+                instance.SharEkle(stokHarEvrak[0], stokHarEvrak[1], stokHarEvrak[2], stokHarEvrak[3],
                     belge_tarihi, evrak_seri, evrak_sira,
                     line, line_stock_no, cari_kod, amount, depoKod, depoKod, vade_gun, plasiyer, srmKod, "", toplam,
                     indirim1Tutar, indirim2Tutar, indirim3Tutar, indirim4Tutar, indirim5Tutar,
@@ -855,14 +855,14 @@ namespace Speedy
                     currency_rate);
             }
             // Only this path posts the invoice header to the current account. It is skipped when
-            // MikroSevkiyat is "true", matching the choice of seviyeler above. GetValue must not
+            // MikroSevkiyat is "true", matching the choice of stokHarEvrak above. GetValue must not
             // return null here, or ToLower throws.
             if (Config.GetConfig.GetValue(CParams.MikroSevkiyat).ToLower()!="true")
             {
                 // The totals sent are the header's SUBTOTAL and GENERAL_TOTAL as read from
                 // INVOICE_HEADER, not sums recomputed from the lines. The discount and VAT totals,
                 // by contrast, are built from the lines above.
-                instance.CariHarKaydet(adimlar[0], adimlar[1], Convert.ToBoolean(adimlar[2]), adimlar[3],
+                instance.CariHarKaydet(cariHarEvrak[0], cariHarEvrak[1], Convert.ToBoolean(cariHarEvrak[2]), cariHarEvrak[3],
                 evrak_seri, evrak_sira,
                 belge_tarihi, belgeNo, cari_kod,
                 ara_toplam, genel_toplam,
@@ -1035,17 +1035,17 @@ namespace Speedy
             #endregion
             Dictionary<int, decimal> kdvLister = new Dictionary<int, decimal>();
             for (int k = 0; k < 10; k++) kdvLister.Add(k, 0);
-            int[] seviyeler;
+            int[] stokHarEvrak;
             
             if (Config.GetConfig.GetValue(CParams.MikroSevkiyat).ToLower() == "true")
             {
-                seviyeler = instance.SatisIrsaliyesi_StokHar_EvrakTipi;
+                stokHarEvrak = instance.SatisIrsaliyesi_StokHar_EvrakTipi;
             }
             else
             {
-                seviyeler = instance.AlisFaturasi_StokHar_EvrakTipi;
+                stokHarEvrak = instance.AlisFaturasi_StokHar_EvrakTipi;
             }
-            int[] adimlar = instance.AlisFaturasi_CariHar_EvrakTipi;
+            int[] cariHarEvrak = instance.AlisFaturasi_CariHar_EvrakTipi;
             Dictionary<string, decimal> tevkifat = new Dictionary<string, decimal>();
             for (int i = 0; i < dt.Rows.Count; i++)
             {
@@ -1093,8 +1093,8 @@ namespace Speedy
                 topIndirim5 += indirim5Tutar;
 
                 // The first two type codes are fixed to 0 and 6 here instead of being read from
-                // seviyeler. Only entries 2 and 3 of the chosen array are used.
-                instance.SharEkle(0, 6, seviyeler[2], seviyeler[3],
+                // stokHarEvrak. Only entries 2 and 3 of the chosen array are used.
+                instance.SharEkle(0, 6, stokHarEvrak[2], stokHarEvrak[3],
                     belge_tarihi, evrak_seri, evrak_sira,
                     line, line_stock_no, cari_kod, amount, depoKod, depoKod, vade_gun, plasiyer, srmKod, "", toplam,
                     indirim1Tutar, indirim2Tutar, indirim3Tutar, indirim4Tutar, indirim5Tutar,
@@ -1105,8 +1105,8 @@ namespace Speedy
             if (Config.GetConfig.GetValue(CParams.MikroSevkiyat).ToLower() !="true")
             {
                 // As in the stock lines above, the first two codes are fixed to 0 and 6, and only
-                // entries 2 and 3 of adimlar are used.
-                instance.CariHarKaydet(0, 6, Convert.ToBoolean(adimlar[2]), adimlar[3],
+                // entries 2 and 3 of cariHarEvrak are used.
+                instance.CariHarKaydet(0, 6, Convert.ToBoolean(cariHarEvrak[2]), cariHarEvrak[3],
                 evrak_seri, evrak_sira,
                 belge_tarihi, belgeNo, cari_kod,
                 ara_toplam, genel_toplam,
