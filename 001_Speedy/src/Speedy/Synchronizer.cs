@@ -1174,8 +1174,6 @@ namespace Speedy
             string seri = string.Empty;
             Dictionary<int, decimal> kdvLister = new Dictionary<int, decimal>();
             for (int k = 0; k < 10; k++) kdvLister.Add(k, 0);
-            int[] seviyeler = instance.SatisFaturasi_StokHar_EvrakTipi;
-            int[] adimlar = instance.SatisFaturasi_CariHar_EvrakTipi;
             for (int i = 0; i < dt.Rows.Count; i++)
             {
                 line = Convert.ToInt32(dt.Rows[i]["LINE_NUMBER"]);
@@ -1282,8 +1280,6 @@ namespace Speedy
             string seri = string.Empty;
             Dictionary<int, decimal> kdvLister = new Dictionary<int, decimal>();
             for (int k = 0; k < 10; k++) kdvLister.Add(k, 0);
-            int[] seviyeler = instance.SatisFaturasi_StokHar_EvrakTipi;
-            int[] adimlar = instance.SatisFaturasi_CariHar_EvrakTipi;
             for (int i = 0; i < dt.Rows.Count; i++)
             {
                 line = Convert.ToInt32(dt.Rows[i]["LINE_NUMBER"]);
@@ -1573,7 +1569,7 @@ namespace Speedy
             {
 
                 // Line numbers are the row index starting from 0, not LINE_NUMBER from the table.
-                int line_no = Convert.ToInt32(i);
+                int line_no = i;
                 int stkHrkt_kod = 0;//Iskonto_Turu=0 ise iskonto yok anlamına gelir
                 string line_stock_no = dt.Rows[i]["PRODUCT_CODE"].ToString();
                 decimal amount = Convert.ToDecimal(dt.Rows[i]["AMOUNT"]);
