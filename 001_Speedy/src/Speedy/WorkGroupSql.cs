@@ -180,9 +180,7 @@ namespace Speedy
 
             // The amount is written with the invariant culture, and Run reads it back the same
             // way, so the result does not depend on the machine's locale.
-            string a = tutar.ToString(CultureInfo.InvariantCulture).Replace(",", ".");
-
-            return a;
+            return tutar.ToString(CultureInfo.InvariantCulture).Replace(",", ".");
         }
         public string YazarKasaSatislari()
         {
