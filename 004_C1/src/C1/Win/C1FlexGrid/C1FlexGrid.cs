@@ -524,12 +524,12 @@ namespace C1.Win.C1FlexGrid
 				{
 					// The previous column is merged vertically only, so the cascade runs leftwards
 					// one column at a time without also merging horizontally.
-					var rgNotUsed = new CellRange(_grid, row, col - 1);
-					rgNotUsed = GetDefaultMergedRange(rgNotUsed, clip, true, false);
-					if (rg.r1 < rgNotUsed.r1)
-						rg.r1 = rgNotUsed.r1;
-					if (rg.r2 > rgNotUsed.r2)
-						rg.r2 = rgNotUsed.r2;
+					var rgPrevCol = new CellRange(_grid, row, col - 1);
+					rgPrevCol = GetDefaultMergedRange(rgPrevCol, clip, true, false);
+					if (rg.r1 < rgPrevCol.r1)
+						rg.r1 = rgPrevCol.r1;
+					if (rg.r2 > rgPrevCol.r2)
+						rg.r2 = rgPrevCol.r2;
 				}
 			}
 
@@ -566,11 +566,11 @@ namespace C1.Win.C1FlexGrid
 					// Rows are restricted against the full merged range of the row above, not just
 					// its horizontal run, so the restriction cascades upward through every earlier
 					// row.
-					var rgNotUsed = GetMergedRange(row - 1, col, clip);
-					if (rg.c1 < rgNotUsed.c1)
-						rg.c1 = rgNotUsed.c1;
-					if (rg.c2 > rgNotUsed.c2)
-						rg.c2 = rgNotUsed.c2;
+					var rgPrevRow = GetMergedRange(row - 1, col, clip);
+					if (rg.c1 < rgPrevRow.c1)
+						rg.c1 = rgPrevRow.c1;
+					if (rg.c2 > rgPrevRow.c2)
+						rg.c2 = rgPrevRow.c2;
 				}
 			}
 			return rg;

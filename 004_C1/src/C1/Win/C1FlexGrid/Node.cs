@@ -748,14 +748,14 @@ namespace C1.Win.C1FlexGrid
 							{
 								for (int r = span.X; r <= span.Y; r++)
 								{
-									Row rrr = rows[r];
-									rrr.SetFlags(RowColFlags.Hidden, value);
+									Row subRow = rows[r];
+									subRow.SetFlags(RowColFlags.Hidden, value);
 									// When expanding, a nested node that is still collapsed keeps
 									// its own sub-rows hidden: the loop jumps past its span
 									// instead of unhiding it.
-									if (!value && rrr.IsNode && (rrr._flags & RowColFlags.Collapsed) != 0)
+									if (!value && subRow.IsNode && (subRow._flags & RowColFlags.Collapsed) != 0)
 									{
-										System.Drawing.Point span2 = rrr.Node.GetRowSpan();
+										System.Drawing.Point span2 = subRow.Node.GetRowSpan();
 										if (span2.Y >= 0)
 										{
 											r = span2.Y;
@@ -769,11 +769,11 @@ namespace C1.Win.C1FlexGrid
 								// runs upward and jumps to the start of a collapsed nested span.
 								for (int r = span.Y; r >= span.X; r--)
 								{
-									Row rrr = rows[r];
-									rrr.SetFlags(RowColFlags.Hidden, value);
-									if (!value && rrr.IsNode && (rrr._flags & RowColFlags.Collapsed) != 0)
+									Row subRow = rows[r];
+									subRow.SetFlags(RowColFlags.Hidden, value);
+									if (!value && subRow.IsNode && (subRow._flags & RowColFlags.Collapsed) != 0)
 									{
-										System.Drawing.Point span2 = rrr.Node.GetRowSpan();
+										System.Drawing.Point span2 = subRow.Node.GetRowSpan();
 										if (span2.X >= 0)
 										{
 											r = span2.X;
