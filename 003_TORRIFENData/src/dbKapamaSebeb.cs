@@ -36,7 +36,7 @@ namespace TORRIFEN.Data
         {
             TableName = "WT_KAPAMASEBEP";
 
-            Kod = new Column(System.Data.SqlDbType.Int, "kapama_kod", (Int16)4, false, true);
+            Kod = new Column(System.Data.SqlDbType.Int, "kapama_kod", 4, false, true);
             // Size 25 limits the name parameter built by CreateParameter.
             Adi = new Column(System.Data.SqlDbType.NVarChar, "kapama_ad", 25, false);
                      

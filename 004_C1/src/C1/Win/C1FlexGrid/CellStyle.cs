@@ -350,7 +350,7 @@ namespace C1.Win.C1FlexGrid
             }
             set
             {
-                _style.SetAttributeIfNeeded("Spacing", (int)value);
+                _style.SetAttributeIfNeeded("Spacing", value);
             }
         }
         public Util.Margins Margins
@@ -436,7 +436,7 @@ namespace C1.Win.C1FlexGrid
             }
             set
             {
-                _style.SetAttributeIfNeeded("Trimming", (StringTrimming)value);
+                _style.SetAttributeIfNeeded("Trimming", value);
             }
         }
         [DefaultValue(false)]
@@ -448,7 +448,7 @@ namespace C1.Win.C1FlexGrid
             }
             set
             {
-                _style.SetAttributeIfNeeded("Wrap", (bool)value);
+                _style.SetAttributeIfNeeded("Wrap", value);
             }
         }
         internal Style _style;

@@ -180,7 +180,7 @@ namespace C1.Win.C1FlexGrid
 			// styles: alignment
 			styleBase.SetAttribute("AlignVert", AlignVertEnum.Center);	// string vertical alignment
 			// create border object to hold border attributes
-			styleBase.SetAttribute("Border", new Border((Brush)SystemBrushes.Control, 0, 1, 0, 1));
+			styleBase.SetAttribute("Border", new Border(SystemBrushes.Control, 0, 1, 0, 1));
 			// styles: built-in
 			Style styleNormal = _styleCtx.AddStyle("Normal");
 			// Insertion order must match CellStyleEnum. Normal is 0, GrandTotal is 8 and Subtotal0

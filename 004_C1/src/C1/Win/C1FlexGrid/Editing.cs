@@ -196,7 +196,7 @@ namespace C1.Win.C1FlexGrid
 			if (_view.HasCursor())
 			{
 				// Escape only clears the search buffer and is consumed here.
-				if (e.KeyChar == (char)27)
+				if (e.KeyChar == (char)Keys.Escape)
 				{
 					ResetSearch();
 					return true;
