@@ -105,9 +105,7 @@ namespace TORRIFEN.Data
             SqlCeConnection cn = new SqlCeConnection(CnnStr);
             cn.Open();
 
-            SqlCeTransaction trn = cn.BeginTransaction();
-
-            return trn;
+            return cn.BeginTransaction();
         }
 
         public int ExecQuery(string query)
