@@ -503,7 +503,7 @@ namespace C1.Win.C1FlexGrid
 				ResetMouse();
 				return true;
 			}
-				// MouseUp on a row/col header selects the whole row/column (#3125)
+				// MouseUp on a row/col header selects the whole row/column
 			else if (_state == GridMouseHandler.MouseStateEnum.PreDraggingCol ||
 					_state == GridMouseHandler.MouseStateEnum.PreDraggingRow)
 			{
@@ -522,7 +522,7 @@ namespace C1.Win.C1FlexGrid
 			// check if this cell has an editor
 			int r = _htDown.Row, c = _htDown.Column;
 
-			// VSWhidbey 166312, check for bad row and column, otherwise StartEditor throws exception.
+			// Check for a bad row or column, otherwise StartEditor throws an exception.
 			if (_view._grid.IsBadRowCol(r, c))
 				return false;
 
@@ -530,7 +530,7 @@ namespace C1.Win.C1FlexGrid
 			bool checkbox = _view.EditHandler.GetEditorType(r, c) == EditorTypeEnum.Checkbox;
 			bool fixedCell = _view._grid.IsCellFixed(r, c);
 
-			// when the cell is fixed, you still can click on checkbox. (043020)
+			// when the cell is fixed, you still can click on checkbox.
 			if (!checkbox && fixedCell)
 				return false;
 
@@ -952,7 +952,6 @@ namespace C1.Win.C1FlexGrid
 		}
 
 		// cancel resizing/dragging operations on dblClick.
-		// VSWhidbey 131761.
 		internal void CancelDragResize()
 		{
 			switch (_state)
@@ -1297,7 +1296,7 @@ namespace C1.Win.C1FlexGrid
 				rcDrag = _view.GetCellRectDisplay(_htDown.Row, 0, true);
 				rcDrag.Width = _view.Cols[_view.Cols.Fixed-1].Right;
 
-				// bug 6903: need to stay within window
+				// keep the indicator within the window
 				rcDrag.Intersect(_view.ClientRectangle);
 
 				// draw source rectangle
