@@ -231,10 +231,10 @@ Public Class DbSiparis
             Dim sid As Integer = 0
             Dim sStkid As Integer = 0
             sid = Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT stk_id FROM WT_STOK WHERE (stk_kod ='{0}')", Replace(stokKod, "'", "''")))
-            Using oObx As DataReader = Factory.Nesne.ReadData(String.Format("SELECT sip_stk_id, sip_stk_miktar FROM WT_SIPARIS WHERE (sip_sk_id = - 1) AND (sip_isk5 = {0})", sipId))
-                While oObx.Read()
-                    sStkid = Cevir.Parse(Of Integer)(oObx(0))
-                    miktar = Cevir.Parse(Of Decimal)(oObx(1))
+            Using rd As DataReader = Factory.Nesne.ReadData(String.Format("SELECT sip_stk_id, sip_stk_miktar FROM WT_SIPARIS WHERE (sip_sk_id = - 1) AND (sip_isk5 = {0})", sipId))
+                While rd.Read()
+                    sStkid = Cevir.Parse(Of Integer)(rd(0))
+                    miktar = Cevir.Parse(Of Decimal)(rd(1))
                 End While
             End Using
             If sStkid <> 0 Then

@@ -511,10 +511,10 @@ Public Class FrmFatura
                             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
 
-                            Dim stmpprms As DbSKampanya = New DbSKampanya()
+                            Dim kampanyaDb As DbSKampanya = New DbSKampanya()
                             'Stok kisminda Kampanyalı Ürünleri kontrol et ve stokta varsa miktarı bir değere kaydetme işlemleri.
                             'Kampanya list table
-                            Dim tmp As Object() = stmpprms.KarmaKapmanyaVarmi(txt_barkod.Text, CDec(txt_miktar.Text))
+                            Dim tmp As Object() = kampanyaDb.KarmaKapmanyaVarmi(txt_barkod.Text, CDec(txt_miktar.Text))
                             ' KarmaKapmanyaVarmi returns a whole row and -1 in its first element
                             ' means no mixed campaign. The array is added by position, so it must
                             ' match the columns set up in FrmFatura_Load. The row is collected

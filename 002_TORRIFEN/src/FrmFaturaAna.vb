@@ -409,7 +409,7 @@ Public Class FrmFaturaAna
                 Next
                 Dim indirim_sonuç As Decimal
                 Dim eskiIskontoToplam As Decimal = iskontoToplam
-                Dim gergekarakter As Decimal = genelToplam
+                Dim eskiGenelToplam As Decimal = genelToplam
                 genelToplam -= iskontoToplam
                 ' genelToplam is net here, so the warning appears when the discount is at least
                 ' half the gross. For example, gross 100 and discount 60 give a net of 40. Only a
@@ -420,7 +420,7 @@ Public Class FrmFaturaAna
                     iskontoToplam = Format(iskontoToplam, _maximumDigitFormat)
                     MsgBox("İskonto fatura tutarından büyük olduğu için uygulanamıyor.")
                 End If
-                genelToplam = gergekarakter
+                genelToplam = eskiGenelToplam
                 genelToplam = Format(genelToplam, _maximumDigitFormat)
                 kdvToplam = Format(kdvToplam, _maximumDigitFormat)
                 iskontoToplam = Format(iskontoToplam, _maximumDigitFormat)

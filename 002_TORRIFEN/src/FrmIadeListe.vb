@@ -126,10 +126,10 @@ Public Class FrmIadeListe
                 Cursor.Current = Cursors.WaitCursor
                 Dim dbiade As New DbIade()
                 dbiade.hareketSil(CStr(Val(Me.C1FlexGrid1.Item(Me.C1FlexGrid1.Row, 1))))
-                Dim _chkr As New DbCHareket()
+                Dim cHareket As New DbCHareket()
                 ' The balance is recalculated after the record is removed. The grid and total are
                 ' then reloaded so they match the database.
-                _cariYeni = _chkr.cariBakiyeGuncelle(_cariKod)
+                _cariYeni = cHareket.cariBakiyeGuncelle(_cariKod)
                 Dim datastr As DataTable = dbiade.hareketListe(_cariKod)
                 C1FlexGrid1.DataSource = datastr
                 C1FlexGrid1.Cols(0).Visible = False
@@ -189,13 +189,13 @@ Public Class FrmIadeListe
         If tsrm.SelectedIndex > -1 And C1FlexGrid1.Row > 0 Then
             Dim filename As String = filepath & tsrm.Text & ".HED"
             If File.Exists(filename) Then
-                Dim _prnnsm As New DosPrint()
-                _prnnsm.PlasiyerKodu = _saticiKod
-                _prnnsm.PlasiyerKodu = _saticiAd
-                _prnnsm.DepoKodu = _depoKod
-                _prnnsm.DepoAdi = _depoAd
-                _prnnsm.CariAdresi = _cariAdres
-                _prnnsm.Yazdir(filename, CType(C1FlexGrid1.Item(C1FlexGrid1.Row, 1), Integer), _cariKod, _cariAdresNo, DosPrint.YazdirmaTipleri.iade)
+                Dim dos As New DosPrint()
+                dos.PlasiyerKodu = _saticiKod
+                dos.PlasiyerKodu = _saticiAd
+                dos.DepoKodu = _depoKod
+                dos.DepoAdi = _depoAd
+                dos.CariAdresi = _cariAdres
+                dos.Yazdir(filename, CType(C1FlexGrid1.Item(C1FlexGrid1.Row, 1), Integer), _cariKod, _cariAdresNo, DosPrint.YazdirmaTipleri.iade)
             End If
         Else
             MsgBox("Dizayn Dosyası Seçiniz !")

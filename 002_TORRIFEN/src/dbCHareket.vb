@@ -92,32 +92,32 @@ Public Class DbCHareket
 
             id = Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  cr_id FROM  WT_CARI WHERE (cr_kod = '{0}')", Replace(ckod, "'", "''")))
 
-            Dim parametreExarai As New ParameterCollection
-            parametreExarai.AddItem(Prm.Get("@aratutar", araTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@kdv", kdvTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@isk", iskTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@tutar", tutar, SqlDbType.Money))
+            Dim prms As New ParameterCollection
+            prms.AddItem(Prm.Get("@aratutar", araTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@kdv", kdvTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@isk", iskTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@tutar", tutar, SqlDbType.Money))
 
-            parametreExarai.AddItem(Prm.Get("@evrak_seri", evrakSeri, SqlDbType.NVarChar))
+            prms.AddItem(Prm.Get("@evrak_seri", evrakSeri, SqlDbType.NVarChar))
 
             ' If the configured number is not numeric, Integer.Parse throws. The error is logged
             ' below and no row is inserted.
-            parametreExarai.AddItem(Prm.Get("@evrak_sira", Integer.Parse(evrakSira), SqlDbType.Int))
+            prms.AddItem(Prm.Get("@evrak_sira", Integer.Parse(evrakSira), SqlDbType.Int))
 
-            parametreExarai.AddItem(Prm.Get("@tarih", stTarih, SqlDbType.DateTime))
+            prms.AddItem(Prm.Get("@tarih", stTarih, SqlDbType.DateTime))
 
-            parametreExarai.AddItem(Prm.Get("@belgeno", belgeno, SqlDbType.NVarChar))
+            prms.AddItem(Prm.Get("@belgeno", belgeno, SqlDbType.NVarChar))
 
 
             ' This is cut to the 25-character parameter size. The 14-character prefix leaves 11
             ' characters for the address number, colon and address.
-            parametreExarai.AddItem(Prm.Get("@aciklama", SqlDbType.NVarChar, 25, Mid("Sevk Adresi : " & MdlMain._cariAdresNo & ":" & MdlMain._cariAdres, 1, 25)))
+            prms.AddItem(Prm.Get("@aciklama", SqlDbType.NVarChar, 25, Mid("Sevk Adresi : " & MdlMain._cariAdresNo & ":" & MdlMain._cariAdres, 1, 25)))
 
 
             ' Sequence, series, kind, type and campaign are written into the SQL text, while
             ' amounts, date and texts go in as parameters.
             Dim sSql As String = String.Format("INSERT INTO WT_CHAREKET (char_cr_id, char_sira,char_seri, char_cins, char_tip, char_tarih, char_ara_tutar, char_kdv_tutar, char_iskonto_tutar, char_meblag, char_ck_id,char_evr_seri,char_evr_sira,char_aciklama,char_belgeno) VALUES  ({0},{1},'{2}',{3},{4},@tarih,@aratutar,@kdv,@isk,@tutar,{5},@evrak_seri,@evrak_sira,@aciklama,@belgeno)", id, sira, Replace(seri, "'", "''"), cins, tip, kampanyaId)
-            Factory.Nesne.ExecQuery(sSql, parametreExarai.ToArray)
+            Factory.Nesne.ExecQuery(sSql, prms.ToArray)
 
         Catch ex As Exception
             ' Callers are not told of a failure; it is only logged.
@@ -131,17 +131,17 @@ Public Class DbCHareket
 
             id = Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  cr_id FROM  WT_CARI WHERE (cr_kod = '{0}')", Replace(ckod, "'", "''")))
 
-            Dim parametreExarai As New ParameterCollection
-            parametreExarai.AddItem(Prm.Get("@aratutar", araTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@kdv", kdvTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@isk", iskTutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@tutar", tutar, SqlDbType.Money))
-            parametreExarai.AddItem(Prm.Get("@tevkifat", tevkifat, SqlDbType.Money))
+            Dim prms As New ParameterCollection
+            prms.AddItem(Prm.Get("@aratutar", araTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@kdv", kdvTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@isk", iskTutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@tutar", tutar, SqlDbType.Money))
+            prms.AddItem(Prm.Get("@tevkifat", tevkifat, SqlDbType.Money))
 
             ' The row is found by its old sequence eskisira, so it can be renumbered to sira.
             ' Setting char_send_state to 0 puts it back among the unsent rows counted by
             ' cariBakiyeGuncelle.
-            Data.Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CHAREKET SET  char_cr_id = '{0}',char_seri = '{1}',char_sira={2}, char_cins = {3}, char_tip = {4} , char_ara_tutar = @aratutar, char_kdv_tutar = @kdv , char_iskonto_tutar = @isk, char_meblag = @tutar, char_ck_id ={5},char_send_state=0,char_tevkifat=@tevkifat  WHERE (char_sira = {6})", id, Replace(seri, "'", "''"), sira, cins, tip, kampanya, eskisira), parametreExarai.ToArray)
+            Data.Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CHAREKET SET  char_cr_id = '{0}',char_seri = '{1}',char_sira={2}, char_cins = {3}, char_tip = {4} , char_ara_tutar = @aratutar, char_kdv_tutar = @kdv , char_iskonto_tutar = @isk, char_meblag = @tutar, char_ck_id ={5},char_send_state=0,char_tevkifat=@tevkifat  WHERE (char_sira = {6})", id, Replace(seri, "'", "''"), sira, cins, tip, kampanya, eskisira), prms.ToArray)
 
         Catch ex As Exception
             Logging.GetLog.ErrorLog(ex)
