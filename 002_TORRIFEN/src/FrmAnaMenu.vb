@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Data.SqlServerCe
 Imports TORRIFEN.Functions
 ''' <summary>
-''' Main menu. Load wires the connection strings, builds WT.sdf if it is missing, reads barcode
+''' Main menu. Load wires the connection strings, builds TORRIFEN.sdf if it is missing, reads barcode
 ''' sections from ayarlar.ini, and starts the send timer when SRV_SYNC is "True". Leaving the form
 ''' needs the exit password.
 ''' </summary>
@@ -61,7 +61,7 @@ Public Class FrmAnaMenu
 
     Private Sub FrmAnaMenu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' WT.sdf and ayarlar.ini are looked up next to the executing assembly, not in the working
+        ' TORRIFEN.sdf and ayarlar.ini are looked up next to the executing assembly, not in the working
         ' directory.
         Dim appPath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         _dbAd = String.Format("{0}\TORRIFEN.sdf", appPath)
@@ -75,7 +75,7 @@ Public Class FrmAnaMenu
 
         ' Synchronizer and Factory already point at this path, so they use the file created here.
         ' An existing file is never rebuilt, so schema changes in database_olustur reach only
-        ' devices that have no WT.sdf yet.
+        ' devices that have no TORRIFEN.sdf yet.
         If Not File.Exists(String.Format("{0}\TORRIFEN.sdf", appPath)) Then
             database_olustur(String.Format("{0}\TORRIFEN.sdf", appPath))
         Else
@@ -153,7 +153,7 @@ Public Class FrmAnaMenu
 #Region "Database"
 
     ''' <summary>
-    ''' Builds a fresh WT.sdf with the full schema. An existing file is deleted first, because
+    ''' Builds a fresh TORRIFEN.sdf with the full schema. An existing file is deleted first, because
     ''' SqlCeEngine.CreateDatabase fails when the file is already there.
     ''' </summary>
     Private Sub database_olustur(ByVal dbname As String)
