@@ -14,7 +14,7 @@ Imports TORRIFEN.Functions
 Public Class DosPrint
 
     ''' <summary>
-    ''' The order list passes 0.
+    ''' The order list passes Siparis.
     ''' </summary>
     Public Enum YazdirmaTipleri
         Siparis = 0

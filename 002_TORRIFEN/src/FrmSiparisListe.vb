@@ -229,7 +229,7 @@ Public Class FrmSiparisListe
                 dp.CariAdresi = _cariAdres
                 dp.EvrakSeri = C1FlexGrid1.Item(C1FlexGrid1.Row, 9)
                 dp.EvrakSira = C1FlexGrid1.Item(C1FlexGrid1.Row, 10)
-                dp.Yazdir(tsrF, C1FlexGrid1.Item(C1FlexGrid1.Row, 1), _cariKod, _cariAdresNo, CType(0, DosPrint.YazdirmaTipleri))
+                dp.Yazdir(tsrF, C1FlexGrid1.Item(C1FlexGrid1.Row, 1), _cariKod, _cariAdresNo, DosPrint.YazdirmaTipleri.Siparis)
 
             End If
         Else

@@ -43,13 +43,13 @@ Public Class frmMikroSend
 
         ' Islem 0 runs the full synchronization and 1 uploads documents; any other value does
         ' nothing, and the form then closes.
-        If Me.Islem = 0 Then
+        If Me.Islem = Tip.VeriAl Then
 
             For Each s As String In Synchronizer.Get.StartSenkron
                 MesajYaz(s)
             Next
 
-        ElseIf Me.Islem = 1 Then
+        ElseIf Me.Islem = Tip.VeriBosalt Then
             For Each s As String In Synchronizer.Get.EvrakGonder
                 MesajYaz(s)
             Next
