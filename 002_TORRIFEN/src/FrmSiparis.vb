@@ -551,9 +551,9 @@ Public Class FrmSiparis
         KampanyaIsk = iskPara
         ' tutar and iskPara are rounded through _maximumDigitFormat before they are compared, so
         ' the check and the percentage use the rounded values.
-        tutar = Format(CDec(tutar), _maximumDigitFormat)
+        tutar = Format(tutar, _maximumDigitFormat)
 
-        iskPara = Format(CDec(iskPara), _maximumDigitFormat)
+        iskPara = Format(iskPara, _maximumDigitFormat)
 
         ' A campaign discount equal to or above the line amount is dropped to 0 with a warning.
         ' The percentage discounts below still apply.
@@ -565,7 +565,7 @@ Public Class FrmSiparis
         ' 10. A zero amount leaves it at 0 and skips the division.
         If tutar <> 0 Then
             iskYuzde = (iskPara / tutar) * 100
-            iskYuzde = Format(CDec(iskYuzde), _maximumDigitFormat)
+            iskYuzde = Format(iskYuzde, _maximumDigitFormat)
         End If
         ' Discounts cascade: each of isk1..isk3 applies to what is left after the discount so far.
         ' Example: fiyat 10, miktar 5 gives 50; a campaign discount of 5 plus isk1 10 gives 5 +
@@ -586,7 +586,7 @@ Public Class FrmSiparis
         ' VAT is charged on the amount after all discounts. Example: tutar 50, iskPara 11.525, kdv
         ' 18 gives 38.475*18/100 = 6.9255 before rounding.
         tutarKdv = ((tutar - iskPara) * kdv) / 100
-        tutarKdv = Format(CDec(tutarKdv), _maximumDigitFormat)
+        tutarKdv = Format(tutarKdv, _maximumDigitFormat)
         ' The line total is gross amount plus VAT minus discount, so VAT is counted only on the
         ' discounted base.
         Dim toplamTutar As Decimal = (tutar + tutarKdv) - iskPara
@@ -603,7 +603,7 @@ Public Class FrmSiparis
             kur = 1
         End If
 
-        toplamTutar = Format(CDec(toplamTutar), _maximumDigitFormat) 'aralarındaki küsur farkları önlemek için
+        toplamTutar = Format(toplamTutar, _maximumDigitFormat) 'aralarındaki küsur farkları önlemek için
 
         'Yeni bir siparis eklenecekse önce MasterDB kontrol ediliyor
         Dim cHareketdb As New DbCHareket
@@ -829,9 +829,9 @@ Public Class FrmSiparis
             End Select
         End If
 
-        tutar = Format(CDec(tutar), _maximumDigitFormat)
+        tutar = Format(tutar, _maximumDigitFormat)
 
-        iskPara = Format(CDec(iskPara), _maximumDigitFormat)
+        iskPara = Format(iskPara, _maximumDigitFormat)
 
         If iskPara >= tutar Then
             iskPara = 0
@@ -841,20 +841,20 @@ Public Class FrmSiparis
             ' When tutar is nonzero, the caller's _isk1 is replaced by the campaign share, so only
             ' _isk2.._isk4 cascade on top of the campaign discount.
             _isk1 = (iskPara / tutar) * 100
-            _isk1 = Format(CDec(_isk1), _maximumDigitFormat)
+            _isk1 = Format(_isk1, _maximumDigitFormat)
         End If
         iskPara = iskPara + (((((_miktar * _fiyat) - iskPara) * _isk2) / 100))
         iskPara = iskPara + (((((_miktar * _fiyat) - iskPara) * _isk3) / 100))
         iskPara = iskPara + (((((_miktar * _fiyat) - iskPara) * _isk4) / 100))
 
         tutarKdv = ((tutar - iskPara) * _kdv) / 100
-        tutarKdv = Format(CDec(tutarKdv), _maximumDigitFormat)
+        tutarKdv = Format(tutarKdv, _maximumDigitFormat)
         Dim toplamTutar As Decimal = (tutar + tutarKdv) - iskPara
 
         dovizCinsi = ""
         kur = 0
         paraBfKur = 0
-        toplamTutar = Format(CDec(toplamTutar), _maximumDigitFormat)
+        toplamTutar = Format(toplamTutar, _maximumDigitFormat)
 
         'Yeni bir siparis eklenecekse önce MasterDB kontrol ediliyor
         Dim cHareketdb As New DbCHareket
