@@ -31,12 +31,10 @@ Public Class frmCariSayim
         End If
     End Sub
     Public Function KalanMiktar(ByVal stokkod As String) As Decimal
-        Dim myTotal As Decimal
         Dim List As New ParameterCollection
         List.AddItem(New SqlServerCe.SqlCeParameter() {Prm.Get("@stok", stokkod, SqlDbType.NVarChar)})
         List.AddItem(New SqlServerCe.SqlCeParameter() {Prm.Get("@cari", _cariKod, SqlDbType.NVarChar)})
-        myTotal = Factory.Nesne.ExecScalar(Of Decimal)("SELECT  miktar from WT_CARISATIS where stk_kod =@stok and cari_kod=@cari", List.ToArray)
-        Return myTotal
+        Return Factory.Nesne.ExecScalar(Of Decimal)("SELECT  miktar from WT_CARISATIS where stk_kod =@stok and cari_kod=@cari", List.ToArray)
     End Function
 
     Private Sub Kaydet()
