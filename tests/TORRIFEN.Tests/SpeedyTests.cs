@@ -62,12 +62,12 @@ namespace TORRIFEN.Tests
             }
         }
 
-        static void AddField(frmDosDizayn form, string alan, string kolon)
+        static void AddField(frmDosDizayn form, string alan, string kolon, string uzunluk = "10")
         {
             Field<WorkGroup.Controls.WgComboBox>(form, "cmb_alan").Text = alan;
             Field<WorkGroup.Controls.WgTextEdit>(form, "txt_kolon").Text = kolon;
             Field<WorkGroup.Controls.WgTextEdit>(form, "txt_satir").Text = "3";
-            Field<WorkGroup.Controls.WgTextEdit>(form, "txt_uzunluk").Text = "10";
+            Field<WorkGroup.Controls.WgTextEdit>(form, "txt_uzunluk").Text = uzunluk;
             Call(form, "SimpleButton1_Click", null, EventArgs.Empty);
         }
 
@@ -85,14 +85,14 @@ namespace TORRIFEN.Tests
                 tabs.SelectedTabPageIndex = 1;
                 Field<WorkGroup.Controls.WgTextEdit>(form, "txt_hr_start").Text = "12";
                 AddField(form, (string)alan.Properties.Items[1], "7");
-                AddField(form, "Not", "40");
+                AddField(form, "Not", "40", "");
                 Field<WorkGroup.Controls.WgTextEdit>(form, "TextEdit7").Text = "TESTDIZAYN";
                 Field<WorkGroup.Controls.WgComboBox>(form, "cmb_printer").Text = "LPT1";
                 Call(form, "Dizayn_Kaydet");
 
                 string[] des = File.ReadAllLines(Tasarim + "\\TESTDIZAYN.DES");
                 Assert.Equal(new[] { "BTN", "MS1", "STN", "MS2" }, Array.ConvertAll(des, l => l.Split(';')[0]));
-                Assert.Equal("MS2;Not;40;12;10;-1;False", des[3]);
+                Assert.Equal("MS2;Not;40;12;;-1;False", des[3]);
                 Assert.Equal("Dizayn Tipi         :DOS", File.ReadAllLines(Tasarim + "\\TESTDIZAYN.HED")[0]);
 
                 var ust = Field<C1.Win.C1FlexGrid.C1FlexGrid>(form, "C1FlexGrid1");
@@ -107,6 +107,7 @@ namespace TORRIFEN.Tests
                 Assert.Equal("MS1", ust[2, 0]);
                 Assert.Equal("Serbest", ust[2, 1]);
                 Assert.Equal("12", alt[1, 3].ToString());
+                Assert.Null(alt[2, 4]);
                 Assert.Equal("LPT1", Field<WorkGroup.Controls.WgComboBox>(form, "cmb_printer").Text);
 
                 // The test page goes to the chosen printer path.
