@@ -118,8 +118,8 @@ namespace TORRIFEN.Data
                                 case System.Data.SqlDbType.BigInt:
                                     break;
                                 case System.Data.SqlDbType.Binary:
-                                    // A single byte is stored. A number above 255 makes
-                                    // Convert.ToByte throw OverflowException.
+                                    // A single byte is stored. A number above 255 or below 0
+                                    // makes Convert.ToByte throw OverflowException.
                                     if (DigitControl(value.ToString()))
                                         SetValue(Convert.ToByte(value));
                                     break;

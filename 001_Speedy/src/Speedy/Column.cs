@@ -71,8 +71,8 @@ namespace Speedy
                         else if (DigitControl(value.ToString()))
                             SetValue(Convert.ToDecimal(value) != 0);
                         break;
-                    // Digit-only text above 255, such as "300", passes the check and
-                    // Convert.ToByte throws an OverflowException.
+                    // A number above 255 or below 0, such as "300" or "-5", passes the check
+                    // and Convert.ToByte throws an OverflowException.
                     case "system.byte":
                         if (DigitControl(value.ToString()))
                             SetValue(Convert.ToByte(value));
