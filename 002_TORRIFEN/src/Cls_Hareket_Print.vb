@@ -474,7 +474,7 @@ Public Class Cls_Hareket_Print
             End While
         Else
             While l < Me.altdt.Rows.Count
-                If r = satirSayisi Then
+                If r >= satirSayisi Then
                     Exit While
                 End If
 
@@ -598,20 +598,27 @@ Public Class Cls_Hareket_Print
             For satir As Integer = 0 To liste.Count - 1
                 sb2.Append(liste(satir) & vbNewLine)
             Next
-            If BBPrint.Open(0) = False Then MsgBox("Printer Açılamadı")
+            If BBPrint.Open(0) = False Then
+                MsgBox("Printer Açılamadı")
+                stokSira = 1
+                Exit Sub
+            End If
 
             BBPrint.RegisterFontType(1)
             BBPrint.RegisterFontFromSet(0, 1)
             BBPrint.PrintText(sb2.ToString, 1)
             Dim ret As UInt32
-            While (ret = BBPrint.WaitUntilPrintEnd()) = 3UI
+            ret = BBPrint.WaitUntilPrintEnd()
+            While ret = 3UI
                 Thread.Sleep(1000)
+                ret = BBPrint.WaitUntilPrintEnd()
             End While
             BBPrint.Close()
 
         Else
             SerialPort1.PortName = yaziciPortu
             SerialPort1.Open()
+            Try
 
             For satir As Integer = 0 To liste.Count - 1
                 ' On the marker the port is closed so the user can load the next copy. It is
@@ -621,7 +628,10 @@ Public Class Cls_Hareket_Print
                     Dim rst = MsgBox("Lütfen Sonraki Nüshayı Takın", MsgBoxStyle.OkCancel)
                     If rst = MsgBoxResult.Ok Then
                         SerialPort1.Open()
+                    Else
+                        Exit For
                     End If
+                    Continue For
                 End If
                 SerialPort1.WriteLine(liste(satir))
                 ' Pacing is 100 ms per line plus 1 s after every third line, about 1.3 s per three
@@ -633,7 +643,9 @@ Public Class Cls_Hareket_Print
                     s1 = 0
                 End If
             Next
-            SerialPort1.Close()
+            Finally
+                SerialPort1.Close()
+            End Try
 
         End If
         stokSira = 1
@@ -1274,6 +1286,9 @@ Public Class Cls_Hareket_Print
         Dim i As Integer = 0
         Dim j As Integer = 1
         Dim e As Integer = 0
+        While hareketDt.Rows.Count > 0 AndAlso TORRIFEN.Data.Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  WT_STOKDEPOZITO.sd_dp_stk_id FROM WT_STOKDEPOZITO INNER JOIN  WT_STOK ON WT_STOKDEPOZITO.sd_dp_stk_id = WT_STOK.stk_id WHERE (WT_STOK.stk_kod = '{0}')", Replace(hareketDt.Rows(0).Item(0).ToString, "'", "''"))) <> 0
+            hareketDt.Rows.RemoveAt(0)
+        End While
         While i < hareketDt.Rows.Count
             While j > i And j < hareketDt.Rows.Count
                 ' Two lines merge only when code, barcode, name, unit, VAT rate, discount rate,
@@ -1363,7 +1378,7 @@ Public Class Cls_Hareket_Print
         If milyonays >= 1 Then
             digitToLetter &= digitConverter1(milyonays) & " MILYON "
         ElseIf flag1 = 1 Then
-            digitToLetter &= "MILYON"
+            digitToLetter &= "MILYON "
         End If
 
         fiyat = fiyat Mod 1000000
@@ -1422,16 +1437,16 @@ Public Class Cls_Hareket_Print
         ' The remaining fraction gives the kurus part: the first decimal as a tens word, the
         ' second as a units word.
         fiyat = fiyat - Math.Floor(fiyat)
-        gecici = Math.Floor(fiyat / 0.1)
+        gecici = Math.Floor(fiyat / 0.1D)
         If gecici >= 1 Then
             digitToLetter &= digitConverter2(gecici) & " "
             flag4 = 1
         End If
 
-        fiyat = fiyat / 0.1
+        fiyat = fiyat / 0.1D
         i = Math.Floor(fiyat)
         fiyat -= i
-        gecici = fiyat / 0.1
+        gecici = fiyat / 0.1D
         If gecici >= 1 Then
             digitToLetter &= digitConverter1(gecici) & " " & "KR"
         ElseIf flag4 = 1 Then
