@@ -196,11 +196,13 @@ Public Class DbBarkod
         ' This stays 1 when the barcode has no unit row, so quantities are not scaled.
         Dim katsayi As Decimal = 1
 
-        While r.Read
-            katsayi = CDec(r(0))
-        End While
-
-        r.Close()
+        Try
+            While r.Read
+                katsayi = CDec(r(0))
+            End While
+        Finally
+            r.Close()
+        End Try
 
         Return katsayi
 
