@@ -147,7 +147,10 @@ Public Class DbStokmiktar
             If dt.Rows.Count > 0 Then
                 ' Only the first matching row is used.
                 Dim stokID As Integer = dt.Rows(0)("sm_stok_id")
-                Dim miktar2 As Decimal = dt.Rows(0)("sm_miktar")
+                Dim miktar2 As Decimal = 0
+                If Not IsDBNull(dt.Rows(0)("sm_miktar")) Then
+                    miktar2 = dt.Rows(0)("sm_miktar")
+                End If
                 Dim p3 As New SqlServerCe.SqlCeParameter("@miktar", SqlDbType.Money)
                 ' Adds to the stored quantity instead of replacing it. For example, a stored 5
                 ' with miktar 3 writes 8, and a miktar of -2 writes 3.
