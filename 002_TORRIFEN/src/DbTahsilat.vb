@@ -93,6 +93,8 @@ Public Class DbTahsilat
 
         Else
 
+            result = True
+
             If result Then
 
                 sqlQue = String.Format("UPDATE WT_TAHSILAT SET tah_cesit ='{0}', tah_kart_no ='{1}', tah_cek_tip ={2}," & _
