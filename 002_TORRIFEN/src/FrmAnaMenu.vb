@@ -28,7 +28,7 @@ Public Class FrmAnaMenu
     ''' exactly "True" counts.
     ''' </summary>
     Private Sub FrmAnaMenu_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        If Config.GetConfig.GetValue(CParams.SRV_SYNC, "") = "True" Then
+        If Config.GetConfig.GetValue(CParams.SRV_SYNC, "") = "True" AndAlso Not _worker_running Then
             Timer1.Enabled = True
         End If
     End Sub
@@ -87,6 +87,7 @@ Public Class FrmAnaMenu
         If File.Exists(String.Format("{0}\ayarlar.ini", appPath)) Then
 
             Dim ini As New StreamReader(String.Format("{0}\ayarlar.ini", appPath))
+            Try
             Dim satir As String = ""
             Dim btip As Byte
             Dim bbas As Byte
@@ -133,7 +134,9 @@ Public Class FrmAnaMenu
                 End If
             End While
 
-            ini.Close()
+            Finally
+                ini.Close()
+            End Try
         End If
 
         ' Without a value, the empty initial sifre would match and the form could close with no
@@ -577,8 +580,10 @@ Public Class FrmAnaMenu
         End If
 
         If sifre = _cikis_sifresi Then
-            sifrealindi = True
-            Me.Close()
+            If Not sifrealindi Then
+                sifrealindi = True
+                Me.Close()
+            End If
             Return True
         Else
             sifrealindi = False
@@ -592,6 +597,7 @@ Public Class FrmAnaMenu
         ' worker_complete re-arms it.
         Timer1.Enabled = False
         worker.WorkerSupportsCancellation = True
+        _worker_running = True
         worker.RunWorkerAsync()
 
 
@@ -622,6 +628,7 @@ Public Class FrmAnaMenu
         End Try
         ' Re-armed after every run, whether the send succeeded or failed. The interval counts from
         ' completion, so sends started by the timer never overlap.
+        _worker_running = False
         Timer1.Enabled = True
 
     End Sub
