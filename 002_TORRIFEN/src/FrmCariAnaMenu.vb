@@ -143,6 +143,7 @@ Public Class FrmCariAnaMenu
         Dim fyt As frmFiyatGor = New frmFiyatGor()
         ' Modal, so the menu waits here until the price form is closed.
         fyt.ShowDialog()
+        fyt.Dispose()
 
     End Sub
 End Class
