@@ -1336,9 +1336,9 @@ Public Class FrmFatura
                 promosyonAdediFatura = Math.Floor(CDbl(_tmp_miktar / _tmp_limit_adet))
                 promosyonAdediFatura = Convert.ToInt32(promosyonAdediFatura * _tmp_prm_adet)
 
-                ' Free line: discount 100, VAT amount 0, and price × quantity in the amount,
-                ' discount and line-total slots.
-                shkt.hareketEkle(sira, 2, ii, satir, sira_id, _tmp_prm_stokKod, promosyonAdediFatura, _tmp_prm_fiyat, 100, 0, 0, 0, 0, _tmp_prm_kdv, 0, "", 0, 0, _tmp_prm_fiyat * promosyonAdediFatura, 0, _tmp_prm_fiyat * promosyonAdediFatura, _tmp_prm_fiyat * promosyonAdediFatura, _depoKod, "", _tmp_seriFirma, _tmp_siraNoMuhasebe, CDate(_tmp_ftrTarihi), 0, 0, 0)
+                ' Free line: discount 100, VAT amount 0, price × quantity in the amount and
+                ' discount slots, and 0 as line total.
+                shkt.hareketEkle(sira, 2, ii, satir, sira_id, _tmp_prm_stokKod, promosyonAdediFatura, _tmp_prm_fiyat, 100, 0, 0, 0, 0, _tmp_prm_kdv, 0, "", 0, 0, _tmp_prm_fiyat * promosyonAdediFatura, 0, _tmp_prm_fiyat * promosyonAdediFatura, 0, _depoKod, "", _tmp_seriFirma, _tmp_siraNoMuhasebe, CDate(_tmp_ftrTarihi), 0, 0, 0)
             End If
         Next
 
