@@ -43,7 +43,11 @@ Public Class FrmFaturaAna
         Dim frm As New FrmFatura
         frm.seri = txt_seri.Text
         frm.sira = sira
-        AktifFaturaTutari = Convert.ToDecimal(txt_genel.Text)
+        If txt_genel.Text <> "" Then
+            AktifFaturaTutari = Convert.ToDecimal(txt_genel.Text)
+        Else
+            AktifFaturaTutari = 0
+        End If
         frm.EskiEvrak = True
         frm.Show()
         Cursor.Current = Cursors.Default
@@ -411,11 +415,11 @@ Public Class FrmFaturaAna
                 Dim eskiIskontoToplam As Decimal = iskontoToplam
                 Dim eskiGenelToplam As Decimal = genelToplam
                 genelToplam -= iskontoToplam
-                ' genelToplam is net here, so the warning appears when the discount is at least
-                ' half the gross. For example, gross 100 and discount 60 give a net of 40. Only a
-                ' message is shown. The totals below still use the summed discount, and
-                ' genelToplam goes back to the gross.
-                If iskontoToplam >= genelToplam Then
+                ' The discount is compared with the gross, so the warning appears when the
+                ' discount is at least the gross. For example, gross 100 and discount 60 give no
+                ' warning. Only a message is shown. The totals below still use the summed
+                ' discount, and genelToplam goes back to the gross.
+                If iskontoToplam >= eskiGenelToplam Then
                     iskontoToplam = eskiIskontoToplam
                     iskontoToplam = Format(iskontoToplam, _maximumDigitFormat)
                     MsgBox("İskonto fatura tutarından büyük olduğu için uygulanamıyor.")
@@ -729,7 +733,7 @@ Public Class FrmFaturaAna
         If dt.Rows.Count > 0 Then
 
             Factory.Nesne.ExecQuery("DELETE FROM WT_SHAREKET WHERE (shar_sira = @shar_sira)", trn, param.Item(0))
-            Factory.Nesne.ExecQuery(String.Format("DELETE FROM WT_FATURABARKOD WHERE (f_sira = {0})", sira))
+            Factory.Nesne.ExecQuery("DELETE FROM WT_FATURABARKOD WHERE (f_sira = @shar_sira)", trn, param.Item(0))
 
             For i As Integer = 0 To dt.Rows.Count - 1
                 param.Item(1).Value = dt.Rows(i)("shar_cins")
