@@ -23,6 +23,7 @@ Public Class DosPrint
     End Enum
 
     Public Property PlasiyerKodu As String = ""
+    Public Property PlasiyerAdi As String = ""
     Public Property DepoKodu As String = ""
     Public Property DepoAdi As String = ""
     Public Property CariAdresi As String = ""
@@ -284,6 +285,7 @@ Public Class DosPrint
             Case "STOK ADI" : Return r("ad")
             Case "BARKOD" : Return r("barkod")
             Case "SATICI KODU" : Return PlasiyerKodu
+            Case "SATICI ADI" : Return PlasiyerAdi
             Case "1.BIRIM ADI" : Return r("birim")
             Case "1.BIRIME GORE MIKTAR" : Return Sayi(r("miktar"))
             Case "FIYAT", "TL BURUT BIRIM FIYAT" : Return Sayi(r("fiyat"))

@@ -95,12 +95,12 @@ Public Class FrmFaturaListe
         Try
 
             Dim frmEvrak As New frmBelgeGiris
-            ' This is set before the dialog is shown, so a cancelled dialog still skips the
-            ' unprinted check when this form closes.
-            yeniEkran = True
 
             frmEvrak.EvrakTipi = frmBelgeGiris.Evrak.Fatura
             If frmEvrak.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ' This is set only once the dialog is confirmed, so a cancelled dialog keeps the
+                ' unprinted check when this form closes.
+                yeniEkran = True
 
                 Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 cariListe = False
@@ -251,12 +251,14 @@ Public Class FrmFaturaListe
 
                 ' The .sbln file holds three lines in order: the serial port name, the number of
                 ' lines to send, and the line width.
-                Dim sr As New StreamReader("\My Documents\" + tsrm.Text + ".sbln")
-                dosyaYolu = sr.ReadLine
-                LineDeger = sr.ReadLine
-                yazilacakLine = sr.ReadLine
+                Using sr As New StreamReader("\My Documents\" + tsrm.Text + ".sbln")
+                    dosyaYolu = sr.ReadLine
+                    LineDeger = sr.ReadLine
+                    yazilacakLine = sr.ReadLine
+                End Using
                 SerialPort1.PortName = dosyaYolu
                 SerialPort1.Open()
+                Try
 
                 ScreenText = ""
                 ScreenTextEsitle = -1
@@ -288,7 +290,9 @@ Public Class FrmFaturaListe
                     SpacelineMiktari = 0
 
                 Next
-                SerialPort1.Close()
+                Finally
+                    SerialPort1.Close()
+                End Try
             Else
                 MsgBox("Aradığınız Şablon Dosyası Mevcut Değil")
             End If
@@ -330,7 +334,7 @@ Public Class FrmFaturaListe
 
                 Dim dos As New DosPrint
                 dos.PlasiyerKodu = _saticiKod
-                dos.PlasiyerKodu = _saticiAd
+                dos.PlasiyerAdi = _saticiAd
                 dos.DepoKodu = _depoKod
                 dos.DepoAdi = _depoAd
                 dos.CariAdresi = _cariAdres

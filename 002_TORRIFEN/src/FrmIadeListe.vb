@@ -191,7 +191,7 @@ Public Class FrmIadeListe
             If File.Exists(filename) Then
                 Dim dos As New DosPrint()
                 dos.PlasiyerKodu = _saticiKod
-                dos.PlasiyerKodu = _saticiAd
+                dos.PlasiyerAdi = _saticiAd
                 dos.DepoKodu = _depoKod
                 dos.DepoAdi = _depoAd
                 dos.CariAdresi = _cariAdres

@@ -223,7 +223,7 @@ Public Class FrmSiparisListe
 
                 Dim dp As New DosPrint
                 dp.PlasiyerKodu = _saticiKod
-                dp.PlasiyerKodu = _saticiAd
+                dp.PlasiyerAdi = _saticiAd
                 dp.DepoKodu = _depoKod
                 dp.DepoAdi = _depoAd
                 dp.CariAdresi = _cariAdres

@@ -301,7 +301,8 @@ Public Class FaturaTests
         File.WriteAllLines(Path.Combine(klasor, "FATURATEST.HED"), {"Dizayn Tipi         :DOS", "Font Name           :Arial", "Font Size           :9,00",
             "Dizayn Dosyası      :C:\Speedy\Tasarim\FATURATEST.DES", "File Path           :LPT5", "Toplam Satir Sayisi :3", "Hareket Satir Sayisi:1",
             "Hareket Baslangıç K.:2", "Alt Toplamlar Sabit :True", "Alt Toplamlar Kolon :51", "Satır Birleştir     :False"})
-        File.WriteAllLines(Path.Combine(klasor, "FATURATEST.DES"), {"BTN;FİRMA ÜNVANI 1.SATIR;0;1;20;-1;False", "STN;STOK ADI;0;2;12;-1;False", "BTN;FATURA GENEL TOPLAM;0;3;8;-1;True"})
+        File.WriteAllLines(Path.Combine(klasor, "FATURATEST.DES"), {"BTN;FİRMA ÜNVANI 1.SATIR;0;1;20;-1;False", "STN;STOK ADI;0;2;12;-1;False",
+            "STN;SATICI KODU;13;2;3;-1;False", "STN;SATICI ADI;17;2;4;-1;False", "BTN;FATURA GENEL TOPLAM;0;3;8;-1;True"})
         File.Delete(Bluebird.Printer.Printer.OutputFile)
         For Each ayar As CParams In {CParams.Stok_Evrak_Silebilir, CParams.sharedeleteisFA}
             Config.GetConfig.Add(ayar, "false")
@@ -324,7 +325,7 @@ Public Class FaturaTests
 
         liste.tsrm.SelectedIndex = liste.tsrm.Items.IndexOf("FATURATEST")
         liste.btn_yazdir.PerformClick()
-        Assert.Equal({"Cinar Gida", "Kola", "   23,60"}, File.ReadAllLines(Bluebird.Printer.Printer.OutputFile))
+        Assert.Equal({"Cinar Gida", "Kola         P1  Ali", "   23,60"}, File.ReadAllLines(Bluebird.Printer.Printer.OutputFile))
         Assert.True(Deger(Of Boolean)("SELECT char_yazdirildi FROM WT_CHAREKET"))
         liste.Close()
         Assert.True(liste.IsDisposed)
