@@ -180,6 +180,8 @@ Public Class FrmIade
         Me.txtIsk2.Text = ""
         Me.txtIsk3.Text = ""
         Me.iadeCesit.SelectedIndex = 0
+        Me.skod = ""
+        Me.txt_barkod.Tag = Nothing
         Dim iadeDB As New DbIade
         sira = iadeDB.maxSira()
 
@@ -325,10 +327,10 @@ Public Class FrmIade
                     verilen = miktar
                     alinan = 0
                     kalan = -1 * miktar
-                    Sql = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}',1,0,1)", cariId, stokId)
+                    Sql = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}','{2}','{3}','{4}')", cariId, stokId, verilen, alinan, kalan)
 
                 Else
-                    Using rd As Data.DataReader = Data.Factory.Nesne.ReadData(String.Format("SELECT csm_verilen, csm_alinan, cms_kalan FROM WT_CARISTOKMIKTAR WHERE  (csm_stok_id = {0}) AND (csm_cari_id = {1})", stokId, cariId))
+                    Using rd As Data.DataReader = Data.Factory.Nesne.ReadData(String.Format("SELECT csm_alinan, csm_verilen, cms_kalan FROM WT_CARISTOKMIKTAR WHERE  (csm_stok_id = {0}) AND (csm_cari_id = {1})", stokId, cariId))
                         Try
                             While rd.Read
                                 alinan = CDec(rd(0))
@@ -341,7 +343,7 @@ Public Class FrmIade
                     End Using
                     verilen += miktar
                     kalan = alinan - verilen
-                    Sql = String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id= {4}", alinan, verilen, kalan, cariId, stokId)
+                    Sql = String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id= {4}", verilen, alinan, kalan, cariId, stokId)
                 End If
                 Data.Factory.Nesne.ExecQuery(Sql)
 
@@ -352,9 +354,9 @@ Public Class FrmIade
                     verilen = 0
                     alinan = miktar
                     kalan = miktar
-                    sql1 = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}',1,0,1)", cariId, stokId)
+                    sql1 = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}','{2}','{3}','{4}')", cariId, stokId, verilen, alinan, kalan)
                 Else
-                    Using rd As Data.DataReader = Data.Factory.Nesne.ReadData(String.Format("SELECT csm_verilen, csm_alinan, cms_kalan FROM WT_CARISTOKMIKTAR WHERE  (csm_stok_id = {0}) AND (csm_cari_id = {1})", stokId, cariId))
+                    Using rd As Data.DataReader = Data.Factory.Nesne.ReadData(String.Format("SELECT csm_alinan, csm_verilen, cms_kalan FROM WT_CARISTOKMIKTAR WHERE  (csm_stok_id = {0}) AND (csm_cari_id = {1})", stokId, cariId))
                         While rd.Read
                             alinan = CDec(rd(0))
                             verilen = CDec(rd(1))
@@ -363,7 +365,7 @@ Public Class FrmIade
                     End Using
                     alinan += miktar
                     kalan = alinan - verilen
-                    sql1 = String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id={4} ", alinan, verilen, kalan, cariId, stokId)
+                    sql1 = String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id={4} ", verilen, alinan, kalan, cariId, stokId)
 
 
                 End If

@@ -157,7 +157,7 @@ Public Class FrmIadeListe
                 csm_alinan_ = 0
                 csm_verilen_ = miktar
                 csm_kalan_ = miktar
-                cmd = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}',1,0,1)", cari_id, stok_id)
+                cmd = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ('{0}', '{1}','{2}','{3}','{4}')", cari_id, stok_id, csm_verilen_, csm_alinan_, csm_kalan_)
             Else
 
                 Using dr As Data.DataReader = Data.Factory.Nesne.ReadData(String.Format("SELECT csm_verilen, csm_alinan, cms_kalan FROM WT_CARISTOKMIKTAR WHERE  (csm_stok_id ={0}) AND (csm_cari_id = {1})", stok_id, cari_id))
