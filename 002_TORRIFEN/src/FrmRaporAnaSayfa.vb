@@ -350,8 +350,8 @@ Public Class FrmRaporAnaSayfa
                     End If
                     yeniBakiyeDec = If(anlikbakiyedec = 0, eskibakiyedec, anlikbakiyedec)
                     satir(0) = tbl.Rows(i).Item(0)
-                    satir(1) = tbl.Rows(i).Item(1)
-                    satir(2) = tbl.Rows(i).Item(2)
+                    satir(1) = eskibakiyedec
+                    satir(2) = anlikbakiyedec
                     satir(3) = yeniBakiyeDec
                     tbl2.Rows.Add(satir)
                 End If
