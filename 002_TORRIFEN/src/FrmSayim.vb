@@ -142,6 +142,7 @@ Public Class FrmSayim
             ' is chosen.
             sw.WriteLine(txt_barkod.Text & ayirac(cmb_ayirac.Text) & txt_miktar.Text)
             sw.Close()
+            If Not cmb_file.Items.Contains(txt_dosya.Text) Then cmb_file.Items.Add(txt_dosya.Text)
         Else
             Dim sw As New System.IO.StreamWriter(path, True)
             sw.WriteLine(txt_barkod.Text & ayirac(cmb_ayirac.Text) & txt_miktar.Text)
@@ -159,8 +160,8 @@ Public Class FrmSayim
 
             Dim i As Integer
             ' Only a name matching a listed file continues that file; any other name empties path
-            ' so the first save starts a new one. With an empty name or an empty list, path keeps
-            ' its earlier value.
+            ' so the first save starts a new one. With an empty name, path keeps its earlier value.
+            path = ""
             For i = 0 To cmb_file.Items.Count - 1
                 If txt_dosya.Text = cmb_file.Items(i).ToString Then
                     path = "\My Documents\" & txt_dosya.Text & ".sym"

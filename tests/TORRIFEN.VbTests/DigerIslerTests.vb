@@ -233,6 +233,16 @@ Public Class DigerIslerTests
             Next
             ' The unknown barcode cleared the fields, so it was not written.
             Assert.Equal({"8690000000011;7", "8690000000035;2"}, File.ReadAllLines(dosya))
+            ' A new name starts its own file, and the first name, started in this session, continues.
+            For Each ad As String In {"DIGERTEST2", "DIGERTEST"}
+                Ctl(Of Control)(f, "txt_dosya").Text = ad
+                Ctl(Of Button)(f, "btn_basla").PerformClick()
+                Ctl(Of Control)(f, "txt_barkod").Text = "8690000000035"
+                Calistir(f, "txt_barkod_LostFocus", f, EventArgs.Empty)
+                Gir(f, "txt_miktar", "1", "txt_miktar_KeyDown")
+            Next
+            Assert.Equal({"8690000000035;1"}, File.ReadAllLines(belgeler & "\DIGERTEST2.sym"))
+            Assert.Equal({"8690000000011;7", "8690000000035;2", "8690000000035;1"}, File.ReadAllLines(dosya))
             f.Close()
             Calistir(menu, "PictureBox2_Click_1", menu, EventArgs.Empty)
             f = Acik(Of FrmSayim)()
@@ -243,9 +253,10 @@ Public Class DigerIslerTests
             Ctl(Of Control)(f, "txt_barkod").Text = "8690000000011"
             Calistir(f, "txt_barkod_LostFocus", f, EventArgs.Empty)
             Gir(f, "txt_miktar", "5", "txt_miktar_KeyDown")
-            Assert.Equal({"8690000000011;7", "8690000000035;2", "8690000000011 5"}, File.ReadAllLines(dosya))
+            Assert.Equal({"8690000000011;7", "8690000000035;2", "8690000000035;1", "8690000000011 5"}, File.ReadAllLines(dosya))
         Finally
             File.Delete(dosya)
+            File.Delete(belgeler & "\DIGERTEST2.sym")
             If yeniKlasor AndAlso Not Directory.EnumerateFileSystemEntries(belgeler).Any() Then Directory.Delete(belgeler)
         End Try
     End Sub
