@@ -156,10 +156,15 @@ Public Class FrmSiparisAna
                                     ' The campaign amount is split across lines in proportion to
                                     ' each line's net price, then turned back into a percent of
                                     ' that line. Example: net order 1000, line net 250, amount 50
-                                    ' gives a share of 12.5, which is 5 percent. Both the net
-                                    ' order total and the line's net price must be nonzero here.
-                                    kdvorani = (exactprice / (toplam - toplam_)) * miktar 'hangi tutarlık urun için yapılır bu işlem bu satırın yeni oranını versin
-                                    iskontotutari = (kdvorani / exactprice) * 100 'yeni oranı parasal karşılığını versin
+                                    ' gives a share of 12.5, which is 5 percent. When the net
+                                    ' order total or the line's net price is zero, the line gets no
+                                    ' campaign share.
+                                    If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                        kdvorani = (exactprice / (toplam - toplam_)) * miktar 'hangi tutarlık urun için yapılır bu işlem bu satırın yeni oranını versin
+                                        iskontotutari = (kdvorani / exactprice) * 100 'yeni oranı parasal karşılığını versin
+                                    Else
+                                        iskontotutari = 0
+                                    End If
                                     fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                     kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -219,8 +224,12 @@ Public Class FrmSiparisAna
                                             iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                         End If
                                         exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                        kdvorani = (exactprice / (toplam - toplam_)) * urunleri
-                                        iskontotutari = (kdvorani / exactprice) * 100
+                                        If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                            kdvorani = (exactprice / (toplam - toplam_)) * urunleri
+                                            iskontotutari = (kdvorani / exactprice) * 100
+                                        Else
+                                            iskontotutari = 0
+                                        End If
                                         fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                         fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                         kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -251,8 +260,12 @@ Public Class FrmSiparisAna
                                         iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    kdvorani = (exactprice / (toplam - toplam_)) * limitrate
-                                    iskontotutari = (kdvorani / exactprice) * 100
+                                    If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                        kdvorani = (exactprice / (toplam - toplam_)) * limitrate
+                                        iskontotutari = (kdvorani / exactprice) * 100
+                                    Else
+                                        iskontotutari = 0
+                                    End If
                                     fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                     kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -286,8 +299,12 @@ Public Class FrmSiparisAna
                                         iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    kdvorani = (exactprice / (toplam - toplam_)) * limitrate
-                                    iskontotutari = (kdvorani / exactprice) * 100
+                                    If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                        kdvorani = (exactprice / (toplam - toplam_)) * limitrate
+                                        iskontotutari = (kdvorani / exactprice) * 100
+                                    Else
+                                        iskontotutari = 0
+                                    End If
                                     fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                     kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -324,8 +341,12 @@ Public Class FrmSiparisAna
                                         iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    kdvorani = (exactprice / (toplam - toplam_)) * addition
-                                    iskontotutari = (kdvorani / exactprice) * 100
+                                    If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                        kdvorani = (exactprice / (toplam - toplam_)) * addition
+                                        iskontotutari = (kdvorani / exactprice) * 100
+                                    Else
+                                        iskontotutari = 0
+                                    End If
                                     fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                     kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -364,8 +385,12 @@ Public Class FrmSiparisAna
                                         iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    kdvorani = (exactprice / (toplam - toplam_)) * urunleri
-                                    iskontotutari = (kdvorani / exactprice) * 100
+                                    If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
+                                        kdvorani = (exactprice / (toplam - toplam_)) * urunleri
+                                        iskontotutari = (kdvorani / exactprice) * 100
+                                    Else
+                                        iskontotutari = 0
+                                    End If
                                     fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
                                     kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
@@ -406,9 +431,9 @@ Public Class FrmSiparisAna
                 ilktop = topf
                 topf = topf - topfiskonto
 
-                ' This fires when the discount is at least half of the gross, since topf here is
-                ' gross minus discount. Example: gross 200, discount 100 gives 100 >= 100.
-                If topfiskonto >= topf Then
+                ' The discount is compared with the gross, so this fires when the discount is at
+                ' least the gross. Example: gross 200 and discount 100 give no warning.
+                If topfiskonto >= ilktop Then
                     topfiskonto = ilkiskonto
                     topfiskonto = Format(topfiskonto, MdlMain._maximumDigitFormat)
                     MsgBox("İskonto fatura tutarından büyük olduğu için uygulanamıyor.")
@@ -473,13 +498,16 @@ Public Class FrmSiparisAna
             Dim deger As Integer = 0
             For k As Integer = 0 To cdt.Rows.Count - 1
                 ' strKamp is empty when sira is 0, so a new order lists no campaigns. A campaign
-                ' row is also left out when its name is null.
+                ' row whose name is null is listed as an empty entry, keeping combo indexes in
+                ' cdt row order.
                 If cdt.Rows.Item(k).Item(0) IsNot DBNull.Value And Not String.IsNullOrEmpty(strKamp(5)) Then
                     kampanya.Items.Add(cdt.Rows.Item(k).Item(0))
                     If cdt.Rows.Item(k).Item(0) = strKamp(5) Then
                         ' The +1 skips the "Kampanya Yok" entry at index 0.
                         deger = k + 1
                     End If
+                ElseIf Not String.IsNullOrEmpty(strKamp(5)) Then
+                    kampanya.Items.Add("")
                 End If
             Next
             kampanya.SelectedIndex = deger
@@ -575,6 +603,7 @@ Public Class FrmSiparisAna
                     frm.Show()
                     Me.Close()
                 Catch ex As Exception
+                    yeni = False
                     Functions.Logging.GetLog.ErrorLog(ex)
                 End Try
             End If
