@@ -152,6 +152,8 @@ Public Class FrmSiparisListe
                         ' The new binding brings the columns back, so they are hidden again.
                         C1FlexGrid1.Cols(0).Visible = False
                         C1FlexGrid1.Cols(3).Visible = False
+                        C1FlexGrid1.Cols(9).Visible = False
+                        C1FlexGrid1.Cols(10).Visible = False
 
                         Cursor.Current = Cursors.Default
                     End If
@@ -256,11 +258,12 @@ Public Class FrmSiparisListe
             Dim sıra As Integer
             Dim str As Integer
 
-            Dim sr As New IO.StreamReader("\My Documents\" + tsrm.Text + ".sbln")
+            Using sr As New IO.StreamReader("\My Documents\" + tsrm.Text + ".sbln")
 
-            port = sr.ReadLine
-            etikcount = sr.ReadLine
-            etikLine = sr.ReadLine
+                port = sr.ReadLine
+                etikcount = sr.ReadLine
+                etikLine = sr.ReadLine
+            End Using
 
             SerialPort1.PortName = port
             SerialPort1.Open()
