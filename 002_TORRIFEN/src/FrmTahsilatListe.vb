@@ -182,14 +182,14 @@ Public Class FrmTahsilatListe
             ' literal, so O'K becomes O''K. The number is an Integer and goes in unquoted.
             Data = Factory.Nesne.FillData(String.Format(Sql.ToString, Replace(secCariID, "'", "''"), secCariSeri))
 
-            ' The row is marked as printed before the print call. It stays marked even if printing
-            ' throws, and the exception is caught without being reported.
-            ExGridView2.Item(ExGridView2.CurrentRowIndex, 4) = True
+            ' The row is marked as printed only after the print call returns. If printing throws,
+            ' the row stays unmarked and the error is shown.
             Try
                 Cursor.Current = Cursors.WaitCursor
                 Call TORRIFEN.TahsilatPrint.Print(Data)
+                ExGridView2.Item(ExGridView2.CurrentRowIndex, 4) = True
             Catch ex As Exception
-
+                MsgBox("Yazdırılamadı ! " & ex.Message)
             Finally
                 Cursor.Current = Cursors.Default
             End Try
