@@ -88,6 +88,7 @@ Public Class Frm_Yazdir
         Dim dtRow(3) As String, sorguStr As String = ""
         If File.Exists(path) Then
             Dim sReader As New StreamReader(path)
+            Try
             ' The settings file holds 41 blocks of four lines. Blocks 1 to 4 are a label line, a
             ' value line and two ignored lines. Every other block holds Alanlar, Sütun, Satır and
             ' Uzunluk for one field.
@@ -143,7 +144,9 @@ Public Class Frm_Yazdir
                 End Select
 
             Next
+            Finally
             sReader.Close()
+            End Try
         End If
 
 
@@ -169,7 +172,7 @@ Public Class Frm_Yazdir
         Dim text As String = ""
         Dim k As Integer = 0
 
-        k = 1
+        k = 0
         'cari lineler
         adres = String.Format("{0} {1} {2}", cariDt.Rows(0).Item(2), cariDt.Rows(0).Item(3), cariDt.Rows(0).Item(4))
         SerialPort1.PortName = yaziciPortu
@@ -180,12 +183,11 @@ Public Class Frm_Yazdir
         j = 0
         For i = 1 To satirSayisi
             text = ""
-            Do While j < yazimPlan.Rows.Count - 1
-                If yazimPlan.Rows(j).Item(2) = i Then
+            Do While yazimPlan.Rows.Count > 0
+                If j < yazimPlan.Rows.Count AndAlso yazimPlan.Rows(j).Item(2) = i Then
                     sayac = Val(yazimPlan.Rows(j).Item(1))
                     ' Adds sayac - k spaces, so a field starts at character index sayac when k
-                    ' equals the text length. The first line starts with k = 1 and gets one space
-                    ' fewer than later lines, where k is reset to 0.
+                    ' equals the text length. Every line starts with k = 0.
                     For ii = k To sayac - 1
                         text = String.Format("{0} ", text)
                     Next
@@ -221,11 +223,11 @@ Public Class Frm_Yazdir
             Case "Firma Kodu"
                 sonuc = cariDt.Rows(0).Item(0).ToString
                 length = Val(yazimPlan.Rows(j).Item(3))
-                ' Padding runs from sonuc.Length to length inclusive, so a short value ends up
-                ' length + 1 characters, while a long one is cut to exactly length. Example: "AB"
-                ' with length 5 becomes 6 characters.
+                ' Padding runs from sonuc.Length to length - 1, so a short value ends up
+                ' length characters, and a long one is cut to exactly length. Example: "AB"
+                ' with length 5 becomes 5 characters.
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
 
@@ -238,7 +240,7 @@ Public Class Frm_Yazdir
                 sonuc = cariDt.Rows(0).Item(1).ToString
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -249,7 +251,7 @@ Public Class Frm_Yazdir
                 sonuc = adres
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
 
@@ -270,7 +272,7 @@ Public Class Frm_Yazdir
                 sonuc = adres
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
 
@@ -287,7 +289,7 @@ Public Class Frm_Yazdir
                 sonuc = adres
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -298,7 +300,7 @@ Public Class Frm_Yazdir
                 sonuc = cariDt.Rows(0).Item(5).ToString
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -308,7 +310,7 @@ Public Class Frm_Yazdir
                 sonuc = cariDt.Rows(0).Item(6).ToString
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -318,7 +320,7 @@ Public Class Frm_Yazdir
                 sonuc = faturaTarihi
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -329,7 +331,7 @@ Public Class Frm_Yazdir
                 sonuc = sira
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -339,7 +341,7 @@ Public Class Frm_Yazdir
                 sonuc = _depoAd
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -352,7 +354,7 @@ Public Class Frm_Yazdir
                 ' cut.
                 length = 6
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 End If
@@ -361,7 +363,7 @@ Public Class Frm_Yazdir
                 sonuc = altDt.Rows(0).Item(0)
                 length = Val(yazimPlan.Rows(j).Item(3))
                 If sonuc.Length < length Then
-                    For i = sonuc.Length To length
+                    For i = sonuc.Length To length - 1
                         sonuc = String.Format("{0} ", sonuc)
                     Next
                 Else
@@ -399,8 +401,7 @@ Public Class Frm_Yazdir
     End Function
     Private Sub tumBilgiler(ByVal cr As String, ByVal no As Integer, ByVal hareketSira As Integer, ByVal ad As String)
 
-        ' Only the customer query is guarded. On failure the error is logged and cariDt keeps its
-        ' previous contents.
+        ' Only the customer query is guarded. On failure the error is logged and rethrown.
         Try
 
             ' Column order is fixed: satirStr reads Kod, Ad, Adres, Tel, Fax, Vergi Dairesi and
@@ -410,6 +411,7 @@ Public Class Frm_Yazdir
 
         Catch ex As Exception
             Logging.GetLog.ErrorLog(ex)
+            Throw
         End Try
 
         ' Any other table name leaves hareketDt unchanged.
@@ -484,7 +486,7 @@ Public Class Frm_Yazdir
             sonuc = sonuc & digitConverter1(hane) & " " & "MILYON" & " "
 
         ElseIf yuzMi = 1 Then
-            sonuc = sonuc & "MILYON"
+            sonuc = sonuc & "MILYON" & " "
         End If
 
         fiyat = fiyat Mod 1000000
@@ -541,18 +543,18 @@ Public Class Frm_Yazdir
             sonuc = sonuc & " " & "TL" & " "
         End If
         fiyat = fiyat - Math.Floor(fiyat)
-        ' 1 / 10 is exactly 0.1 in Decimal, so this gives the first decimal digit.
-        hane = Math.Floor(fiyat / (1 / 10))
+        ' 0.1D keeps the division in Decimal, so this gives the first decimal digit exactly.
+        hane = Math.Floor(fiyat / 0.1D)
         If hane >= 1 Then
             sonuc = sonuc & digitConverter2(hane) & " "
             kurus = 1
         End If
-        fiyat = fiyat / (1 / 10)
+        fiyat = fiyat / 0.1D
         Dim birmi As Integer = Math.Floor(fiyat)
         fiyat = fiyat - birmi
         ' Not floored, so digits past the second decimal are rounded into this one by the Integer
         ' conversion.
-        hane = fiyat / (1 / 10)
+        hane = fiyat / 0.1D
         If hane >= 1 Then
             sonuc = sonuc & digitConverter1(hane) & " KR"
 
