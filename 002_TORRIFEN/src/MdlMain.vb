@@ -86,6 +86,7 @@ Module MdlMain
         ApplicationStartupPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         If (File.Exists(ApplicationStartupPath & "\kdvlist")) Then
             _control = New System.IO.StreamReader(ApplicationStartupPath & "\kdvlist")
+            Try
             Dim str As String
             While (_control.Peek() > -1)
                 str = _control.ReadLine()
@@ -93,7 +94,9 @@ Module MdlMain
                 ' takes the new value.
                 kdvDahilHaricList(CInt(str.Split("-"c)(0))) = CBool(str.Split("-"c)(1))
             End While
-            _control.Close()
+            Finally
+                _control.Close()
+            End Try
         End If
 
 
@@ -147,8 +150,8 @@ Module MdlMain
     Public Function _Barkod_2D_Kontrol(ByVal barkod As String, ByRef kullBarkod As String) As Boolean
         Dim barkodVeriler() As String = barkod.Split(vbCr)
 
-        ' Eğer değerler 3 taneden büyükse 2D olduğuna karar veriliyor.
-        If barkodVeriler.Length > 3 Then
+        ' Eğer değerler 4 taneden büyükse 2D olduğuna karar veriliyor.
+        If barkodVeriler.Length > 4 Then
             kullBarkod = barkodVeriler(4).Replace("|03", "I").Replace("|06", "U")
             Return True
         End If
@@ -186,6 +189,7 @@ Module MdlMain
         Dim reader As SqlCeResultSet
         Dim db As New DbRoute
         reader = db.tumRouteListe()
+        Try
 
         While (reader.Read())
             ' Picks the first route row whose column 12 is 0 as the current customer. If none
@@ -213,6 +217,9 @@ Module MdlMain
                 Exit While
             End If
         End While
+        Finally
+            reader.Close()
+        End Try
         Exit Sub
     End Sub
 
@@ -222,6 +229,7 @@ Module MdlMain
         Dim reader As SqlCeResultSet
         Dim db As New DbRoute
         reader = db.tumRouteListe(ckod, routeici)
+        Try
         While (reader.Read())
             If reader(1) = ckod Then
                 _routeId = CType(reader(0), Int32)
@@ -246,6 +254,9 @@ Module MdlMain
                 Exit While
             End If
         End While
+        Finally
+            reader.Close()
+        End Try
         Exit Sub
     End Sub
 
@@ -296,14 +307,14 @@ Module MdlMain
         Dim cariBakiye As Decimal = 0
 
         Try
-            Dim myCon = New SqlCeConnection(String.Format("Data Source = {0}", _dbAd))
+            Using myCon As New SqlCeConnection(String.Format("Data Source = {0}", _dbAd))
 
             myCon.Open()
 
             Dim strSQL As String = "SELECT cr_eski_bakiye, cr_anlik_bakiye FROM WT_CARI WHERE (cr_kod = @kod)"
             Dim cmd As New SqlCeCommand(strSQL, myCon)
             cmd.Parameters.AddWithValue("@kod", If(_cariKod, ""))
-            Dim reader As SqlCeDataReader = cmd.ExecuteReader()
+            Using reader As SqlCeDataReader = cmd.ExecuteReader()
             While (reader.Read())
                 ' The current balance is used unless it is zero, in which case the old balance is
                 ' used. On an error or a missing customer the balance stays 0.
@@ -315,7 +326,9 @@ Module MdlMain
             End While
 
             reader.Close()
+            End Using
             myCon.Close()
+            End Using
         Catch ex As Exception
             Logging.GetLog.ErrorLog(ex)
         End Try
