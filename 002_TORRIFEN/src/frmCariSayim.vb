@@ -10,6 +10,7 @@ Public Class frmCariSayim
     Public Sub UrunBilgileri(ByVal brkod As String)
         Me.txtStokAdi.Text = ""
         Me.txtMiktar.Text = ""
+        Stok_ID = -1
         Dim prmKodu As New SqlServerCe.SqlCeParameter("@barkod", SqlDbType.NVarChar)
         prmKodu.Value = brkod
         Dim stokkodu As String = ""
@@ -42,7 +43,8 @@ Public Class frmCariSayim
         If (Me.txtKalan.Text = String.Empty) Then Me.txtKalan.Text = "0"
         If (Me.txtMiktar.Text = String.Empty) Then Me.txtMiktar.Text = "0"
         If (Me.txtSatis.Text = String.Empty) Then Me.txtSatis.Text = "0"
-        Dim ikalan As Decimal = Decimal.Parse(Me.txtMiktar.Text)
+        Dim ikalan As Decimal
+        Decimal.TryParse(Me.txtMiktar.Text, ikalan)
 
         ' A shelf count of zero or less saves nothing and keeps any earlier record.
         If (ikalan > 0) Then
@@ -95,9 +97,11 @@ Public Class frmCariSayim
             Try
                 Dim ikalan As Decimal = Decimal.Parse(Me.txtKalan.Text)
                 ' Sold is remaining minus shelf count, e.g. 10 - 4 = 6. When remaining is zero or
-                ' less, the sold value is left as it was.
+                ' less, the sold value is set to zero.
                 If (ikalan > 0) Then
                     Me.txtSatis.Text = CStr(ikalan - Decimal.Parse(Me.txtMiktar.Text))
+                Else
+                    Me.txtSatis.Text = "0"
                 End If
             Catch ex As Exception
                 Logging.GetLog.ErrorLog(ex)

@@ -280,6 +280,10 @@ Public Class DigerIslerTests
             Assert.Equal(20D - CDec(raf), CDec(Ctl(Of Control)(f, "txtSatis").Text))
             Calistir(f, "txtMiktar_KeyDown", f, New KeyEventArgs(Keys.Enter))
         Next
+        ' An unknown barcode scanned after a found one, before its count, saves nothing.
+        Gir(f, "txtBarkod", "8690000000011", "txtBarkod_KeyDown")
+        Gir(f, "txtBarkod", "1234", "txtBarkod_KeyDown")
+        Gir(f, "txtMiktar", "3", "txtMiktar_KeyDown")
         Assert.Equal("101|201|20|8|12", Deger(Of String)("SELECT stk_id || '|' || cari_id || '|' || kalan || '|' || raf || '|' || satis FROM WT_CARISAYIM").Replace(".0", ""))
         Assert.Empty(mesajlar)
         cariMenu.Dispose()
