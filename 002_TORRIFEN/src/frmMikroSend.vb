@@ -46,11 +46,19 @@ Public Class frmMikroSend
         If Me.Islem = Tip.VeriAl Then
 
             For Each s As String In Synchronizer.Get.StartSenkron
+                If worker.CancellationPending Then
+                    e.Cancel = True
+                    Exit For
+                End If
                 MesajYaz(s)
             Next
 
         ElseIf Me.Islem = Tip.VeriBosalt Then
             For Each s As String In Synchronizer.Get.EvrakGonder
+                If worker.CancellationPending Then
+                    e.Cancel = True
+                    Exit For
+                End If
                 MesajYaz(s)
             Next
         End If
@@ -61,7 +69,12 @@ Public Class frmMikroSend
     ''' </summary>
     Private Sub worker_complete(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles worker.RunWorkerCompleted
         GC.Collect()
-        Me.Close()
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message)
+        End If
+        If Not e.Cancelled Then
+            Me.Close()
+        End If
     End Sub
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 

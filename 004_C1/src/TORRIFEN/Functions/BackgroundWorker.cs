@@ -5,21 +5,24 @@ namespace TORRIFEN.Functions
 {
     public class DoWorkEventArgs : EventArgs
     {
+        public bool Cancel { get; set; }
     }
 
     public class RunWorkerCompletedEventArgs : EventArgs
     {
-        public RunWorkerCompletedEventArgs(Exception error)
+        public RunWorkerCompletedEventArgs(Exception error, bool cancelled)
         {
             Error = error;
+            Cancelled = cancelled;
         }
 
         public Exception Error { get; }
+        public bool Cancelled { get; }
     }
 
     /// <summary>
-    /// Runs DoWork on a worker thread and raises RunWorkerCompleted, with any error DoWork threw,
-    /// on the thread that called RunWorkerAsync (the form's thread).
+    /// Runs DoWork on a worker thread and raises RunWorkerCompleted, with any error DoWork threw
+    /// and the Cancel it set, on the thread that called RunWorkerAsync (the form's thread).
     /// </summary>
     public class BackgroundWorker
     {
@@ -38,15 +41,16 @@ namespace TORRIFEN.Functions
             new Thread(() =>
             {
                 Exception error = null;
+                DoWorkEventArgs e = new DoWorkEventArgs();
                 try
                 {
-                    if (DoWork != null) DoWork(this, new DoWorkEventArgs());
+                    if (DoWork != null) DoWork(this, e);
                 }
                 catch (Exception ex)
                 {
                     error = ex;
                 }
-                ui.Post(s => { if (RunWorkerCompleted != null) RunWorkerCompleted(this, new RunWorkerCompletedEventArgs(error)); }, null);
+                ui.Post(s => { if (RunWorkerCompleted != null) RunWorkerCompleted(this, new RunWorkerCompletedEventArgs(error, e.Cancel)); }, null);
             }) { IsBackground = true }.Start();
         }
 
