@@ -182,6 +182,7 @@ Public Class frmYeniTahsilat
                 tahsilatKaydet()
             Catch ex As Exception
                 Logging.GetLog.ErrorLog(ex)
+                MsgBox("Kayıt Sırasında Hata Oluştu: " & ex.Message)
             Finally
                 Cursor.Current = Cursors.Default
             End Try
