@@ -40,13 +40,13 @@ Public Class DbRoute
         End Try
         Return Nothing
     End Function
-    Public Function tumRouteListe(ByVal cari_kodu As String, ByVal routeici As Boolean) As SqlServerCe.SqlCeResultSet
+    Public Function tumRouteListe(ByVal cari_kodu As String, ByVal rutDisi As Boolean) As SqlServerCe.SqlCeResultSet
         Application.DoEvents()
         Try
             Dim sql As String
             ' Used for a customer looked up outside the route. SIRA, YENİ BAKİYE and DURUM are
             ' fixed to 0 so the columns match the route query.
-            If routeici Then
+            If rutDisi Then
                 sql = String.Format(" SELECT  0 AS SIRA, WT_CARI.cr_kod AS KOD, WT_CARI.cr_ad AS AD, WT_CARI.cr_eski_bakiye AS [ESKİ BAKİYE], 0 AS [YENİ BAKİYE], WT_CADRES.ca_adres AS ADRES, WT_CADRES.ca_tel AS TELEFON, WT_CARI.cr_isk1 AS [1. İSKONTO],WT_CARI.cr_isk2 AS [2. İSKONTO], WT_CARI.cr_isk3 AS [3. İSKONTO], WT_CARI.cr_isk4 AS [4. İSKONTO], WT_CARI.cr_isk5 AS [5. İSKONTO], 0 AS DURUM, WT_CADRES.ca_no AS [ADRES NO],WT_CADRES.ca_not,WT_CARI.cr_fiyatno,WT_CARI.cr_isk_kod,WT_CARI.cr_risk_limiti " & _
                 " FROM         WT_CARI LEFT OUTER JOIN WT_CADRES ON WT_CARI.cr_id = WT_CADRES.ca_id where WT_CARI.cr_kod='{0}'", Replace(cari_kodu, "'", "''"))
             Else

@@ -223,12 +223,12 @@ Module MdlMain
         Exit Sub
     End Sub
 
-    Public Sub routeBul(ByVal ckod As String, ByVal routeici As Boolean)
+    Public Sub routeBul(ByVal ckod As String, ByVal rutDisi As Boolean)
         ' Lets pending UI messages run before the database read.
         Application.DoEvents()
         Dim reader As SqlCeResultSet
         Dim db As New DbRoute
-        reader = db.tumRouteListe(ckod, routeici)
+        reader = db.tumRouteListe(ckod, rutDisi)
         Try
         While (reader.Read())
             If reader(1) = ckod Then
