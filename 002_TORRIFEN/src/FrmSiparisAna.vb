@@ -72,14 +72,14 @@ Public Class FrmSiparisAna
                     toplam_ = toplam_ + ((CDec(C1FlexGrid1.Item(r, 8)) * _iskonto) / 100)
                 Next
 
-                Dim iskontotutari, miktar, kdvorani, kdvtutari As Decimal
-                Dim limitrate, exactprice, fixprice, fixrate, iskontoust As Decimal
-                iskontotutari = 0
-                kdvorani = 0
+                Dim iskontoOrani, miktar, kampanyaPayi, satirToplami As Decimal
+                Dim limitrate, exactprice, iskontoTutar, kdvTutar, iskontoust As Decimal
+                iskontoOrani = 0
+                kampanyaPayi = 0
                 iskontoust = 0
-                fixprice = 0
-                fixrate = 0
-                kdvtutari = 0
+                iskontoTutar = 0
+                kdvTutar = 0
+                satirToplami = 0
                 exactprice = 0
                 'iskontoyu satırlara sırayla atacak.
                 Dim tur As Integer = 0
@@ -110,32 +110,32 @@ Public Class FrmSiparisAna
                                         iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    iskontotutari = miktar
-                                    ' fixprice is the line's whole discount: the campaign percent
+                                    iskontoOrani = miktar
+                                    ' iskontoTutar is the line's whole discount: the campaign percent
                                     ' on the price after stock discount, plus the stock discount
                                     ' itself. Example: price 200, stock discount 10, campaign 5,
-                                    ' VAT 18 gives exactprice 180 and fixprice 9 + 20 = 29. VAT is
+                                    ' VAT 18 gives exactprice 180 and iskontoTutar 9 + 20 = 29. VAT is
                                     ' then (200 - 29) * 18 / 100 = 30.78, and the line total is
                                     ' 171 + 30.78 = 201.78.
-                                    fixprice = ((exactprice * miktar) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    iskontoTutar = ((exactprice * miktar) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     ' VAT is charged on the price after all discounts; column 7 is
                                     ' the rate in percent.
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
                                     ' Format returns a string that is converted back to Decimal,
                                     ' so each value is rounded to _maximumDigitFormat on its own.
-                                    ' kdvtutari was worked out from unrounded values, so the
+                                    ' satirToplami was worked out from unrounded values, so the
                                     ' rounded parts need not add up exactly.
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
                                     ' The row is saved before the grid cells change; the totals
                                     ' below read the grid, not the database.
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 ' This reset runs for every row, matched or not. iskontoust is
                                 ' only fetched when column 10 is nonzero, so without the reset a
@@ -160,22 +160,22 @@ Public Class FrmSiparisAna
                                     ' order total or the line's net price is zero, the line gets no
                                     ' campaign share.
                                     If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                        kdvorani = (exactprice / (toplam - toplam_)) * miktar 'hangi tutarlık urun için yapılır bu işlem bu satırın yeni oranını versin
-                                        iskontotutari = (kdvorani / exactprice) * 100 'yeni oranı parasal karşılığını versin
+                                        kampanyaPayi = (exactprice / (toplam - toplam_)) * miktar 'hangi tutarlık urun için yapılır bu işlem bu satırın yeni oranını versin
+                                        iskontoOrani = (kampanyaPayi / exactprice) * 100 'yeni oranı parasal karşılığını versin
                                     Else
-                                        iskontotutari = 0
+                                        iskontoOrani = 0
                                     End If
-                                    fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 iskontoust = 0
                             Next
@@ -194,18 +194,18 @@ Public Class FrmSiparisAna
                                             iskontoust = Format(iskontoust, MdlMain._maximumDigitFormat)
                                         End If
                                         exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                        iskontotutari = urunleri
-                                        fixprice = ((exactprice * urunleri) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                        fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                        kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                        fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                        fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                        iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                        kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                        sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                        C1FlexGrid1.Item(t, 9) = fixrate
-                                        C1FlexGrid1.Item(t, 10) = fixprice
-                                        C1FlexGrid1.Item(t, 11) = kdvtutari
+                                        iskontoOrani = urunleri
+                                        iskontoTutar = ((exactprice * urunleri) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                        kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                        satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                        iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                        kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                        iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                        satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                        sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                        C1FlexGrid1.Item(t, 9) = kdvTutar
+                                        C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                        C1FlexGrid1.Item(t, 11) = satirToplami
                                     End If
                                     iskontoust = 0
                                 Next
@@ -225,22 +225,22 @@ Public Class FrmSiparisAna
                                         End If
                                         exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                         If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                            kdvorani = (exactprice / (toplam - toplam_)) * urunleri
-                                            iskontotutari = (kdvorani / exactprice) * 100
+                                            kampanyaPayi = (exactprice / (toplam - toplam_)) * urunleri
+                                            iskontoOrani = (kampanyaPayi / exactprice) * 100
                                         Else
-                                            iskontotutari = 0
+                                            iskontoOrani = 0
                                         End If
-                                        fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                        fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                        kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                        fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                        fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                        iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                        kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                        sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                        C1FlexGrid1.Item(t, 9) = fixrate
-                                        C1FlexGrid1.Item(t, 10) = fixprice
-                                        C1FlexGrid1.Item(t, 11) = kdvtutari
+                                        iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                        kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                        satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                        iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                        kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                        iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                        satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                        sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                        C1FlexGrid1.Item(t, 9) = kdvTutar
+                                        C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                        C1FlexGrid1.Item(t, 11) = satirToplami
                                     End If
                                     iskontoust = 0
                                 Next
@@ -261,22 +261,22 @@ Public Class FrmSiparisAna
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                        kdvorani = (exactprice / (toplam - toplam_)) * limitrate
-                                        iskontotutari = (kdvorani / exactprice) * 100
+                                        kampanyaPayi = (exactprice / (toplam - toplam_)) * limitrate
+                                        iskontoOrani = (kampanyaPayi / exactprice) * 100
                                     Else
-                                        iskontotutari = 0
+                                        iskontoOrani = 0
                                     End If
-                                    fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 iskontoust = 0
                             Next
@@ -300,22 +300,22 @@ Public Class FrmSiparisAna
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                        kdvorani = (exactprice / (toplam - toplam_)) * limitrate
-                                        iskontotutari = (kdvorani / exactprice) * 100
+                                        kampanyaPayi = (exactprice / (toplam - toplam_)) * limitrate
+                                        iskontoOrani = (kampanyaPayi / exactprice) * 100
                                     Else
-                                        iskontotutari = 0
+                                        iskontoOrani = 0
                                     End If
-                                    fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 iskontoust = 0
                             Next
@@ -342,22 +342,22 @@ Public Class FrmSiparisAna
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                        kdvorani = (exactprice / (toplam - toplam_)) * addition
-                                        iskontotutari = (kdvorani / exactprice) * 100
+                                        kampanyaPayi = (exactprice / (toplam - toplam_)) * addition
+                                        iskontoOrani = (kampanyaPayi / exactprice) * 100
                                     Else
-                                        iskontotutari = 0
+                                        iskontoOrani = 0
                                     End If
-                                    fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 iskontoust = 0
                             Next
@@ -386,22 +386,22 @@ Public Class FrmSiparisAna
                                     End If
                                     exactprice = CDec(C1FlexGrid1.Item(t, 8)) - ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
                                     If exactprice <> 0 AndAlso (toplam - toplam_) <> 0 Then
-                                        kdvorani = (exactprice / (toplam - toplam_)) * urunleri
-                                        iskontotutari = (kdvorani / exactprice) * 100
+                                        kampanyaPayi = (exactprice / (toplam - toplam_)) * urunleri
+                                        iskontoOrani = (kampanyaPayi / exactprice) * 100
                                     Else
-                                        iskontotutari = 0
+                                        iskontoOrani = 0
                                     End If
-                                    fixprice = ((exactprice * iskontotutari) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
-                                    fixrate = ((CDec(C1FlexGrid1.Item(t, 8)) - fixprice) * CDec(C1FlexGrid1.Item(t, 7))) / 100
-                                    kdvtutari = (CDec(C1FlexGrid1.Item(t, 8)) - fixprice) + fixrate
-                                    fixprice = Format(fixprice, MdlMain._maximumDigitFormat)
-                                    fixrate = Format(fixrate, MdlMain._maximumDigitFormat)
-                                    iskontotutari = Format(iskontotutari, MdlMain._maximumDigitFormat)
-                                    kdvtutari = Format(kdvtutari, MdlMain._maximumDigitFormat)
-                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontotutari, iskontoust, fixrate, fixprice, kdvtutari)
-                                    C1FlexGrid1.Item(t, 9) = fixrate
-                                    C1FlexGrid1.Item(t, 10) = fixprice
-                                    C1FlexGrid1.Item(t, 11) = kdvtutari
+                                    iskontoTutar = ((exactprice * iskontoOrani) / 100) + ((CDec(C1FlexGrid1.Item(t, 8)) * iskontoust) / 100)
+                                    kdvTutar = ((CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) * CDec(C1FlexGrid1.Item(t, 7))) / 100
+                                    satirToplami = (CDec(C1FlexGrid1.Item(t, 8)) - iskontoTutar) + kdvTutar
+                                    iskontoTutar = Format(iskontoTutar, MdlMain._maximumDigitFormat)
+                                    kdvTutar = Format(kdvTutar, MdlMain._maximumDigitFormat)
+                                    iskontoOrani = Format(iskontoOrani, MdlMain._maximumDigitFormat)
+                                    satirToplami = Format(satirToplami, MdlMain._maximumDigitFormat)
+                                    sipariste_listele.hareketGuncelle(sira, CInt(C1FlexGrid1.Item(t, 1)), iskontoOrani, iskontoust, kdvTutar, iskontoTutar, satirToplami)
+                                    C1FlexGrid1.Item(t, 9) = kdvTutar
+                                    C1FlexGrid1.Item(t, 10) = iskontoTutar
+                                    C1FlexGrid1.Item(t, 11) = satirToplami
                                 End If
                                 iskontoust = 0
                             Next
