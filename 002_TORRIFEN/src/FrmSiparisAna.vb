@@ -412,17 +412,14 @@ Public Class FrmSiparisAna
                 Dim topf As Decimal
                 Dim topfiskonto As Decimal
                 Dim topfkdv As Decimal
-                Dim topfkdvtutari As Decimal
                 topf = 0
                 topfiskonto = 0
                 topfkdv = 0
-                topfkdvtutari = 0
 
                 For r As Integer = 1 To C1FlexGrid1.Rows.Count - 1
                     topf = topf + CDec(C1FlexGrid1.Item(r, 8))
                     topfiskonto = topfiskonto + CDec(C1FlexGrid1.Item(r, 10))
                     topfkdv = topfkdv + CDec(C1FlexGrid1.Item(r, 9))
-                    topfkdvtutari = topfkdvtutari + CDec(C1FlexGrid1.Item(r, 11))
                 Next
 
                 Dim ilkiskonto As Decimal
