@@ -394,7 +394,6 @@ Public Class FrmFaturaAna
                 Dim genelToplam As Decimal = 0
                 Dim iskontoToplam As Decimal = 0
                 Dim kdvToplam As Decimal = 0
-                Dim iskontoSonrasiToplam As Decimal = 0
                 Dim tevkifatToplam As Decimal = 0
                 ' Column 8 sums to the gross total, 10 to the discount, 18 to withholding and 9 to
                 ' VAT.
@@ -409,7 +408,6 @@ Public Class FrmFaturaAna
                     Else
                         kdvToplam += CDec(ExGridView1(i, 9))
                     End If
-                    iskontoSonrasiToplam += CDec(ExGridView1(i, 11))
                 Next
                 Dim indirim_sonuç As Decimal
                 Dim eskiIskontoToplam As Decimal = iskontoToplam
