@@ -101,9 +101,9 @@ Public Class frmBelgeGiris
                 Case Evrak.Sevk
                     sNo = CInt(Config.GetConfig.GetValue(CParams.SevkSira, "1"))
             End Select
-            ' A saved number above the record maximum is advanced by one; otherwise the record
-            ' maximum is used as it is. For example, saved 5 and maximum 3 give 6, while saved 3
-            ' or 7 with maximum 7 give 7.
+            ' maxSNo is already the highest number on record plus one. A saved number above it is
+            ' advanced by one; otherwise maxSNo is used as it is. For example, saved 5 and maxSNo 3
+            ' give 6, while saved 3 or 7 with maxSNo 7 give 7.
             If sNo > maxSNo Then
                 txtSira.Text = sNo + 1
             Else
