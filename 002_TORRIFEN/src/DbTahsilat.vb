@@ -93,22 +93,12 @@ Public Class DbTahsilat
 
         Else
 
-            result = True
+            sqlQue = String.Format("UPDATE WT_TAHSILAT SET tah_cesit ='{0}', tah_kart_no ='{1}', tah_cek_tip ={2}," & _
+                                                        "tah_banka_ad ='{3}', tah_sube_ad ='{4}', tah_keside_tarih = '{5}', tah_keside_eden ='{6}', " & _
+                                                        "tah_cek_no ='{7}', tah_hesap_no ='{8}', tah_tutar = @tutar WHERE (tah_satir = {9}) AND (tah_sira = {10})", _
+                                                        Replace(cesit, "'", "''"), Replace(kartNo, "'", "''"), cektip, Replace(bankaAd, "'", "''"), Replace(subeAd, "'", "''"), Replace(kesideTarih, "'", "''"), Replace(kesideci, "'", "''"), Replace(cekNo, "'", "''"), Replace(hesapNo, "'", "''"), satir, sira)
 
-            If result Then
-
-                sqlQue = String.Format("UPDATE WT_TAHSILAT SET tah_cesit ='{0}', tah_kart_no ='{1}', tah_cek_tip ={2}," & _
-                                                            "tah_banka_ad ='{3}', tah_sube_ad ='{4}', tah_keside_tarih = '{5}', tah_keside_eden ='{6}', " & _
-                                                            "tah_cek_no ='{7}', tah_hesap_no ='{8}', tah_tutar = @tutar WHERE (tah_satir = {9}) AND (tah_sira = {10})", _
-                                                            Replace(cesit, "'", "''"), Replace(kartNo, "'", "''"), cektip, Replace(bankaAd, "'", "''"), Replace(subeAd, "'", "''"), Replace(kesideTarih, "'", "''"), Replace(kesideci, "'", "''"), Replace(cekNo, "'", "''"), Replace(hesapNo, "'", "''"), satir, sira)
-
-                _tahKayit = True
-
-            Else
-
-                _tahKayit = False
-
-            End If
+            _tahKayit = True
 
         End If
 
