@@ -1286,7 +1286,7 @@ Public Class Cls_Hareket_Print
         Dim i As Integer = 0
         Dim j As Integer = 1
         Dim e As Integer = 0
-        While hareketDt.Rows.Count > 0 AndAlso TORRIFEN.Data.Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  WT_STOKDEPOZITO.sd_dp_stk_id FROM WT_STOKDEPOZITO INNER JOIN  WT_STOK ON WT_STOKDEPOZITO.sd_dp_stk_id = WT_STOK.stk_id WHERE (WT_STOK.stk_kod = '{0}')", Replace(hareketDt.Rows(0).Item(0).ToString, "'", "''"))) <> 0
+        While hareketDt.Rows.Count > 0 AndAlso depozitoId(hareketDt.Rows(0).Item(0).ToString) <> 0
             hareketDt.Rows.RemoveAt(0)
         End While
         While i < hareketDt.Rows.Count
@@ -1305,7 +1305,7 @@ Public Class Cls_Hareket_Print
                     ' A line that does not merge is looked up in WT_STOKDEPOZITO by stock code. A
                     ' result of 0 keeps it and moves j on. Any other id drops the line from the
                     ' printout.
-                    e = TORRIFEN.Data.Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  WT_STOKDEPOZITO.sd_dp_stk_id FROM WT_STOKDEPOZITO INNER JOIN  WT_STOK ON WT_STOKDEPOZITO.sd_dp_stk_id = WT_STOK.stk_id WHERE (WT_STOK.stk_kod = '{0}')", Replace(hareketDt.Rows(j).Item(0).ToString, "'", "''")))
+                    e = depozitoId(hareketDt.Rows(j).Item(0).ToString)
                     If e = 0 Then
                         j += 1
                     Else
@@ -1318,6 +1318,13 @@ Public Class Cls_Hareket_Print
             j = i + 1
         End While
     End Sub
+
+    ''' <summary>
+    ''' The deposit item id of stock code kod in WT_STOKDEPOZITO, or 0 when it is no deposit item.
+    ''' </summary>
+    Private Function depozitoId(ByVal kod As String) As Integer
+        Return TORRIFEN.Data.Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  WT_STOKDEPOZITO.sd_dp_stk_id FROM WT_STOKDEPOZITO INNER JOIN  WT_STOK ON WT_STOKDEPOZITO.sd_dp_stk_id = WT_STOK.stk_id WHERE (WT_STOK.stk_kod = '{0}')", Replace(kod, "'", "''")))
+    End Function
 
     ''' <summary>
     ''' Maps Turkish letters to plain Latin ones and drops apostrophes. This runs after padding, so
