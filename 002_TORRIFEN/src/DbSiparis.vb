@@ -126,13 +126,14 @@ Public Class DbSiparis
                     Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_SIPARIS (sip_sira, sip_satir, sip_tarih, sip_stk_id, sip_stk_miktar,sip_fiyat, sip_isk1, sip_isk2, sip_isk3, sip_isk4, sip_isk5, sip_tutar, sip_kdv_oran, sip_sk_id, sip_doviz_ad, sip_doviz_kur, sip_doviz_tutar, sip_ara_tutar, sip_kdv_tutar, sip_isk_tutar) VALUES(@sira, @satir,'{0}', @sid, @miktar, @fiyat, @isk1, @isk2, @isk3, @isk4,@isk5, @tutar, @kdvOran, @kampanya, @dovizAd, @dovizKur, @dovizTutar, @araTutar, @kdvTutar, @iskTutar)", Replace(tarih, "'", "''")), prmSip.ToArray)
                 Catch ex As Exception
                     Logging.GetLog.ErrorLog(ex)
+                    Exit Sub
                 End Try
                 ' The WT_SIPARISBARKOD record is written only while _sipKayit is False. The flag
                 ' is then set, so later calls skip this step until it is cleared.
                 If Not _sipKayit Then
                     Dim sd As Integer = 0
                     sd = Factory.Nesne.ExecScalar(Of Integer)(String.Format("SELECT  sip_id FROM WT_SIPARIS WHERE  (sip_sira = {0}) AND (sip_satir = {1})", sira, satir))
-                    Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_SIPARISBARKOD (s_sira, s_sid, s_miktar,s_sd) VALUES ('{0}', '{1}', '{2}', '{3}')", sira, sid, miktar, sd))
+                    Factory.Nesne.ExecQuery(String.Format("INSERT INTO WT_SIPARISBARKOD (s_sira, s_sid, s_miktar,s_sd) VALUES ('{0}', '{1}', @miktar, '{2}')", sira, sid, sd), Prm.Get("@miktar", miktar, SqlDbType.Money))
                     _sipKayit = True
                 End If
 
@@ -244,9 +245,9 @@ Public Class DbSiparis
                 ' replaces both item and quantity. Same item and same quantity leaves the row
                 ' unchanged.
                 If stokKodu = stokKod And miktr <> miktar Then
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET  sip_stk_miktar ={0} WHERE (sip_sk_id = - 1) AND (sip_isk5 = {1})", miktr, sipId))
+                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET  sip_stk_miktar = @miktar WHERE (sip_sk_id = - 1) AND (sip_isk5 = {0})", sipId), Prm.Get("@miktar", miktr, SqlDbType.Money))
                 ElseIf stokKodu <> stokKod Then
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET  sip_stk_id = '{0}',sip_stk_miktar ={1} WHERE (sip_sk_id = - 1) AND (sip_isk5 = {2})", sid, miktr, sipId))
+                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET  sip_stk_id = '{0}',sip_stk_miktar = @miktar WHERE (sip_sk_id = - 1) AND (sip_isk5 = {1})", sid, sipId), Prm.Get("@miktar", miktr, SqlDbType.Money))
                 End If
             End If
         Catch ex As Exception
@@ -293,7 +294,9 @@ Public Class DbSiparis
     Public Sub hareketGuncelle(ByVal sira As Integer, ByVal satir As Integer, ByVal cariIsk As Decimal, ByVal stokIsk As Decimal, ByVal kdvTutar As Decimal _
                                 , ByVal iskTutar As Decimal, ByVal genelTutar As Decimal)
         Try
-            Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET sip_isk1 = '{0}', sip_isk2 = '{1}', sip_kdv_tutar = '{2}', sip_isk_tutar = '{3}', sip_tutar = '{4}' WHERE (sip_sira = {5}) AND (sip_satir = '{6}')", stokIsk, cariIsk, kdvTutar, iskTutar, genelTutar, sira, satir))
+            Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SIPARIS SET sip_isk1 = @stokIsk, sip_isk2 = @cariIsk, sip_kdv_tutar = @kdvTutar, sip_isk_tutar = @iskTutar, sip_tutar = @genelTutar WHERE (sip_sira = {0}) AND (sip_satir = '{1}')", sira, satir), _
+                Prm.Get("@stokIsk", stokIsk, SqlDbType.Money), Prm.Get("@cariIsk", cariIsk, SqlDbType.Money), Prm.Get("@kdvTutar", kdvTutar, SqlDbType.Money), _
+                Prm.Get("@iskTutar", iskTutar, SqlDbType.Money), Prm.Get("@genelTutar", genelTutar, SqlDbType.Money))
         Catch ex As Exception
             Logging.GetLog.ErrorLog(ex)
         End Try

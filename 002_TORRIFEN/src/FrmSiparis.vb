@@ -221,21 +221,17 @@ Public Class FrmSiparis
         End If
     End Sub
 
-    ''' <summary>
-    ''' This reassigns the shared sdt; afterwards it holds the list for stokKod instead of the order
-    ''' tab's product.
-    ''' </summary>
     Private Function kampanyaListe(ByVal stokKod As String) As Dictionary(Of Integer, String)
         Dim liste As New Dictionary(Of Integer, String)
         Dim kampanyadb As New DbSKampanya
         '        Promosyon Listesi çekilir
-        sdt = kampanyadb.KampanyaListe(stokKod, _cariKod)
+        Dim kampanyalar As DataTable = kampanyadb.KampanyaListe(stokKod, _cariKod)
         liste.Add(-1, "Kampanya Yok")
-        For i As Integer = 0 To sdt.Rows.Count - 1
+        For i As Integer = 0 To kampanyalar.Rows.Count - 1
             ' Here column 0 is the campaign id and column 1 its name, the reverse of sKampanyaList
             ' where the id is in column 1. Key -1 stands for no campaign and matches the -1 check
             ' in siparisEkle.
-            liste.Add(sdt.Rows(i)(0), sdt.Rows(i)(1))
+            liste.Add(kampanyalar.Rows(i)(0), kampanyalar.Rows(i)(1))
         Next
         Return liste
     End Function
@@ -540,8 +536,7 @@ Public Class FrmSiparis
                     End If
 
                     If minTutar <= fiyat * miktar Then
-                        iskYuz = Val(sdt.Rows(KampanyaCode1)(4))
-                        iskPara = (((fiyat * miktar) * iskYuz) / 100)
+                        iskPara = iskPara + Val(sdt.Rows(KampanyaCode1)(5))
                     End If
 
             End Select
@@ -822,8 +817,7 @@ Public Class FrmSiparis
                     End If
 
                     If minTutar <= _fiyat * _miktar Then
-                        iskYuz = Val(promosyonDt.Rows(0)(4))
-                        iskPara = (((_fiyat * _miktar) * iskYuz) / 100)
+                        iskPara = iskPara + Val(promosyonDt.Rows(0)(5))
                     End If
 
             End Select

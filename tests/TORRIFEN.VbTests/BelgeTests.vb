@@ -201,6 +201,40 @@ Public Class BelgeTests
         Assert.Equal(0D, Sayi("SELECT COUNT(*) FROM WT_SIPARIS") + Sayi("SELECT COUNT(*) FROM WT_CHAREKET"))
     End Sub
 
+    <Fact>
+    Public Sub OrderCampaignsGiveTheirDiscountOnTheLineAndInTheBulkList()
+        ' Type 17 for both items: from 100, 10 % and then 5 off; type 1 for the customer: 10 % on every line.
+        Ekle("WT_KAMPANYA", {50, "K50", 17, 10D, 5D, 100D, 0, 0}, {51, "K51", 17, 10D, 5D, 100D, 0, 0}, {52, "K52", 1, 10D, 0D, 0D, 0, 0})
+        Ekle("WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id)", {50, 101, 0, 201}, {51, 102, 0, 201})
+        Ekle("WT_CARIKAMPANYA (ck_cr_id, ck_kmp_id)", {201, 52})
+        MusteriAc("C001", Function(m) m.sip)
+        seri = "S"
+        Acik(Of FrmSiparisListe).btn_yeni.PerformClick()
+        Dim sip As FrmSiparis = Acik(Of FrmSiparis)()
+        Enter(sip.txt_barkod, "8690000000011")
+        sip.txt_miktar.Text = "12" : sip.kampanya.SelectedIndex = 1
+        ' Toplu Sipariş: the campaign column of S002 is entered before the order tab's line is saved.
+        sip.TabControl1.SelectedIndex = 2
+        sip.cmbFiltre.SelectedIndex = 1 : sip.txtFilter.Text = "Meyve" : sip.Button2.PerformClick()
+        sip.C1FlexGrid1.Row = 1 : sip.C1FlexGrid1.Col = 4
+        sip.TabControl1.SelectedIndex = 0
+        sip.btn_kaydet.PerformClick()
+        ' 12 × 11 = 132: 13,20 and 5; 4 × 25,75 = 103: 10,30 and 5.
+        sip.TabControl1.SelectedIndex = 2
+        sip.C1FlexGrid1(1, 3) = 4D : sip.C1FlexGrid1(1, 4) = "51"
+        sip.Button3.PerformClick()
+        Assert.Equal("101:50:18.2|102:51:15.3", Factory.Nesne.ExecScalar(Of String)("SELECT GROUP_CONCAT(sip_stk_id || ':' || sip_sk_id || ':' || sip_isk_tutar, '|') FROM (SELECT * FROM WT_SIPARIS ORDER BY sip_stk_id)"))
+        ' The customer's campaign, which the list offers once the order carries one, rewrites each
+        ' line with 10 % of what is left after the line's own discount: 18,20 + 11,38 on 132, 1 % VAT.
+        Factory.Nesne.ExecQuery("UPDATE WT_CHAREKET SET char_ck_id = 52")
+        sip.TabControl1.SelectedIndex = 0
+        sip.sipListe.PerformClick()
+        Dim ana As FrmSiparisAna = Acik(Of FrmSiparisAna)()
+        ana.kampanya.SelectedIndex = 1
+        ana.btn_kaydet.PerformClick()
+        Assert.Equal("29.58:1.02:103.44|24.07:7.89:86.83", Factory.Nesne.ExecScalar(Of String)("SELECT GROUP_CONCAT(sip_isk_tutar || ':' || sip_kdv_tutar || ':' || sip_tutar, '|') FROM (SELECT * FROM WT_SIPARIS ORDER BY sip_stk_id)"))
+    End Sub
+
     ''' <summary>
     ''' SiparisMiktar decides what an order beyond the van's stock (42 of S001, 234 in all depots) does.
     ''' </summary>
