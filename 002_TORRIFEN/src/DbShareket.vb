@@ -265,7 +265,7 @@ Public Class DbShareket
                         Dim sorgu As String = String.Empty
                         If csmid = 0 Then 'insert
                             sorgu = String.Format("INSERT INTO WT_CARISTOKMIKTAR(csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES ({0}, {1},@miktar,0,@miktar)", cariid, depozito_id)
-                            Factory.Nesne.ExecQuery(sorgu, Prm.Get("@miktar", miktar, SqlDbType.Money))
+                            Factory.Nesne.ExecQuery(sorgu, Prm.Get("@miktar", hesaplanmiktar, SqlDbType.Money))
                         Else
                             ' kalan is recomputed from the totals, not from the stored value, e.g.
                             ' verilen 30 and alinan 10 plus 6 give verilen 36 and kalan 26.
@@ -501,14 +501,14 @@ Public Class DbShareket
                     Logging.GetLog.ErrorLog(ex)
                 End Try
             End Using
-            If stokID <> 0 Then
+            If stokID <> -1 Then
                 insertFlag = False
                 ' With the same stock, only the quantity is changed. A different stock rewrites
                 ' both the stock id and the quantity.
                 If stokID = hedef_stokID And miktr <> stok_miktarı Then
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SHAREKET SET  shar_stk_miktar ={0} WHERE (shar_sk_id = - 1) AND (shar_isk5 = {1})", miktr, sharId))
+                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SHAREKET SET  shar_stk_miktar = @miktar WHERE (shar_sk_id = - 1) AND (shar_isk5 = {0})", sharId), Prm.Get("@miktar", miktr, SqlDbType.Money))
                 ElseIf stokID <> hedef_stokID Then
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SHAREKET SET  shar_stk_id = '{0}',shar_stk_miktar ={1} WHERE (shar_sk_id = - 1) AND (shar_isk5 = {2})", hedef_stokID, miktr, sharId))
+                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_SHAREKET SET  shar_stk_id = '{0}',shar_stk_miktar = @miktar WHERE (shar_sk_id = - 1) AND (shar_isk5 = {1})", hedef_stokID, sharId), Prm.Get("@miktar", miktr, SqlDbType.Money))
                 End If
             End If
         Catch ex As Exception

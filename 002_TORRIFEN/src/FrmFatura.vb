@@ -749,8 +749,7 @@ Public Class FrmFatura
                         vergiHesaplamaMatrahi = vergiHesaplamaMatrahi + ((fiyat * miktar * iskontoY) / 100)
                     End If
                     If iskonto <= fiyat * miktar Then
-                        iskontoY = Val(sdt.Rows(kampanyaId).Item(4))
-                        vergiHesaplamaMatrahi = (fiyat * miktar * iskontoY) / 100
+                        vergiHesaplamaMatrahi = vergiHesaplamaMatrahi + Val(sdt.Rows(kampanyaId).Item(5))
                     End If
             End Select
         End If
@@ -1050,8 +1049,7 @@ Public Class FrmFatura
                         vergiHesaplamaMatrahi = vergiHesaplamaMatrahi + ((_fiyat * _miktar * iskontoY) / 100)
                     End If
                     If iskonto <= _fiyat * _miktar Then
-                        iskontoY = Val(kampanyaTablosu.Rows(0).Item(4))
-                        vergiHesaplamaMatrahi = (_fiyat * _miktar * iskontoY) / 100
+                        vergiHesaplamaMatrahi = vergiHesaplamaMatrahi + Val(kampanyaTablosu.Rows(0).Item(5))
                     End If
             End Select
         End If

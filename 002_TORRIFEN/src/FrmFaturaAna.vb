@@ -584,7 +584,7 @@ Public Class FrmFaturaAna
         End If
 
         If ExGridView1.RowCount > 0 AndAlso Not ExGridView1(ExGridView1.CurrentRowIndex, 0) Is Nothing _
-        And ExGridView1.CurrentRowIndex >= 0 And ExGridView1(ExGridView1.CurrentRowIndex, 8) <> "0" Then
+        AndAlso ExGridView1.CurrentRowIndex >= 0 AndAlso ExGridView1(ExGridView1.CurrentRowIndex, 8) <> "0" Then
             Dim cevap As String = MsgBox("Çıkarmak İstediğinize Emin Misiniz?", MsgBoxStyle.YesNo, "UYARI")
             If cevap = vbYes Then
                 Cursor.Current = Cursors.WaitCursor

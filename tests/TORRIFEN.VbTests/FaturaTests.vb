@@ -159,7 +159,7 @@ Public Class FaturaTests
         ' Every campaign: limit 100, 10 %, 5 off, 1 free for each 5; the line is 12 of S4 at 10.
         Dim beklenen As New Dictionary(Of Integer, Decimal()) From {
             {1, {12, 0}}, {2, {60, 0}}, {3, {5, 0}}, {4, {12, 0}}, {5, {5, 0}}, {6, {0, 2}}, {7, {12, 2}}, {8, {60, 2}}, {9, {12, 2}},
-            {10, {5, 2}}, {11, {5, 2}}, {12, {72, 0}}, {13, {17, 0}}, {14, {17, 0}}, {15, {72, 0}}, {16, {17, 0}}, {17, {12, 0}},
+            {10, {5, 2}}, {11, {5, 2}}, {12, {72, 0}}, {13, {17, 0}}, {14, {17, 0}}, {15, {72, 0}}, {16, {17, 0}}, {17, {17, 0}},
             {24, {0, 0}}, {26, {5, 0}}, {30, {0, 0}}}
         For Each k In beklenen
             ' 24: type 4 below its limit of 200; 26: type 16 below it; 30: type 3 taking 500 off 120.
@@ -178,6 +178,12 @@ Public Class FaturaTests
         Assert.Equal({"İskonto fatura tutarından büyük olduğu için uygulanamıyor."}, mesajlar)
         Assert.Equal(100D - 6 * 2, Deger(Of Decimal)("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id = 3"))
 
+        ' An invoice without lines has nothing to take off.
+        Using bos As New FrmFaturaAna With {.sira = fatura.sira + 1}
+            bos.Show()
+            bos.btn_cikar.PerformClick()
+        End Using
+
         ' Taking the type 6 line off the invoice takes its free goods too, and both stocks come back.
         Dim ana As New FrmFaturaAna With {.sira = fatura.sira}
         ana.Show()
@@ -190,6 +196,11 @@ Public Class FaturaTests
         Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (31, 4, 4, 5)")
         Satir(fatura, "8690004", "12", "K31")
         Assert.Equal(772D - 12 - 2, Deger(Of Decimal)("SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id = 4"))
+
+        ' A deposit item, 2 of S3 for each S4: the customer's first deposit balance holds 24.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKDEPOZITO VALUES (4, 3, 2, 1)")
+        Satir(fatura, "8690004", "12")
+        Assert.Equal("24.0|0.0|24.0", Deger(Of String)("SELECT csm_verilen || '|' || csm_alinan || '|' || cms_kalan FROM WT_CARISTOKMIKTAR"))
     End Sub
 
     <Fact>
@@ -229,9 +240,9 @@ Public Class FaturaTests
 
     <Fact>
     Public Sub BarcodesSearchesBulkSelectionAndTheVehicleStockCheck()
-        ' Campaign 40 gives S4 itself free, 1 for each 2.
-        Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (40, 'K40', 6, 0, 0, 0, 2, 1)")
-        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (40, 4, 4, 5)")
+        ' Campaign 40 gives S4 itself free, 1 for each 2; 41 gives S1 10 % and 5 off from 100.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (40, 'K40', 6, 0, 0, 0, 2, 1), (41, 'K41', 17, 10, 5, 100, 0, 0)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (40, 4, 4, 5), (41, 1, 0, 5)")
         Dim fatura As New FrmFatura With {.sira = New DbCHareket().maxSira()}
         fatura.Show()
         Satir(fatura, "999")                ' unknown: nothing found, so nothing to save
@@ -255,10 +266,12 @@ Public Class FaturaTests
         For i As Integer = 1 To grid.Rows.Count - 1
             If grid(i, 0) = "S4" Then grid(i, 3) = 4D : grid(i, 4) = "40"
             If grid(i, 0) = "S2" Then grid(i, 3) = 1D
+            If grid(i, 0) = "S1" Then grid(i, 3) = 3D : grid(i, 4) = "41"
         Next
         fatura.Button3.PerformClick()
         Assert.Equal({"Ürün adını boş geçemezsiniz!", "Araçta Yeterince Stok Bulunmamakta", "İşlem Tamamlandı !"}, mesajlar)
-        Assert.Equal("2:5.5|4:4.0|4:2.0", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM (SELECT * FROM WT_SHAREKET ORDER BY shar_stk_id, shar_satir)"))
+        Assert.Equal(20D, Deger(Of Decimal)("SELECT shar_isk_tutar FROM WT_SHAREKET WHERE shar_stk_id = 1"))   ' 3 × 50: 15 and 5
+        Assert.Equal("1:3.0|2:5.5|4:4.0|4:2.0", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM (SELECT * FROM WT_SHAREKET ORDER BY shar_stk_id, shar_satir)"))
         ' S2 is sold out: its stock row stays, at 0; S4 gives 4 and 2 free.
         Assert.Equal("0.0|994.0", Deger(Of String)("SELECT GROUP_CONCAT(sm_miktar, '|') FROM (SELECT sm_miktar FROM WT_STOKMIKTAR WHERE sm_stok_id IN (2, 4) ORDER BY sm_stok_id)"))
     End Sub
