@@ -264,6 +264,7 @@ Public Class frmDepoSevk
                 End If
 
                 stokHareket.hareketSil(lsira, lsatir)
+                yenieklenen.RemoveAll(Function(s) s.sira = lsira And s.satir = lsatir)
                 gridData.Rows.RemoveAt(ExGridView1.CurrentRowIndex)
             End If
         End If
@@ -295,7 +296,9 @@ Public Class frmDepoSevk
                 stokmiktar.stokMiktarGuncelle(satir.stokkod, _depoKod, Miktar - satir.miktar)
             End If
             stokHareket.hareketSil(satir.sira, satir.satir)
-            gridData.Rows.RemoveAt(ExGridView1.CurrentRowIndex)
+            For Each r As DataRow In gridData.Select(String.Format("sira = {0} AND satir = {1}", satir.sira, satir.satir))
+                gridData.Rows.Remove(r)
+            Next
         Next
     End Sub
 
@@ -520,7 +523,7 @@ Public Class frmDepoSevk
                         ' stock record, and exactly zero removes it.
                         Dim kalan As Decimal = miktar - adet
                         If _evrakTip = Tip.Giris Then kalan = miktar + adet
-                        If adet = 0 Then
+                        If kalan = 0 Then
                             stokmiktar.stokMiktarSil(stokKod, _depoKod)
                             If comboHedefDepo.SelectedIndex > -1 Then
                                 Dim bolunmus As String() = comboHedefDepo.SelectedItem.ToString().Split("-")

@@ -162,6 +162,13 @@ Public Class DigerIslerTests
         ' One line of the document the dialog numbered and dated: from the chosen depot into the van.
         Dim gun As String = Today.AddDays(-2).ToString("yyyy-MM-dd")
         Assert.Equal("4|0|10.0|AY|1|1|2|111.1|" & gun, Deger(Of String)("SELECT shar_cins || '|' || shar_tip || '|' || shar_stk_miktar || '|' || shar_evrak_seri || '|' || shar_evrak_sira || '|' || shar_kdepo || '|' || shar_hdepo || '|' || shar_tutar || '|' || SUBSTR(shar_tarih, 1, 10) FROM WT_SHAREKET"))
+        ' A second entry taken back with Sil is not taken back again by No.
+        Gir(f, "barkod", "8690000000011", "barkod_KeyDown")
+        Gir(f, "miktar", "5", "miktar_KeyDown")
+        Ctl(Of DataGrid)(f, "ExGridView1").CurrentRowIndex = 1
+        cevaplar.Enqueue("Yes")
+        Ctl(Of Button)(f, "Button1").PerformClick()
+        Assert.Equal(52D, Stok(101))
         ' Toplu Yükleme: a load adds to the van, whatever the van held.
         TopluMiktar(f, "Meyve", 30D)
         Assert.True(CBool(Ctl(Of C1FlexGrid)(f, "C1FlexGrid1")(1, 5)))
@@ -208,9 +215,16 @@ Public Class DigerIslerTests
         Ctl(Of TabControl)(f, "TabControl1").SelectedIndex = 1
         Ctl(Of Button)(f, "BtnBosalt").PerformClick()
         Assert.Equal(20D, Stok(102))
+        ' A ticked row whose quantity is then edited to 0 takes nothing off the van.
+        TopluMiktar(f, "Meyve", 4D)
+        Ctl(Of C1FlexGrid)(f, "C1FlexGrid1")(1, 4) = 0D
+        cevaplar.Enqueue("Yes")
+        Ctl(Of TabControl)(f, "TabControl1").SelectedIndex = 1
+        Ctl(Of Button)(f, "BtnBosalt").PerformClick()
+        Assert.Equal(20D, Stok(102))
         cevaplar.Enqueue("Yes")
         f.Close()
-        Assert.Equal(1, Deger(Of Integer)("SELECT COUNT(*) FROM WT_SHAREKET WHERE shar_cins = 5 AND shar_evrak_seri = 'AB'"))
+        Assert.Equal("4.0|0.0", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_miktar, '|') FROM WT_SHAREKET WHERE shar_cins = 5 AND shar_evrak_seri = 'AB'"))
         Assert.Equal("1", ayarlar("SevkSira"))
     End Sub
 
