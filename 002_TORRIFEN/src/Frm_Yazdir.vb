@@ -349,7 +349,7 @@ Public Class Frm_Yazdir
                 End If
 
             Case "Açık/Kapalı"
-                sonuc = cariDt.Rows(0).Item(5).ToString
+                sonuc = faturaDurum
                 ' Uses a fixed width of 6 instead of the plan's Uzunluk, and longer values are not
                 ' cut.
                 length = 6
