@@ -63,6 +63,8 @@ namespace TORRIFEN.Tests
             work.Filter = "";
             Assert.Contains("PW_001_BARKOD", work.BarkodSql);
             Assert.Contains("CONVERT(DATETIME, '', 102)", work.BarkodSql);
+            work.FirmaKod = "002";
+            Assert.Contains("PW_002_BANKA", work.BankaSql);
         }
     }
 }

@@ -89,7 +89,7 @@ namespace TORRIFEN.Functions
                                                                                 "WHERE     (depo_id = dbo.PW_" + _FirmaKod + "_Depo_Id(N'{0}') or depo_id is null) and (tip_id=1) GROUP BY stok_id, cari_id) as tbl where fiyat is not null",
                                                                                  Filter, Filter); } }
         public string IskontoMatrisleri { get { return ""; } }
-        public string BankaSql { get { return "SELECT     bnk_id, bnk_kod, bnk_ad  FROM         PW_001_BANKA"; } }
+        public string BankaSql { get { return "SELECT     bnk_id, bnk_kod, bnk_ad  FROM         PW_" + _FirmaKod + "_BANKA"; } }
         public string CariFoySql { get { throw new System.NotSupportedException(); } }
         public string DonemKod
         {
