@@ -494,10 +494,10 @@ Public Class FrmSiparisAna
             End If
             Dim deger As Integer = 0
             For k As Integer = 0 To cdt.Rows.Count - 1
-                ' strKamp is empty when sira is 0, so a new order lists no campaigns. A campaign
-                ' row whose name is null is listed as an empty entry, keeping combo indexes in
-                ' cdt row order.
-                If cdt.Rows.Item(k).Item(0) IsNot DBNull.Value And Not String.IsNullOrEmpty(strKamp(5)) Then
+                ' Every campaign of the customer is listed, as FrmFaturaAna lists them. Once the
+                ' order carries a campaign, a row whose name is null is listed as an empty entry,
+                ' keeping combo indexes in cdt row order.
+                If cdt.Rows.Item(k).Item(0) IsNot DBNull.Value Then
                     kampanya.Items.Add(cdt.Rows.Item(k).Item(0))
                     If cdt.Rows.Item(k).Item(0) = strKamp(5) Then
                         ' The +1 skips the "Kampanya Yok" entry at index 0.

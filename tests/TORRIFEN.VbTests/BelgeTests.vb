@@ -224,9 +224,8 @@ Public Class BelgeTests
         sip.C1FlexGrid1(1, 3) = 4D : sip.C1FlexGrid1(1, 4) = "51"
         sip.Button3.PerformClick()
         Assert.Equal("101:50:18.2|102:51:15.3", Factory.Nesne.ExecScalar(Of String)("SELECT GROUP_CONCAT(sip_stk_id || ':' || sip_sk_id || ':' || sip_isk_tutar, '|') FROM (SELECT * FROM WT_SIPARIS ORDER BY sip_stk_id)"))
-        ' The customer's campaign, which the list offers once the order carries one, rewrites each
-        ' line with 10 % of what is left after the line's own discount: 18,20 + 11,38 on 132, 1 % VAT.
-        Factory.Nesne.ExecQuery("UPDATE WT_CHAREKET SET char_ck_id = 52")
+        ' The customer's campaign, chosen in the order list, rewrites each line with 10 % of what is
+        ' left after the line's own discount: 18,20 + 11,38 on 132, 1 % VAT.
         sip.TabControl1.SelectedIndex = 0
         sip.sipListe.PerformClick()
         Dim ana As FrmSiparisAna = Acik(Of FrmSiparisAna)()
