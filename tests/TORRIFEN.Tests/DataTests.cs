@@ -139,6 +139,9 @@ namespace TORRIFEN.Tests
             c.SetValue(null);
             c.SetValue("");
             Assert.Equal(-3m, c.Read());
+            Speedy.Column tutar = new Speedy.Column(typeof(decimal), "AMOUNT");
+            tutar.SetValue(-3.5m);
+            Assert.Equal(-3.5m, tutar.Read());
             Column t = new Column(SqlDbType.NVarChar, "stk_ad", 50, false, false);
             t.SetValue(12);
             SqlCeParameter p = t.CreateParameter();

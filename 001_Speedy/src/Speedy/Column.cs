@@ -41,9 +41,9 @@ namespace Speedy
                 // match in any current culture.
                 switch (type) {
                     case "system.decimal":
-                        // Only digit-only text, with or without a leading minus, passes, so "3.5"
-                        // is silently skipped and the old value kept.
-                        if (DigitControl(value.ToString()))
+                        // '.' and ',' pass the digit check, so "3.5" is stored too; the parse uses
+                        // the current culture.
+                        if (DigitControl(value.ToString().Replace('.', '0').Replace(',', '0')))
                             SetValue(Convert.ToDecimal(value));
                         break;
 
