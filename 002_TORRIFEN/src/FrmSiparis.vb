@@ -1041,7 +1041,7 @@ Public Class FrmSiparis
         siparisKampanyaId = -1 'sipariş içerisindeki kampanya id'si
         ' Row 0 is the header row.
         For i As Integer = 1 To C1FlexGrid1.Rows.Count - 1
-            skod = C1FlexGrid1(i, 0)
+            Dim stokKodu As String = C1FlexGrid1(i, 0)
             ' Rows with an empty or non-positive quantity are skipped. An empty campaign cell
             ' becomes -1, meaning no campaign.
             If C1FlexGrid1(i, 3) IsNot DBNull.Value Then
@@ -1060,7 +1060,7 @@ Public Class FrmSiparis
                     siparisFiyati = C1FlexGrid1(i, 7)
                     siparisKdv = C1FlexGrid1(i, 8)
                     ' Every grid row saves with _crIsk1 as isk1 and zero for the other discounts.
-                    siparisEkle(skod, siparisMiktari, siparisFiyati, _crIsk1, 0, 0, 0, 0, siparisKdv, siparisKampanyaId)
+                    siparisEkle(stokKodu, siparisMiktari, siparisFiyati, _crIsk1, 0, 0, 0, 0, siparisKdv, siparisKampanyaId)
                 End If
             End If
         Next

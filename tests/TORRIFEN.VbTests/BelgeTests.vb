@@ -217,16 +217,15 @@ Public Class BelgeTests
         sip.TabControl1.SelectedIndex = 2
         sip.cmbFiltre.SelectedIndex = 1 : sip.txtFilter.Text = "Meyve" : sip.Button2.PerformClick()
         sip.C1FlexGrid1.Row = 1 : sip.C1FlexGrid1.Col = 4
+        ' The bulk list is saved while S001 waits on the order tab, which is saved after it.
+        sip.C1FlexGrid1(1, 3) = 4D : sip.C1FlexGrid1(1, 4) = "51"
+        sip.Button3.PerformClick()
         sip.TabControl1.SelectedIndex = 0
         sip.btn_kaydet.PerformClick()
         ' 12 × 11 = 132: 13,20 and 5; 4 × 25,75 = 103: 10,30 and 5.
-        sip.TabControl1.SelectedIndex = 2
-        sip.C1FlexGrid1(1, 3) = 4D : sip.C1FlexGrid1(1, 4) = "51"
-        sip.Button3.PerformClick()
         Assert.Equal("101:50:18.2|102:51:15.3", Factory.Nesne.ExecScalar(Of String)("SELECT GROUP_CONCAT(sip_stk_id || ':' || sip_sk_id || ':' || sip_isk_tutar, '|') FROM (SELECT * FROM WT_SIPARIS ORDER BY sip_stk_id)"))
         ' The customer's campaign, chosen in the order list, rewrites each line with 10 % of what is
         ' left after the line's own discount: 18,20 + 11,38 on 132, 1 % VAT.
-        sip.TabControl1.SelectedIndex = 0
         sip.sipListe.PerformClick()
         Dim ana As FrmSiparisAna = Acik(Of FrmSiparisAna)()
         ana.kampanya.SelectedIndex = 1
