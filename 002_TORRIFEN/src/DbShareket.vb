@@ -222,12 +222,13 @@ Public Class DbShareket
                             prmRepColl.AddItem(Prm.Get("@evrak_seri", evrak_seri, SqlDbType.NVarChar))
                             prmRepColl.AddItem(Prm.Get("@evrak_sira", evrak_sira, SqlDbType.Int))
                             prmRepColl.AddItem(Prm.Get("@tarih", tarih, SqlDbType.DateTime))
+                            prmRepColl.AddItem(Prm.Get("@miktar", hesaplanmiktar, SqlDbType.Money))
                             Factory.Nesne.ExecQuery("INSERT INTO WT_SHAREKET (shar_sira, shar_cins, shar_tip, shar_satir, shar_tarih, shar_stk_id, shar_stk_miktar," & _
                                                     "shar_fiyat, shar_isk1, shar_isk2, shar_isk3, shar_isk4," & _
                                                     "shar_isk5, shar_tutar, shar_kdv_oran," & _
                                                     "shar_sk_id, shar_doviz_ad, shar_doviz_kur, shar_doviz_tutar, shar_ara_tutar," & _
                                                     " shar_kdv_tutar, shar_isk_tutar,shar_evrak_seri,shar_evrak_sira) VALUES (" & sira & ", " & 2 & ", " & 1 & _
-                                                    ", " & (satir + 1) & ", @tarih, '" & depozito_id & "', " & hesaplanmiktar & _
+                                                    ", " & (satir + 1) & ", @tarih, '" & depozito_id & "', @miktar" & _
                                                     ", 0 ,0,0,0,0,0,0,0,-1,'',0, 0,0,0,0,@evrak_seri,@evrak_sira)", prmRepColl.ToArray)
                         ElseIf depozito_id <> 0 Then 'depozito miktar ve stok miktar varsa
                             ' The existing deposit line grows by this line's share, e.g. 24
@@ -432,7 +433,7 @@ Public Class DbShareket
                         alinan = alinan
                         kalan = kalan - depozito_mktr_sabit
 
-                        Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id= {4}", verilen, alinan, kalan, cariid, depozito))
+                        Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= @verilen, csm_alinan=@alinan, cms_kalan= @kalan WHERE csm_cari_id = {0} AND csm_stok_id= {1}", cariid, depozito), Prm.Get("@verilen", verilen, SqlDbType.Money), Prm.Get("@alinan", alinan, SqlDbType.Money), Prm.Get("@kalan", kalan, SqlDbType.Money))
 
                     End If
                 End While
@@ -589,7 +590,7 @@ Public Class DbShareket
                 If hesaplanmiktar = csmmiktar Then
                     deleteQRY = String.Format("DELETE FROM WT_SHAREKET WHERE shar_sira ={0} and shar_stk_id= {1}", siraId, depozito_id)
                 ElseIf hesaplanmiktar < csmmiktar Then 'Fazla ise cariden geri almak gerekir
-                    deleteQRY = "UPDATE WT_SHAREKET SET shar_stk_miktar =" & csmmiktar - hesaplanmiktar & " WHERE shar_sira =" & siraId & " and shar_stk_id= " & depozito_id
+                    deleteQRY = "UPDATE WT_SHAREKET SET shar_stk_miktar =" & (csmmiktar - hesaplanmiktar).ToString(Globalization.CultureInfo.InvariantCulture) & " WHERE shar_sira =" & siraId & " and shar_stk_id= " & depozito_id
                 End If
 
                 Factory.Nesne.ExecQuery(deleteQRY)
@@ -614,7 +615,7 @@ Public Class DbShareket
                 kalan = kalan - hesaplanmiktar
 
                 Try
-                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id= {4}", verilen, alinan, kalan, cariid, depozito_id))
+                    Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= @verilen, csm_alinan=@alinan, cms_kalan= @kalan WHERE csm_cari_id = {0} AND csm_stok_id= {1}", cariid, depozito_id), Prm.Get("@verilen", verilen, SqlDbType.Money), Prm.Get("@alinan", alinan, SqlDbType.Money), Prm.Get("@kalan", kalan, SqlDbType.Money))
                 Catch ex As Exception
                     Logging.GetLog.ErrorLog(ex)
                 End Try
@@ -693,7 +694,7 @@ Public Class DbShareket
                     If csmmiktar = hesaplanmiktar Then 'kayıt siliyor.
                         sorgu = String.Format("DELETE FROM WT_SHAREKET WHERE (shar_stk_id = {0}) AND (shar_sira = {1})", depozito_id, sira)
                     ElseIf csmmiktar > hesaplanmiktar Then
-                        sorgu = "UPDATE WT_SHAREKET SET shar_stk_miktar =" & csmmiktar - hesaplanmiktar & " WHERE shar_sira =" & sira & " and shar_stk_id= " & depozito_id
+                        sorgu = "UPDATE WT_SHAREKET SET shar_stk_miktar =" & (csmmiktar - hesaplanmiktar).ToString(Globalization.CultureInfo.InvariantCulture) & " WHERE shar_sira =" & sira & " and shar_stk_id= " & depozito_id
                     End If
                     Try
                         Factory.Nesne.ExecQuery(sorgu)
@@ -720,7 +721,7 @@ Public Class DbShareket
                     kalan = kalan - hesaplanmiktar
 
                     Try
-                        Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= '{0}', csm_alinan='{1}', cms_kalan= '{2}' WHERE csm_cari_id = {3} AND csm_stok_id= {4}", verilen, alinan, kalan, carId, depozito_id))
+                        Factory.Nesne.ExecQuery(String.Format("UPDATE WT_CARISTOKMIKTAR SET  csm_verilen= @verilen, csm_alinan=@alinan, cms_kalan= @kalan WHERE csm_cari_id = {0} AND csm_stok_id= {1}", carId, depozito_id), Prm.Get("@verilen", verilen, SqlDbType.Money), Prm.Get("@alinan", alinan, SqlDbType.Money), Prm.Get("@kalan", kalan, SqlDbType.Money))
                     Catch ex As Exception
                         Logging.GetLog.ErrorLog(ex)
                     End Try

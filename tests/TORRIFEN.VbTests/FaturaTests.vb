@@ -130,6 +130,9 @@ Public Class FaturaTests
 
     <Fact>
     Public Sub InvoiceFromTheListSavesHeaderLinesStockAndBalanceAndItsDeletionGivesTheStockBack()
+        ' 1 of S1 for each kilo of S2 goes onto a deposit balance of 1,5.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKDEPOZITO VALUES (2, 1, 1, 1)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_CARISTOKMIKTAR (csm_cari_id, csm_stok_id, csm_verilen, csm_alinan, cms_kalan) VALUES (5, 1, 1.5, 0, 1.5)")
         Dim ana As FrmFaturaAna = YeniFatura(Sub(f)
                                                  Satir(f, "281234500012")   ' counted: 12 of S3 at 4, VAT 18
                                                  Satir(f, "271234505500")   ' weighed: all 5,5 kg of S2 at 120, VAT 8
@@ -139,7 +142,7 @@ Public Class FaturaTests
 
         ' The header carries the dialog's series, number, date and document number.
         Assert.Equal("5|2|1|F|7|2026-12-01|B-12|708.0|61.44|769.44", Deger(Of String)("SELECT char_cr_id || '|' || char_cins || '|' || char_tip || '|' || char_evr_seri || '|' || char_evr_sira || '|' || date(char_tarih) || '|' || char_belgeno || '|' || char_ara_tutar || '|' || char_kdv_tutar || '|' || char_meblag FROM WT_CHAREKET"))
-        Assert.Equal("3:12.0|2:5.5", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM WT_SHAREKET WHERE shar_cins = 2 AND shar_tip = 1"))
+        Assert.Equal("3:12.0|2:5.5|1:5.5", Deger(Of String)("SELECT GROUP_CONCAT(shar_stk_id || ':' || shar_stk_miktar, '|') FROM WT_SHAREKET WHERE shar_cins = 2 AND shar_tip = 1"))
         Assert.Equal("0.0|88.0", Deger(Of String)("SELECT GROUP_CONCAT(sm_miktar, '|') FROM WT_STOKMIKTAR WHERE sm_stok_id IN (2, 3)"))
         Assert.Equal(1769.44D, Deger(Of Decimal)("SELECT cr_anlik_bakiye FROM WT_CARI"))
         Assert.Empty(mesajlar)
@@ -152,6 +155,7 @@ Public Class FaturaTests
         ' Summed in SQL, so a quantity written back as text ("5,5") would not add up.
         Assert.Equal(105.5D, Deger(Of Decimal)("SELECT SUM(sm_miktar) FROM WT_STOKMIKTAR WHERE sm_stok_id IN (2, 3)"))
         Assert.Equal(1000D, Deger(Of Decimal)("SELECT cr_anlik_bakiye FROM WT_CARI"))
+        Assert.Equal("1.5|1.5", Deger(Of String)("SELECT csm_verilen || '|' || cms_kalan FROM WT_CARISTOKMIKTAR"))
     End Sub
 
     <Fact>
@@ -201,6 +205,30 @@ Public Class FaturaTests
         Factory.Nesne.ExecQuery("INSERT INTO WT_STOKDEPOZITO VALUES (4, 3, 2, 1)")
         Satir(fatura, "8690004", "12")
         Assert.Equal("24.0|0.0|24.0", Deger(Of String)("SELECT csm_verilen || '|' || csm_alinan || '|' || cms_kalan FROM WT_CARISTOKMIKTAR"))
+        ' 1 of S1 for each kilo of S2: 2,5 kg start a deposit line of 2,5, and 3 kg more make it 5,5.
+        ' Taking the 3 kg line off leaves 2,5 on the line and on the customer's balance.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKDEPOZITO VALUES (2, 1, 1, 1)")
+        Satir(fatura, "271234502500")
+        Assert.Equal(2.5D, Deger(Of Decimal)("SELECT shar_stk_miktar FROM WT_SHAREKET WHERE shar_stk_id = 1"))
+        Satir(fatura, "271234503000")
+        Using kilo As New FrmFaturaAna With {.sira = fatura.sira}
+            kilo.Show()
+            kilo.ExGridView1.CurrentRowIndex = kilo.ExGridView1.RowCount - 1
+            kilo.btn_cikar.PerformClick()
+        End Using
+        Assert.Equal("2.5|2.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
+        ' 5 of S4 with K32 give 1 kg of S2 free, whose deposit makes the line 3,5; taking the S4 line off
+        ' takes the free goods and their deposit back off the line and the balance.
+        Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (32, 'K32', 6, 10, 5, 100, 5, 1)")
+        Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (32, 4, 2, 5)")
+        Satir(fatura, "8690004", "5", "K32")
+        Assert.Equal("3.5|3.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
+        Using bedelsiz As New FrmFaturaAna With {.sira = fatura.sira}
+            bedelsiz.Show()
+            bedelsiz.ExGridView1.CurrentRowIndex = bedelsiz.ExGridView1.RowCount - 2
+            bedelsiz.btn_cikar.PerformClick()
+        End Using
+        Assert.Equal("2.5|2.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
     End Sub
 
     <Fact>
