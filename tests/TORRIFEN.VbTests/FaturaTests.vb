@@ -207,28 +207,27 @@ Public Class FaturaTests
         Assert.Equal("24.0|0.0|24.0", Deger(Of String)("SELECT csm_verilen || '|' || csm_alinan || '|' || cms_kalan FROM WT_CARISTOKMIKTAR"))
         ' 1 of S1 for each kilo of S2: 2,5 kg start a deposit line of 2,5, and 3 kg more make it 5,5.
         ' Taking the 3 kg line off leaves 2,5 on the line and on the customer's balance.
+        Const Depozito As String = "SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"
+        Dim cikar = Function(sondan As Integer) As String
+                        Using form As New FrmFaturaAna With {.sira = fatura.sira}
+                            form.Show()
+                            form.ExGridView1.CurrentRowIndex = form.ExGridView1.RowCount - sondan
+                            form.btn_cikar.PerformClick()
+                        End Using
+                        Return Deger(Of String)(Depozito)
+                    End Function
         Factory.Nesne.ExecQuery("INSERT INTO WT_STOKDEPOZITO VALUES (2, 1, 1, 1)")
         Satir(fatura, "271234502500")
         Assert.Equal(2.5D, Deger(Of Decimal)("SELECT shar_stk_miktar FROM WT_SHAREKET WHERE shar_stk_id = 1"))
         Satir(fatura, "271234503000")
-        Using kilo As New FrmFaturaAna With {.sira = fatura.sira}
-            kilo.Show()
-            kilo.ExGridView1.CurrentRowIndex = kilo.ExGridView1.RowCount - 1
-            kilo.btn_cikar.PerformClick()
-        End Using
-        Assert.Equal("2.5|2.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
+        Assert.Equal("2.5|2.5", cikar(1))
         ' 5 of S4 with K32 give 1 kg of S2 free, whose deposit makes the line 3,5; taking the S4 line off
         ' takes the free goods and their deposit back off the line and the balance.
         Factory.Nesne.ExecQuery("INSERT INTO WT_KAMPANYA VALUES (32, 'K32', 6, 10, 5, 100, 5, 1)")
         Factory.Nesne.ExecQuery("INSERT INTO WT_STOKKAMPANYA (sk_kmp_id, sk_stk_id, sk_prm_stk_id, sk_cr_id) VALUES (32, 4, 2, 5)")
         Satir(fatura, "8690004", "5", "K32")
-        Assert.Equal("3.5|3.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
-        Using bedelsiz As New FrmFaturaAna With {.sira = fatura.sira}
-            bedelsiz.Show()
-            bedelsiz.ExGridView1.CurrentRowIndex = bedelsiz.ExGridView1.RowCount - 2
-            bedelsiz.btn_cikar.PerformClick()
-        End Using
-        Assert.Equal("2.5|2.5", Deger(Of String)("SELECT shar_stk_miktar || '|' || cms_kalan FROM WT_SHAREKET, WT_CARISTOKMIKTAR WHERE shar_stk_id = 1 AND csm_stok_id = 1"))
+        Assert.Equal("3.5|3.5", Deger(Of String)(Depozito))
+        Assert.Equal("2.5|2.5", cikar(2))
     End Sub
 
     <Fact>
