@@ -114,6 +114,9 @@ namespace SyncService
                     }
                     byte[] bytes = Encoding.UTF8.GetBytes(body);
                     res.ContentType = "text/xml; charset=utf-8";
+                    // Each answer closes its connection, so no client keeps one that a server
+                    // stopped since then (the tests start one on the same port after another).
+                    res.KeepAlive = false;
                     res.ContentLength64 = bytes.Length;
                     res.OutputStream.Write(bytes, 0, bytes.Length);
                 }
